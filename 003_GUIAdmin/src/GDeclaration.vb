@@ -1,0 +1,46 @@
+Option Strict Off
+Option Explicit On
+Module GDeclaration
+    'UPGRADE_NOTE: Seul le code de l'appelant est mis à niveau. Pour plus d'aide, cliquez ici : 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="3EB477B6-AD02-479A-8AB4-1DF7881CF056"'
+    Public Enum EUIAdminDomain
+        ''' <summary>
+        ''' The values are used as message domain numbers. Members without a value follow the
+        ''' previous one, so EUIADSupervCalendar is 15 and EUIADSupervDuration is 16. Inserting a
+        ''' member renumbers those after it up to the next explicit value.
+        ''' </summary>
+        EUIADAdmin = 1
+        EUIADConnect
+        EUIADConfig = 4
+        EUIADNewSeason
+        EUIADSeasonList
+        EUIADSeasonStatus
+        EUIADCloseSeason
+        EUIADGlobal
+        EUIADControlSale
+        EUIADSave
+        EUIADControlSaleStatus
+        EUIADReportControlSale
+        EUIADUnLockSale
+        EUIADSupervCalendar
+        EUIADSupervDuration
+        EUIADSupervision
+        EUIADSuperAutomat
+        EUIADStateAutomat
+        EUIADStateFeeder
+        EUIADChangeStateAutomat
+        EUIADfrmDAO
+        EUIADfrmDatabaseList
+        EUIADfrmBackupContent = 25
+        EUIADfrmDatabaseReset
+    End Enum
+
+    Public Enum EUIAdminGlobal
+        ''' <summary>
+        ''' Numbering starts at 0, unlike EUIAdminDomain.
+        ''' </summary>
+        EUIAGCloseG7 = 0
+        EUIAGG7Opened
+        EUIAGWarning
+    End Enum
+
+End Module

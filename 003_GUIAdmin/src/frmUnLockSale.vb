@@ -1,0 +1,62 @@
+Option Strict Off
+Option Explicit On
+
+Friend Class frmUnLockSale
+	Inherits System.Windows.Forms.Form
+	
+	''' <summary>
+	''' The values are message indices within group 14 of FindMessage; renumbering them shows
+	''' different text.
+	''' </summary>
+	Private Enum eLabel
+		ETitle = 0
+		EcmdCancel = 1
+		EmsgUnLockSaleTitle = 2
+		EmsgUnLockSale = 3
+		EcmdOK = 4
+		ELBLDate = 5
+	End Enum
+	
+	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
+		Me.Close()
+	End Sub
+
+    Private Sub loadMessage()
+        Me.Text = GGlobal.MMessage.FindMessage(14, eLabel.ETitle)
+        lblDate.Text = GGlobal.MMessage.FindMessage(14, eLabel.ELBLDate)
+        cmdOK.Text = GGlobal.MMessage.FindMessage(14, eLabel.EcmdOK)
+        cmdCancel.Text = GGlobal.MMessage.FindMessage(14, eLabel.EcmdCancel)
+    End Sub
+
+    Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
+        Dim MyReturn As Boolean
+        Dim buf As String
+        Dim Title As String
+        Dim MyDate As GBasic.GBDate
+        MyDate = New GBasic.GBDate
+        ' CDate parses with the current culture; a blank or invalid date throws here, before
+        ' anything is logged or unlocked.
+        MyDate.Value = CDate(mskDate.Text)
+        GAdmin.LogFile.LogSection(Me.Text & ": Start")
+        MyReturn = UpgradeSupport.GAdminGAdminGlobal_definst.GADM.UnLockCashState(GGlobal.UI.Company.Code, MyDate)
+        If MyReturn Then
+            buf = GGlobal.MMessage.FindMessage(14, eLabel.EmsgUnLockSale)
+            Title = GGlobal.MMessage.FindMessage(14, eLabel.EmsgUnLockSaleTitle)
+            MsgBox(buf, MsgBoxStyle.Information, Title)
+        Else
+            GUI.GErrorMessage.Display(UpgradeSupport.GAdminGAdminGlobal_definst.GADM.Error, True)
+        End If
+        ' Written after both outcomes, so each Start line gets an End line unless the call throws.
+        GAdmin.LogFile.LogSection(Me.Text & ": End")
+    End Sub
+
+    Private Sub frmUnLockSale_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+        Dim CurrentDate As GBasic.GBDate
+        CurrentDate = New GBasic.GBDate
+        loadMessage()
+        ' The field starts at today's date, so unlocking begins from today unless the user edits
+        ' it.
+        CurrentDate.Value = Now()
+        mskDate.Text = CurrentDate.DateFormatString
+    End Sub
+End Class

@@ -43,4 +43,47 @@ Module GDeclaration
         EUIAGWarning
     End Enum
 
+    ''' <summary>Season status: ESSOpenned is GAdmin's SS_ACTIVE; ESSCopying marks a copy in progress.</summary>
+    Public Enum ESeasonStatus
+        ESSOpenned = 1
+        ESSCopying = 4
+    End Enum
+
+    ''' <summary>The cash desk type that may edit seasons.</summary>
+    Public Enum GGlobalInitType
+        GITAdmin = GData.GCashDesk.ETypeCode.EOffice
+    End Enum
+
 End Module
+
+''' <summary>Message domain of the connect texts (EUIAdminDomain.EUIADConnect).</summary>
+Public Enum EMessagingErrors
+    eResearch = 2
+End Enum
+
+''' <summary>Message domains by form.</summary>
+Public Enum FrmId
+    FrmcloseSeason = 8
+    FrmAdminGlobal = 9
+End Enum
+
+''' <summary>Messages of the global domain (FrmId.FrmAdminGlobal).</summary>
+Public Class FrmAdminGlobal
+    Public Enum ELabel
+        ErrNotDisconnected = 0
+        ErrCloseSeason = 2
+    End Enum
+End Class
+
+''' <summary>Status bar modes, combined with Or.</summary>
+<Flags>
+Public Enum MsgBarId
+    Estb1Pannel = 1
+    EstbInProgress = 2
+End Enum
+
+''' <summary>Message numbers of frmChangeStateAutomat's title and label.</summary>
+Public Enum MsgType
+    TTL = 0
+    LBL = 1
+End Enum

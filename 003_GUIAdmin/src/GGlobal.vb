@@ -5,6 +5,13 @@ Imports VB = Microsoft.VisualBasic
 Imports System.Windows.Forms
 Module GGlobal
 
+    ''' <summary>Message domains of the shift control screen and its report (GDeclaration.EUIAdminDomain).</summary>
+    Public Enum ELanguageMessage
+        emsgAdmin = 10
+        emsgControlSaleState = 12
+        emsgControlSaleReport = 13
+    End Enum
+
     Public UI As GGUIAdmin
     Public MMessage As GBasic.GMMessage
     Public Config As GBasic.GConfig

@@ -24,6 +24,19 @@ Module UpgradeSupport
 
     Private _myGGUISale As GGGUISale.GUISaleGlobal
 
+    ''' <summary>The data and client libraries' objects, as the forms name them unqualified.</summary>
+    Friend ReadOnly Property GD As GData.GGData
+        Get
+            Return GDataGDGlobal_definst.GD
+        End Get
+    End Property
+
+    Friend ReadOnly Property GGC As GGCLient.GGGCLient
+        Get
+            Return GGCLientGGCGlobal_definst.GGC
+        End Get
+    End Property
+
     ''' <summary>
     ''' Must run before any form uses these globals. The calendar form, for example, reads
     ''' GDataGDGlobal_definst, GBasicGBGlobal_definst and GGPLApplication_definst, which stay

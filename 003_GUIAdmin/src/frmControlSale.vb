@@ -879,4 +879,12 @@ Partial Friend Class frmControlSale
 
     End Sub
 
+    ''' <summary>
+    ''' Fills the grid with the company's shifts in the states ticked in the filters, with their
+    ''' missing, not conformable and damaged flags.
+    ''' </summary>
+    Private Sub RefreshList()
+        Throw New NotImplementedException()
+    End Sub
+
 End Class

@@ -9,6 +9,11 @@ Imports System.IO
 ''' </summary>
 Friend Class frmNewSeason
 	Inherits System.Windows.Forms.Form
+
+    ''' <summary>Status bar mode of a plain message.</summary>
+    Private Enum ToolStrip
+        ETSNormal = 1
+    End Enum
 	'--
 	' Possible actions
 	'--

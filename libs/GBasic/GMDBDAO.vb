@@ -1,0 +1,145 @@
+Namespace GBasic
+
+    ''' <summary>One database opened through DAO. Failures go into GB.Error.</summary>
+    Public Class GMDBDAO
+        Implements IDisposable
+
+        Private _base As DAO.Database
+
+        Public ReadOnly Property Base As DAO.Database
+            Get
+                Return _base
+            End Get
+        End Property
+
+        Public ReadOnly Property BaseType As GDeclaration.EDBDriverType
+            Get
+                Return GDeclaration.EDBDriverType.ACCESS
+            End Get
+        End Property
+
+        Private Shared Function Fail(ByVal ex As Exception, ByVal method As String, ByVal info As String) As Boolean
+            Call New GBGlobal().GB.Error.InitWithString(ex.Message, GDeclaration.EErrorLevel.ELError, "GMDBDAO", method, info, ex.GetType().Name, 0, "")
+            Return False
+        End Function
+
+        Public Function Init(ByVal path As String, ByVal flag As Boolean) As Boolean
+            Try
+                Dispose()
+                _base = New DAO.DBEngine().OpenDatabase(path, False, False)
+                Return True
+            Catch ex As Exception
+                Return Fail(ex, "Init", path)
+            End Try
+        End Function
+
+        Public Function ExecuteQuery(ByVal sql As String) As Boolean
+            Try
+                _base.Execute(sql)
+                Return True
+            Catch ex As Exception
+                Return Fail(ex, "ExecuteQuery", sql)
+            End Try
+        End Function
+
+        Public Function ExecuteQueryWithResult(ByVal sql As String, ByRef rs As DAO.Recordset, ByRef count As Integer) As Boolean
+            Try
+                rs = _base.OpenRecordset(sql)
+                count = rs.RecordCount
+                Return True
+            Catch ex As Exception
+                Return Fail(ex, "ExecuteQueryWithResult", sql)
+            End Try
+        End Function
+
+        Public Function ExecuteQueryWithResult(ByVal sql As String, ByRef rs As GMDBResultSet, ByRef count As Integer) As Boolean
+            Dim dao As DAO.Recordset = Nothing
+            If Not ExecuteQueryWithResult(sql, dao, count) Then Return False
+            rs = New GMDBResultSet(dao)
+            Return True
+        End Function
+
+        Public Function BeginTransaction() As Boolean
+            Try
+                _base.BeginTrans()
+                Return True
+            Catch ex As Exception
+                Return Fail(ex, "BeginTransaction", "")
+            End Try
+        End Function
+
+        Public Sub EndTransaction(ByVal commit As Boolean)
+            If commit Then _base.CommitTrans() Else _base.Rollback()
+        End Sub
+
+        Public Function Repair(ByVal path As String) As Boolean
+            Throw New NotImplementedException()
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            If _base IsNot Nothing Then _base.Close()
+            _base = Nothing
+        End Sub
+    End Class
+
+    ''' <summary>The rows of a query, read column by column.</summary>
+    Public Class GMDBResultSet
+        Private ReadOnly _rs As DAO.Recordset
+
+        Public Sub New(ByVal rs As DAO.Recordset)
+            _rs = rs
+        End Sub
+
+        Public ReadOnly Property rdoColumns(ByVal name As String) As DAO.Field
+            Get
+                Return _rs.Fields(name)
+            End Get
+        End Property
+
+        Public ReadOnly Property EOF As Boolean
+            Get
+                Return _rs.EOF
+            End Get
+        End Property
+
+        Public Sub MoveNext()
+            _rs.MoveNext()
+        End Sub
+
+        Public Sub Close()
+            _rs.Close()
+        End Sub
+    End Class
+
+    ''' <summary>A data source name: the kind of database and where it is.</summary>
+    Public Class GDsn
+        Public Property Name As String = ""
+        Public Property Type As GDeclaration.EDBDriverType
+        Public Property AccessDBQ As String = ""
+        Public Property SQLServer As String = ""
+        Public Property SQLDatabase As String = ""
+
+        Public Function Find(ByVal dsnName As String) As Boolean
+            Throw New NotImplementedException()
+        End Function
+
+        Public Sub InitAccess(ByVal dsnName As String, ByVal mdbPath As String)
+            Name = dsnName
+            Type = GDeclaration.EDBDriverType.ACCESS
+            AccessDBQ = mdbPath
+        End Sub
+
+        Public Function AddNew(ByVal flag As Boolean) As Boolean
+            Throw New NotImplementedException()
+        End Function
+
+        Public Function Delete(ByVal flag As Boolean) As Boolean
+            Throw New NotImplementedException()
+        End Function
+    End Class
+
+    Public Interface IDatabaseConfigurator
+        Function GetDSN(ByVal companyCode As String) As GDsn
+    End Interface
+
+End Namespace

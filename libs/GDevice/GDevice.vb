@@ -1,0 +1,27 @@
+Imports GBasic
+
+Namespace GDevice
+
+    Public Class GDevGlobal
+        Private Shared _gdev As GGDevice
+
+        Public ReadOnly Property GDev As GGDevice
+            Get
+                If _gdev Is Nothing Then _gdev = New GGDevice
+                Return _gdev
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>The device configuration of this desk: printers, readers, supports and the ticket counter.</summary>
+    Public Class GGDevice
+        Public Function Init() As Boolean
+            Throw New NotImplementedException()
+        End Function
+
+        Public Function SaveLastTicketNumber(ByVal companyCode As GBString, ByVal cashDeskCode As GBString, ByVal number As Integer) As Boolean
+            Throw New NotImplementedException()
+        End Function
+    End Class
+
+End Namespace

@@ -1,0 +1,25 @@
+Imports GBasic
+
+Namespace GInvoicing
+
+    Public Class GIGlobal
+        Private Shared _gi As GGInvoicing
+
+        Public ReadOnly Property GI As GGInvoicing
+            Get
+                If _gi Is Nothing Then _gi = New GGInvoicing
+                Return _gi
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>The invoicing library.</summary>
+    Public Class GGInvoicing
+        Implements IDatabaseConfigurator
+
+        Public Function GetDSN(ByVal companyCode As String) As GDsn Implements IDatabaseConfigurator.GetDSN
+            Throw New NotImplementedException()
+        End Function
+    End Class
+
+End Namespace

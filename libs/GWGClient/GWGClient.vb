@@ -1,0 +1,27 @@
+Imports GBasic
+
+Namespace GWGClient
+
+    Public Class GWGCGlobal
+        Private Shared _gwgc As GGWGClient
+
+        Public ReadOnly Property GWGC As GGWGClient
+            Get
+                If _gwgc Is Nothing Then _gwgc = New GGWGClient
+                Return _gwgc
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>The link to the company's client database.</summary>
+    Public Class GGWGClient
+        Public Function Init() As Boolean
+            Throw New NotImplementedException()
+        End Function
+
+        Public Sub ShowCommuteDB(ByVal companyCode As GBString)
+            Throw New NotImplementedException()
+        End Sub
+    End Class
+
+End Namespace

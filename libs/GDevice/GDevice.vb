@@ -19,6 +19,22 @@ Namespace GDevice
             Throw New NotImplementedException()
         End Function
 
+        Public Function ConnectDB() As Boolean
+            Throw New NotImplementedException()
+        End Function
+
+        Public Sub DisconnectDB()
+            Throw New NotImplementedException()
+        End Sub
+
+        Public Sub ResetPrintersAndReaders()
+            Throw New NotImplementedException()
+        End Sub
+
+        Public Function Save() As Boolean
+            Throw New NotImplementedException()
+        End Function
+
         Public Function SaveLastTicketNumber(ByVal companyCode As GBString, ByVal cashDeskCode As GBString, ByVal number As Integer) As Boolean
             Throw New NotImplementedException()
         End Function

@@ -1,19 +1,33 @@
 #!/usr/bin/env bash
 # Builds if needed, lays out a try-out folder and starts GUIAdmin under mono on the current DISPLAY.
-# Arguments are passed to the program, e.g. ./start.sh backup <company>.
+# Arguments are passed to the program, e.g. ./start.sh backup 1
 set -euo pipefail
 cd "$(dirname "$0")"
 here="$(pwd)"
-exe="003_GUIAdmin/src/bin/Debug/GUIAdmin.exe"
-[ -f "$exe" ] || dotnet build GUIAdmin.sln -nologo -v q -clp:ErrorsOnly
+bin="003_GUIAdmin/src/bin/Debug"
+[ -f "$bin/GUIAdmin.exe" ] || dotnet build GUIAdmin.sln -nologo -v q -clp:ErrorsOnly
 tryout="${GUIADMIN_TRYOUT:-$here/tryout}"
+schema="003_GUIAdmin/src/Schema"
+seed="stubs/data/seed"
+# mkdb FILE SQL...: builds an SQLite database from SQL scripts, with @TRYOUT@ replaced.
+mkdb() {
+  local target="$tryout/$1"; shift
+  mkdir -p "$(dirname "$target")"
+  cat "$@" | sed "s|@TRYOUT@|$tryout|g" | python3 -c "import sqlite3,sys; c=sqlite3.connect(sys.argv[1]); c.executescript(sys.stdin.read()); c.commit()" "$target"
+}
 if [ ! -d "$tryout" ]; then
-  mkdir -p "$tryout"
-  [ -d 003_GUIAdmin/data ] && cp -r 003_GUIAdmin/data/. "$tryout/"
-  [ -d stubs/data ] && cp -r stubs/data/. "$tryout/"
-  [ -x "$tryout/setup.sh" ] && (cd "$tryout" && ./setup.sh)
+  mkdir -p "$tryout"/{Backup,Help,Shared}
+  cp -r 003_GUIAdmin/data/. "$tryout/"
+  [ -d stubs/data/files ] && cp -r stubs/data/files/. "$tryout/"
+  find "$tryout" -name '*.ini' -exec sed -i "s|@TRYOUT@|$tryout|g" {} +
+  mkdb G7/GMessage.mdb "$schema/GMessage.sql"
+  mkdb Data/DB/GAdmin.mdb "$schema/GAdmin.sql" "$seed/GAdmin.sql"
+  mkdb Data/S2026/DB/GData.mdb "$schema/GData.sql" "$seed/GData.sql"
 fi
 # The settings file beside the program gives GBasic its folders.
-sed "s|@TRYOUT@|$tryout|g" "$tryout/GBasic.ini" > "$(dirname "$exe")/GBasic.ini" 2>/dev/null || true
+cp "$tryout/GBasic.ini" "$bin/GBasic.ini"
 export MONO_IOMAP=all
-exec mono "$exe" "$@"
+# Mono names another process after its executable, so the program runs under a copy of mono named
+# GUIAdmin: that way the check for a second copy running sees the first one.
+[ -x "$bin/GUIAdmin" ] || cp "$(readlink -f "$(command -v mono)")" "$bin/GUIAdmin"
+exec "$bin/GUIAdmin" "$bin/GUIAdmin.exe" "$@"

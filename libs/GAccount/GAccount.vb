@@ -17,6 +17,13 @@ Namespace GAccount
     Public Class GGAccount
         Implements IDatabaseConfigurator
 
+        ''' <summary>The company whose data the library works on.</summary>
+        Public Property CompanyCode As String = ""
+
+        Public Sub Init(ByVal companyCode As String)
+            Me.CompanyCode = companyCode
+        End Sub
+
         Public Function GetDSN(ByVal companyCode As String) As GDsn Implements IDatabaseConfigurator.GetDSN
             Throw New NotImplementedException()
         End Function

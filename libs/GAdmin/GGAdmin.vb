@@ -45,13 +45,25 @@ Namespace GAdmin
         End Enum
     End Class
 
-    ''' <summary>The administrator's login and password, kept in the admin database.</summary>
+    ''' <summary>The administrator's login and password: table ADMConfig of the admin database.</summary>
     Public Class GADMConfig
         Public Property Administrator As New GBString
         Public Property Password As New GBString
 
+        Friend Function Load() As Boolean
+            Dim rs As DAO.Recordset = New GAdminGlobal().GADM.Database.Read("SELECT Administrator, Password FROM ADMConfig")
+            If rs Is Nothing Then Return False
+            If Not rs.EOF Then
+                Administrator.SQLToVB(rs.Fields("Administrator").Value)
+                Password.SQLToVB(rs.Fields("Password").Value)
+            End If
+            Return True
+        End Function
+
         Public Function Update() As Boolean
-            Throw New NotImplementedException()
+            Dim db As GMDBDAO = New GAdminGlobal().GADM.Database
+            If Not db.Execute("DELETE FROM ADMConfig") Then Return False
+            Return db.Execute("INSERT INTO ADMConfig (Administrator, Password) VALUES (@p0, @p1)", Administrator.Value, Password.Value)
         End Function
     End Class
 
@@ -69,28 +81,48 @@ Namespace GAdmin
             End Get
         End Property
 
+        Private _db As GMDBDAO
+
+        ''' <summary>The admin database: GPath\DB\GAdmin.mdb.</summary>
+        Public ReadOnly Property Database As GMDBDAO
+            Get
+                Return _db
+            End Get
+        End Property
+
+        ''' <summary>Opens the admin database and reads the administrator's login.</summary>
         Public Function Init() As Boolean
-            Throw New NotImplementedException()
+            _db = New GMDBDAO
+            If Not _db.Init(New GBGlobal().GB.GPath & "\DB\GAdmin.mdb", False) Then Return False
+            Return ADMConfig.Load()
         End Function
 
+        ''' <summary>The transmission library reads each desk's settings when it is used; nothing to open.</summary>
         Public Sub InitGT()
-            Throw New NotImplementedException()
         End Sub
 
+        ''' <summary>Points the accounting library at the company.</summary>
         Public Sub InitGA(ByVal companyCode As GBString)
-            Throw New NotImplementedException()
+            Call New GAccount.GAGlobal().GA.Init(companyCode.Value)
         End Sub
 
+        ''' <summary>Points the invoicing library at the company.</summary>
         Public Sub InitGI(ByVal companyCode As GBString)
-            Throw New NotImplementedException()
+            Call New GInvoicing.GIGlobal().GI.Init(companyCode.Value)
         End Sub
 
+        ''' <summary>Copies the active season's period into the company configuration.</summary>
         Public Sub UpdateActiveSeasonPeriod()
-            Throw New NotImplementedException()
+            Dim season As New GSeason
+            If Not season.FindActive() Then Exit Sub
+            Dim gd As GGData = New GDGlobal().GD
+            gd.GDConfig.StartDate.Value = season.StartDate.Value
+            gd.GDConfig.EndDate.Value = season.EndDate.Value
+            gd.Database.Execute("UPDATE GDConfig SET StartDate=@p0, EndDate=@p1", season.StartDate.Value, season.EndDate.Value)
         End Sub
 
         Public Function ExecuteQueryWithResult(ByVal sql As String, ByRef rs As GMDBResultSet, ByRef rowCount As Integer) As Boolean
-            Throw New NotImplementedException()
+            Return _db.ExecuteQueryWithResult(sql, rs, rowCount)
         End Function
 
         Public Sub DisconnectAll()

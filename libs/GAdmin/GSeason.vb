@@ -13,11 +13,24 @@ Namespace GAdmin
         Public Property Status As New GBInteger
 
         Public Function Find(ByVal seasonCode As GBString) As Boolean
-            Throw New NotImplementedException()
+            Dim rs As DAO.Recordset = New GAdminGlobal().GADM.Database.Read("SELECT Code, Label, StartDate, EndDate, Path, Status FROM Season WHERE Code=@p0", seasonCode.Value)
+            If rs Is Nothing Then Return False
+            If rs.EOF Then
+                Call New GBGlobal().GB.Error.InitWithString("Unknown season " & seasonCode.Value, GBasic.GDeclaration.EErrorLevel.ELError, "GSeason", "Find", "", "", 0, "")
+                Return False
+            End If
+            Code.SQLToVB(rs.Fields("Code").Value)
+            Label.SQLToVB(rs.Fields("Label").Value)
+            StartDate.SQLToVB(rs.Fields("StartDate").Value)
+            EndDate.SQLToVB(rs.Fields("EndDate").Value)
+            path.SQLToVB(rs.Fields("Path").Value)
+            Status.SQLToVB(rs.Fields("Status").Value)
+            Return True
         End Function
 
+        ''' <summary>Loads the season whose data the program uses (GB.ActiveSeasonCode).</summary>
         Public Function FindActive() As Boolean
-            Throw New NotImplementedException()
+            Return Find(New GBString(New GBGlobal().GB.ActiveSeasonCode))
         End Function
 
         Public Function FindCurrent() As Boolean

@@ -19,8 +19,8 @@ Namespace GBasic
 
         ''' <summary>Cash desk type codes that mean a user is working on the desk.</summary>
         Public Enum ETypeCode
-            EUSER = 3
-            EVIP = 4
+            EUSER = 7
+            EVIP = 8
         End Enum
 
         Public Enum EDBDriverType

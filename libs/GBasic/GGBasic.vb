@@ -8,7 +8,10 @@ Namespace GBasic
 
         Public ReadOnly Property GB As GGBasic
             Get
-                If _gb Is Nothing Then _gb = New GGBasic
+                If _gb Is Nothing Then
+                    _gb = New GGBasic
+                    _gb.Init(False)
+                End If
                 Return _gb
             End Get
         End Property
@@ -41,10 +44,6 @@ Namespace GBasic
         Public Property Language As String = "en-US"
         Public ReadOnly Property Dongle As New GDongle
         Public ReadOnly Property FSystem As New GFileSystem
-
-        Public Sub New()
-            Init(False)
-        End Sub
 
         ''' <summary>The settings file that gives the folders.</summary>
         Public Shared ReadOnly Property SettingsFile As String
@@ -181,10 +180,13 @@ Namespace GBasic
         End Function
     End Class
 
-    ''' <summary>The licence key check. No dongle device is on this machine.</summary>
+    ''' <summary>The licence key (dongle) check. No dongle device is on this machine, so it always refuses.</summary>
     Public Class GDongle
         Public Function CheckDongleMsgBox(ByVal companyCode As Integer, Optional ByVal showMessage As Boolean = True, Optional ByVal timeout As Integer = 0) As Boolean
-            Throw New NotImplementedException()
+            Dim text As String = "No licence key (dongle) was found for company " & companyCode & "."
+            Call New GBGlobal().GB.Error.InitWithString(text, GDeclaration.EErrorLevel.ERROR_SEVERE, "GDongle", "CheckDongleMsgBox", "", "", 0, "")
+            If showMessage Then MsgBox(text, MsgBoxStyle.Critical)
+            Return False
         End Function
     End Class
 

@@ -59,6 +59,39 @@ Namespace GBasic
             Return True
         End Function
 
+        ''' <summary>A query with its values bound as @p0, @p1, …; Nothing on failure.</summary>
+        Public Function Read(ByVal sql As String, ByVal ParamArray values() As Object) As DAO.Recordset
+            Try
+                Return _base.OpenParameterized(sql, values)
+            Catch ex As Exception
+                Fail(ex, "Read", sql)
+                Return Nothing
+            End Try
+        End Function
+
+        Public Function Execute(ByVal sql As String, ByVal ParamArray values() As Object) As Boolean
+            Try
+                _base.ExecuteParameterized(sql, values)
+                Return True
+            Catch ex As Exception
+                Return Fail(ex, "Execute", sql)
+            End Try
+        End Function
+
+        ''' <summary>Creates an empty database file and runs a script of SQL statements in it.</summary>
+        Public Shared Function CreateDatabase(ByVal fileName As String, ByVal script As String) As Boolean
+            Try
+                IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(fileName))
+                Mono.Data.Sqlite.SqliteConnection.CreateFile(fileName)
+                Using db As New DAO.Database(fileName)
+                    db.Execute(script)
+                End Using
+                Return True
+            Catch ex As Exception
+                Return Fail(ex, "CreateDatabase", fileName)
+            End Try
+        End Function
+
         Public Function BeginTransaction() As Boolean
             Try
                 _base.BeginTrans()

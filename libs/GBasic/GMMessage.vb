@@ -30,8 +30,14 @@ Namespace GBasic
             DisplayTopic(hwnd, "")
         End Sub
 
+        ''' <summary>Opens the help file (at the topic's anchor) with the system's viewer.</summary>
         Public Sub DisplayTopic(ByVal hwnd As Integer, ByVal topic As String)
-            Throw New NotImplementedException()
+            If Not IO.File.Exists(FileName) Then
+                MsgBox("The help file " & FileName & " cannot be found.", MsgBoxStyle.Exclamation)
+                Exit Sub
+            End If
+            Dim target As String = New Uri(IO.Path.GetFullPath(FileName)).AbsoluteUri & If(topic = "", "", "#" & topic)
+            Process.Start(If(Environment.OSVersion.Platform = PlatformID.Unix, "xdg-open", "explorer"), target)
         End Sub
     End Class
 

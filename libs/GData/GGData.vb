@@ -20,7 +20,7 @@ Namespace GData
         Public Property EndDate As New GBDate
     End Class
 
-    ''' <summary>The company data of the active season: GData.mdb under GPath\DB.</summary>
+    ''' <summary>The company data of the active season: GCurrentPath\DB\GData.mdb.</summary>
     Public Class GGData
         Public Property DSN As String = ""
         Public Property CompanyCode As New GBString
@@ -28,22 +28,62 @@ Namespace GData
         Public ReadOnly Property GDConfig As New GDConfig
         Public ReadOnly Property MainCurrency As New GCurrency
 
+        Private _db As GMDBDAO
+
+        ''' <summary>The open GData database.</summary>
+        Public ReadOnly Property Database As GMDBDAO
+            Get
+                Return _db
+            End Get
+        End Property
+
         Public ReadOnly Property [Error] As GError
             Get
                 Return New GBGlobal().GB.Error
             End Get
         End Property
 
-        Public Function Init() As Boolean
-            Throw New NotImplementedException()
+        Friend Shared Function Fail(ByVal text As String, ByVal method As String) As Boolean
+            Call New GBGlobal().GB.Error.InitWithString(text, GBasic.GDeclaration.EErrorLevel.ELError, "GGData", method, "", "", 0, "")
+            Return False
         End Function
 
+        ''' <summary>Opens GData.mdb of the active season.</summary>
+        Public Function Init() As Boolean
+            Dim gb As GGBasic = New GBGlobal().GB
+            GSharedPath = gb.GSharedPath
+            DSN = gb.GCurrentPath & "\DB\GData.mdb"
+            Return ConnectDB()
+        End Function
+
+        ''' <summary>Opens the database and reads its configuration, main currency and single company.</summary>
         Public Function ConnectDB() As Boolean
-            Throw New NotImplementedException()
+            DisconnectDB()
+            _db = New GMDBDAO
+            If Not _db.Init(DSN, False) Then Return False
+            Dim rs As DAO.Recordset = _db.Read("SELECT FrenchFiscalRule, StartDate, EndDate FROM GDConfig")
+            If rs Is Nothing Then Return False
+            If Not rs.EOF Then
+                GDConfig.FrenchFiscalRule = CBool(rs.Fields("FrenchFiscalRule").Value)
+                GDConfig.StartDate.SQLToVB(rs.Fields("StartDate").Value)
+                GDConfig.EndDate.SQLToVB(rs.Fields("EndDate").Value)
+            End If
+            rs = _db.Read("SELECT Code, CodeAlpha, SymbolFirst, WithBlank, CFormat FROM Currency WHERE Main=1")
+            If rs IsNot Nothing AndAlso Not rs.EOF Then
+                MainCurrency.Code.SQLToVB(rs.Fields("Code").Value)
+                MainCurrency.CodeAlpha.SQLToVB(rs.Fields("CodeAlpha").Value)
+                MainCurrency.SymbolFirst.SQLToVB(rs.Fields("SymbolFirst").Value)
+                MainCurrency.WithBlank.SQLToVB(rs.Fields("WithBlank").Value)
+                MainCurrency.CFormat.SQLToVB(rs.Fields("CFormat").Value)
+            End If
+            rs = _db.Read("SELECT Code FROM Company")
+            If rs IsNot Nothing AndAlso rs.RecordCount = 1 Then CompanyCode.SQLToVB(rs.Fields("Code").Value)
+            Return True
         End Function
 
         Public Sub DisconnectDB()
-            Throw New NotImplementedException()
+            If _db IsNot Nothing Then _db.Dispose()
+            _db = Nothing
         End Sub
 
         Public Function InitSkibadgeDTA() As Boolean
@@ -52,32 +92,64 @@ Namespace GData
 
         Public ReadOnly Property NumberOfCompany As Integer
             Get
-                Throw New NotImplementedException()
+                Dim rs As DAO.Recordset = _db.Read("SELECT Code FROM Company")
+                Return If(rs Is Nothing, 0, rs.RecordCount)
             End Get
         End Property
 
+        ''' <summary>Fills the given company in place.</summary>
         Public Function FindCompany(ByVal code As GBString, ByVal company As GCompany) As Boolean
-            Throw New NotImplementedException()
+            Dim rs As DAO.Recordset = _db.Read("SELECT Code, Name, WithDongle FROM Company WHERE Code=@p0", code.Value)
+            If rs Is Nothing OrElse rs.EOF Then Return Fail("Unknown company " & code.Value, "FindCompany")
+            company.Code.SQLToVB(rs.Fields("Code").Value)
+            company.Name.SQLToVB(rs.Fields("Name").Value)
+            company.WithDongle.SQLToVB(rs.Fields("WithDongle").Value)
+            Return True
         End Function
 
+        ''' <summary>The cash desk of this machine: [Local] CashDesk of the settings file.</summary>
         Public Function FindMyLocalCashDesk(ByVal companyCode As GBString, ByVal cashDesk As GCashDesk) As Boolean
-            Throw New NotImplementedException()
+            Dim settings As New GConfig
+            Dim code As String = ""
+            settings.Init(GGBasic.SettingsFile)
+            If Not settings.ReadString("Local", "CashDesk", "", code, False) Then Return False
+            Return FindCashDesk(companyCode, New GBString(code), cashDesk)
         End Function
 
+        Public Function FindCashDesk(ByVal companyCode As GBString, ByVal code As GBString, ByRef desk As GCashDesk) As Boolean
+            Dim rs As DAO.Recordset = _db.Read("SELECT * FROM CashDesk WHERE CompanyCode=@p0 AND Code=@p1", companyCode.Value, code.Value)
+            If rs Is Nothing OrElse rs.EOF Then Return Fail("Unknown cash desk " & code.Value, "FindCashDesk")
+            If desk Is Nothing Then desk = New GCashDesk
+            desk.Load(rs)
+            Return True
+        End Function
+
+        ''' <summary>Authenticates the cashier and identifies this machine's cash desk.</summary>
         Public Function Connect(ByVal companyCode As GBString, ByVal userCode As GBString, ByVal password As GBString, ByVal checkPassword As Boolean, ByRef cashier As GCashier, ByRef cashDesk As GCashDesk) As Boolean
-            Throw New NotImplementedException()
+            If Not FindCashier(companyCode, userCode, cashier) Then Return False
+            If checkPassword AndAlso Not cashier.ValidatePassword(password) Then Return False
+            Return FindMyLocalCashDesk(companyCode, cashDesk)
         End Function
 
         Public Function FindCashier(ByVal companyCode As GBString, ByVal cashierCode As GBString, ByRef cashier As GCashier) As Boolean
-            Throw New NotImplementedException()
+            Dim rs As DAO.Recordset = _db.Read("SELECT * FROM Cashier WHERE CompanyCode=@p0 AND Code=@p1", companyCode.Value, cashierCode.Value)
+            If rs Is Nothing OrElse rs.EOF Then Return Fail("Unknown cashier " & cashierCode.Value, "FindCashier")
+            If cashier Is Nothing Then cashier = New GCashier
+            cashier.Load(rs)
+            Return True
         End Function
 
+        ''' <summary>Checks the old resetting password, then stores the new one.</summary>
         Public Function UpdateResettingPassword(ByVal oldPassword As GBString, ByVal newPassword As GBString) As Boolean
-            Throw New NotImplementedException()
+            If Not ControlResettingPassword(oldPassword) Then Return False
+            Return _db.Execute("UPDATE GDConfig SET ResettingPassword=@p0", newPassword.Value)
         End Function
 
         Public Function ControlResettingPassword(ByVal password As GBString) As Boolean
-            Throw New NotImplementedException()
+            Dim rs As DAO.Recordset = _db.Read("SELECT ResettingPassword FROM GDConfig")
+            If rs Is Nothing Then Return False
+            If Not rs.EOF AndAlso GBString.ConvertFromSQL(rs.Fields("ResettingPassword").Value) = password.Value Then Return True
+            Return Fail("The resetting password is wrong.", "ControlResettingPassword")
         End Function
 
         Public Sub ResetTmpCashDeskOpen()
@@ -89,10 +161,6 @@ Namespace GData
         End Function
 
         Public Function GetAllCashDesks(ByVal companyCode As GBString, ByRef desks As GCollectionGCashDesk) As Boolean
-            Throw New NotImplementedException()
-        End Function
-
-        Public Function FindCashDesk(ByVal companyCode As GBString, ByVal code As GBString, ByRef desk As GCashDesk) As Boolean
             Throw New NotImplementedException()
         End Function
 
@@ -122,8 +190,10 @@ Namespace GData
         Public Property Name As New GBString
         Public Property WithDongle As New GBBoolean
 
+        ''' <summary>True when the company's licence grants that option.</summary>
         Public Function Allow(ByVal featureCode As String) As Boolean
-            Throw New NotImplementedException()
+            Dim rs As DAO.Recordset = New GDGlobal().GD.Database.Read("SELECT OptionCode FROM CompanyOption WHERE CompanyCode=@p0 AND OptionCode=@p1", Code.Value, featureCode)
+            Return rs IsNot Nothing AndAlso Not rs.EOF
         End Function
     End Class
 
@@ -134,18 +204,34 @@ Namespace GData
         Public Property Name As New GBString
         Public Property Surname As New GBString
 
+        Private _isAdmin As Boolean
+        Private _storedPassword As String = ""
+
+        ''' <summary>The cashier has the administrator profile.</summary>
         Public ReadOnly Property IsAdmin As Boolean
             Get
-                Throw New NotImplementedException()
+                Return _isAdmin
             End Get
         End Property
 
+        Friend Sub Load(ByVal rs As DAO.Recordset)
+            Code.SQLToVB(rs.Fields("Code").Value)
+            CompanyCode.SQLToVB(rs.Fields("CompanyCode").Value)
+            Name.SQLToVB(rs.Fields("Name").Value)
+            Surname.SQLToVB(rs.Fields("Surname").Value)
+            _storedPassword = GBString.ConvertFromSQL(rs.Fields("Password").Value)
+            _isAdmin = CBool(rs.Fields("IsAdmin").Value)
+        End Sub
+
         Public Function ValidatePassword(ByVal pwd As GBString) As Boolean
-            Throw New NotImplementedException()
+            If pwd.Value = _storedPassword Then Return True
+            Return GGData.Fail("Wrong password for " & Code.Value, "ValidatePassword")
         End Function
 
+        ''' <summary>True when the cashier holds that right.</summary>
         Public Function Allow(ByVal featureCode As String) As Boolean
-            Throw New NotImplementedException()
+            Dim rs As DAO.Recordset = New GDGlobal().GD.Database.Read("SELECT RightCode FROM CashierRight WHERE CompanyCode=@p0 AND CashierCode=@p1 AND RightCode=@p2", CompanyCode.Value, Code.Value, featureCode)
+            Return rs IsNot Nothing AndAlso Not rs.EOF
         End Function
     End Class
 
@@ -164,13 +250,31 @@ Namespace GData
         Public Property AutomatForceDeposit As New GBBoolean
         Public Property AutomatCaskDeskModelCode As New GBString
 
+        Private _authorizations As Integer
+        Private _masterCode As String = ""
+
+        Friend Sub Load(ByVal rs As DAO.Recordset)
+            Code.SQLToVB(rs.Fields("Code").Value)
+            CompanyCode.SQLToVB(rs.Fields("CompanyCode").Value)
+            Label.SQLToVB(rs.Fields("Label").Value)
+            CashDeskType_Code.SQLToVB(rs.Fields("CashDeskType_Code").Value)
+            lockKey.SQLToVB(rs.Fields("LockKey").Value)
+            IsCentral = CBool(rs.Fields("IsCentral").Value)
+            _authorizations = CInt(rs.Fields("Authorizations").Value)
+            _masterCode = GBString.ConvertFromSQL(rs.Fields("MasterCode").Value)
+            AutomatForceDeposit.SQLToVB(rs.Fields("AutomatForceDeposit").Value)
+            AutomatCaskDeskModelCode.SQLToVB(rs.Fields("AutomatCaskDeskModelCode").Value)
+        End Sub
+
+        ''' <summary>True when the desk's type code ("0-CEN", "2-INT", …) has that number.</summary>
         Public Function TypeCodeIs(ByVal typeCode As Integer) As Boolean
-            Throw New NotImplementedException()
+            Return CashDeskType_Code.Value <> "" AndAlso Val(CashDeskType_Code.Value) = typeCode
         End Function
 
+        ''' <summary>The desk's authorization bits (GData.EAuthorization).</summary>
         Public ReadOnly Property GetAuthorization As Integer
             Get
-                Throw New NotImplementedException()
+                Return _authorizations
             End Get
         End Property
 
@@ -217,7 +321,7 @@ Namespace GData
     ''' <summary>Enums named GData.GData.X by the callers.</summary>
     Public Class GData
         Public Enum EConfigStatus
-            AdminError = 4
+            AdminError = 5
         End Enum
 
         <Flags>

@@ -15,8 +15,9 @@ Namespace GDevice
 
     ''' <summary>The device configuration of this desk: printers, readers, supports and the ticket counter.</summary>
     Public Class GGDevice
+        ''' <summary>The device settings live under GLocalPath; usable when that folder is there.</summary>
         Public Function Init() As Boolean
-            Throw New NotImplementedException()
+            Return New GBGlobal().GB.DirIsAccessible(New GBGlobal().GB.GLocalPath, True)
         End Function
 
         Public Function ConnectDB() As Boolean

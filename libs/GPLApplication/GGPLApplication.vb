@@ -16,15 +16,18 @@ Namespace GPLApplication
         End Function
 
         Public Function GetApplicationTitle(ByVal app As ApplicationEnum) As String
-            Throw New NotImplementedException()
+            Return If(app = ApplicationEnum.ApplicationASALEE, "Ticket sale", "Administration")
         End Function
 
+        ''' <summary>A blank icon placeholder.</summary>
         Public Function GetApplicationIcon(ByVal app As ApplicationEnum) As Icon
-            Throw New NotImplementedException()
+            Using picture As New Bitmap(16, 16)
+                Return Icon.FromHandle(picture.GetHicon())
+            End Using
         End Function
 
         Public Function GetCopyright() As String
-            Throw New NotImplementedException()
+            Return "Copyright (c) " & Today.Year
         End Function
     End Class
 

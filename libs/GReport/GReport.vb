@@ -15,8 +15,9 @@ Namespace GReport
 
     ''' <summary>The report library: its tables of rows to print live in the report database.</summary>
     Public Class GGReport
+        ''' <summary>The reports are shown by the report stand-in; nothing to open.</summary>
         Public Function Init() As Boolean
-            Throw New NotImplementedException()
+            Return True
         End Function
     End Class
 

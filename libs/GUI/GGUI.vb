@@ -71,20 +71,29 @@ Namespace GUI
     Public Class GGUI
         Public ReadOnly Property Translator As New GTranslator
 
+        Private _splash As Form
+
         Public Function Init() As Boolean
-            Throw New NotImplementedException()
+            Return True
         End Function
 
+        ''' <summary>Shows the program's title in a borderless window until UnloadSplash.</summary>
         Public Sub ShowSplash(ByVal app As ApplicationEnum)
-            Throw New NotImplementedException()
+            Dim appInfo As New GGPLApplication
+            _splash = New Form With {.FormBorderStyle = FormBorderStyle.None, .StartPosition = FormStartPosition.CenterScreen, .Size = New Size(360, 140), .BackColor = Color.White, .ShowInTaskbar = False}
+            _splash.Controls.Add(New Label With {.Dock = DockStyle.Fill, .TextAlign = ContentAlignment.MiddleCenter, .Font = New Font(FontFamily.GenericSansSerif, 14, FontStyle.Bold), .Text = appInfo.GetApplicationTitle(app) & vbCrLf & appInfo.GetCopyright()})
+            _splash.Show()
+            _splash.Refresh()
         End Sub
 
         Public Sub UnloadSplash()
-            Throw New NotImplementedException()
+            If _splash IsNot Nothing Then _splash.Close()
+            _splash = Nothing
         End Sub
 
         Public Sub ShowAbout(ByVal app As ApplicationEnum)
-            Throw New NotImplementedException()
+            Dim appInfo As New GGPLApplication
+            MsgBox(appInfo.GetApplicationTitle(app) & vbCrLf & "Version " & Reflection.Assembly.GetEntryAssembly().GetName().Version.ToString() & vbCrLf & appInfo.GetCopyright(), MsgBoxStyle.Information, appInfo.GetApplicationTitle(app))
         End Sub
 
         Public Function IsFieldValid(ByVal condition As Boolean, ByVal lbl As Control) As Boolean
@@ -109,8 +118,29 @@ Namespace GUI
     End Class
 
     Public Class GTranslator
+        Private Shared ReadOnly _texts As New Dictionary(Of GDeclaration.EGGUIDglobalMessages, String) From {
+            {GDeclaration.EGGUIDglobalMessages.EgcmdExit, "E&xit"}, {GDeclaration.EGGUIDglobalMessages.EgcmdEndWork, "The work is finished."},
+            {GDeclaration.EGGUIDglobalMessages.EGGCancel, "Cancel"}, {GDeclaration.EGGUIDglobalMessages.EGGOK, "OK"},
+            {GDeclaration.EGGUIDglobalMessages.EGGSearch, "Browse..."}, {GDeclaration.EGGUIDglobalMessages.EGMcancel, "Cancel"},
+            {GDeclaration.EGGUIDglobalMessages.EGMcreate, "Create"}, {GDeclaration.EGGUIDglobalMessages.EGMcode, "Code"},
+            {GDeclaration.EGGUIDglobalMessages.EGMlabel, "Label"}, {GDeclaration.EGGUIDglobalMessages.EGMupdate, "Update"},
+            {GDeclaration.EGGUIDglobalMessages.EGMClose, "Close"}, {GDeclaration.EGGUIDglobalMessages.EGm_Good, "OK"},
+            {GDeclaration.EGGUIDglobalMessages.EGm_Unlock, "Unlock"}, {GDeclaration.EGGUIDglobalMessages.EGCancelSimple, "Cancel"},
+            {GDeclaration.EGGUIDglobalMessages.EGOpen, "Open"}, {GDeclaration.EGGUIDglobalMessages.EGcreate, "Create"},
+            {GDeclaration.EGGUIDglobalMessages.EGCreateFrom, "Create from"}, {GDeclaration.EGGUIDglobalMessages.EGDelete, "Delete"},
+            {GDeclaration.EGGUIDglobalMessages.EGHelp, "Help"}, {GDeclaration.EGGUIDglobalMessages.Update_Success, "The update is finished."},
+            {GDeclaration.EGGUIDglobalMessages.TimeProcessing, "Processing..."}, {GDeclaration.EGGUIDglobalMessages.TimeInformation, "Information"},
+            {GDeclaration.EGGUIDglobalMessages.TitleCancel, "Cancel"}, {GDeclaration.EGGUIDglobalMessages.TimeDelete, "Delete"},
+            {GDeclaration.EGGUIDglobalMessages.ECDOK, "OK"}, {GDeclaration.EGGUIDglobalMessages.ECDCancel, "Cancel"},
+            {GDeclaration.EGGUIDglobalMessages.MC_QUIT, "Quit"}, {GDeclaration.EGGUIDglobalMessages.GMessageButtonCloseCancel, "Close"},
+            {GDeclaration.EGGUIDglobalMessages.GMessageButtonValidate, "Validate"}, {GDeclaration.EGGUIDglobalMessages.GMessageButtonCreate, "Add"},
+            {GDeclaration.EGGUIDglobalMessages.GMessageButtonEraze, "Delete"}, {GDeclaration.EGGUIDglobalMessages.EBTNCancel, "Cancel"},
+            {GDeclaration.EGGUIDglobalMessages.EBTNOpen, "Open"}, {GDeclaration.EGGUIDglobalMessages.ETitleDatabaseName, "Databases"},
+            {GDeclaration.EGGUIDglobalMessages.EColumnTitleDatabase, "Database"}}
+
+        ''' <summary>A text shared by every program of the suite.</summary>
         Public Function GetGlobalMessage(ByVal id As GDeclaration.EGGUIDglobalMessages) As String
-            Throw New NotImplementedException()
+            Return _texts(id)
         End Function
 
         ''' <summary>The text without its "&amp;" accelerator marks.</summary>
@@ -120,8 +150,21 @@ Namespace GUI
     End Class
 
     Public Class GMessageBox
+        ''' <summary>The suite's standard questions.</summary>
         Public Shared Function Display(ByVal kind As GDeclaration.ETypeMessageBox) As MsgBoxResult
-            Throw New NotImplementedException()
+            Dim title As String = New GGPLApplication().GetApplicationTitle(ApplicationEnum.Admin)
+            Select Case kind
+                Case GDeclaration.ETypeMessageBox.ConfirmExitApplication
+                    Return MsgBox("Do you want to quit the application?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, title)
+                Case GDeclaration.ETypeMessageBox.EWanting
+                    Return MsgBox("Leave without saving the changes?", MsgBoxStyle.YesNo Or MsgBoxStyle.Exclamation Or MsgBoxStyle.DefaultButton2, title)
+                Case GDeclaration.ETypeMessageBox.YESNOCANCEL
+                    Return MsgBox("Save the changes?", MsgBoxStyle.YesNoCancel Or MsgBoxStyle.Question, title)
+                Case GDeclaration.ETypeMessageBox.EmsgSupp
+                    Return MsgBox("Delete the selected item?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2, title)
+                Case Else
+                    Return MsgBox("This cannot be undone. Continue?", MsgBoxStyle.YesNo Or MsgBoxStyle.Exclamation Or MsgBoxStyle.DefaultButton2, title)
+            End Select
         End Function
 
         Public Shared Function Question(ByVal msg As String, ByVal title As String, ByVal style As MsgBoxStyle) As MsgBoxResult
@@ -196,11 +239,55 @@ Namespace GUI
         Public Property canceled As Boolean
 
         Public Sub Ask(ByVal allowChange As Boolean, ByVal title As String)
-            Throw New NotImplementedException()
+            Show(False, allowChange, title)
         End Sub
 
         Public Sub AskWithLogin(ByVal allowChange As Boolean, ByVal title As String)
-            Throw New NotImplementedException()
+            Show(True, allowChange, title)
+        End Sub
+
+        ''' <summary>The dialog: login (optional), password, and when allowed a new password typed twice.</summary>
+        Private Sub Show(ByVal withLogin As Boolean, ByVal allowChange As Boolean, ByVal title As String)
+            Using f As New Form With {.Text = If(title = "", "Password", title), .FormBorderStyle = FormBorderStyle.FixedDialog, .StartPosition = FormStartPosition.CenterScreen, .MinimizeBox = False, .MaximizeBox = False, .ClientSize = New Size(320, 190)}
+                Dim y As Integer = 12
+                Dim AddField = Function(caption As String, secret As Boolean) As TextBox
+                                   f.Controls.Add(New Label With {.Text = caption, .Location = New Point(12, y + 3), .AutoSize = True})
+                                   Dim box As New TextBox With {.Location = New Point(150, y), .Width = 155, .UseSystemPasswordChar = secret}
+                                   f.Controls.Add(box)
+                                   y += 30
+                                   Return box
+                               End Function
+                Dim txtLogin As TextBox = If(withLogin, AddField("Login", False), Nothing)
+                If txtLogin IsNot Nothing Then txtLogin.Text = Login
+                Dim txtPassword As TextBox = AddField("Password", True)
+                Dim chkChange As New CheckBox With {.Text = "Change the password", .Location = New Point(12, y), .AutoSize = True, .Visible = allowChange}
+                f.Controls.Add(chkChange)
+                y += 28
+                Dim txtNew As TextBox = AddField("New password", True)
+                Dim txtConfirm As TextBox = AddField("Confirm", True)
+                txtNew.Enabled = False
+                txtConfirm.Enabled = False
+                AddHandler chkChange.CheckedChanged, Sub(s, e)
+                                                         txtNew.Enabled = chkChange.Checked
+                                                         txtConfirm.Enabled = chkChange.Checked
+                                                     End Sub
+                Dim cmdOK As New Button With {.Text = "OK", .Location = New Point(150, f.ClientSize.Height - 32), .DialogResult = DialogResult.OK}
+                Dim cmdCancel As New Button With {.Text = "Cancel", .Location = New Point(232, f.ClientSize.Height - 32), .DialogResult = DialogResult.Cancel}
+                f.Controls.AddRange({cmdOK, cmdCancel})
+                f.AcceptButton = cmdOK
+                f.CancelButton = cmdCancel
+                AddHandler f.FormClosing, Sub(s, e)
+                                              If f.DialogResult = DialogResult.OK AndAlso chkChange.Checked AndAlso txtNew.Text <> txtConfirm.Text Then
+                                                  MsgBox("The new password and its confirmation differ.", MsgBoxStyle.Exclamation, f.Text)
+                                                  e.Cancel = True
+                                              End If
+                                          End Sub
+                canceled = f.ShowDialog() <> DialogResult.OK
+                If txtLogin IsNot Nothing Then Login = txtLogin.Text
+                Password = txtPassword.Text
+                Changed = Not canceled AndAlso chkChange.Checked
+                Newpassword = If(Changed, txtNew.Text, "")
+            End Using
         End Sub
     End Class
 

@@ -15,8 +15,9 @@ Namespace GWGClient
 
     ''' <summary>The link to the company's client database.</summary>
     Public Class GGWGClient
+        ''' <summary>The client database is chosen when the switch dialog is used; nothing to open.</summary>
         Public Function Init() As Boolean
-            Throw New NotImplementedException()
+            Return True
         End Function
 
         Public Sub ShowCommuteDB(ByVal companyCode As GBString)

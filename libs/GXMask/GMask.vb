@@ -14,7 +14,7 @@ Namespace GXMask
         Public Sub New()
             Controls.Add(_box)
             AddHandler _box.TextChanged, Sub(s, e) RaiseEvent Change(Me, e)
-            AddHandler _box.KeyPress, Sub(s, e) If UpperLower Then e.KeyChar = Char.ToUpper(e.KeyChar)
+            AddHandler _box.KeyPress, Sub(s, e) If Not UpperLower Then e.KeyChar = Char.ToUpper(e.KeyChar)
         End Sub
 
         Public Property Mask As String
@@ -101,6 +101,7 @@ Namespace GXMask
             End Set
         End Property
 
+        ''' <summary>True keeps upper and lower case as typed; False turns the input to upper case.</summary>
         Public Property UpperLower As Boolean
 
         Public Shadows Sub Focus()

@@ -78,8 +78,26 @@ Namespace DAO
         End Function
 
         Public Function OpenRecordset(ByVal sql As String, Optional ByVal Type As Object = Nothing, Optional ByVal Options As Object = Nothing) As Recordset
-            Return New Recordset(Me, sql)
+            Return New Recordset(Me, sql, New Object() {})
         End Function
+
+        ''' <summary>SQLite's own way in: the values are bound as @p0, @p1, …</summary>
+        Public Function OpenParameterized(ByVal sql As String, ByVal values() As Object) As Recordset
+            Return New Recordset(Me, sql, values)
+        End Function
+
+        Public Function ExecuteParameterized(ByVal sql As String, ByVal values() As Object) As Integer
+            Using c As SqliteCommand = CreateCommand(sql)
+                Bind(c, values)
+                Return c.ExecuteNonQuery()
+            End Using
+        End Function
+
+        Friend Shared Sub Bind(ByVal c As SqliteCommand, ByVal values() As Object)
+            For i As Integer = 0 To values.Length - 1
+                c.Parameters.AddWithValue("@p" & i, If(values(i), DBNull.Value))
+            Next
+        End Sub
 
         Public Sub BeginTrans()
             _transaction = _connection.BeginTransaction()
@@ -285,7 +303,7 @@ Namespace DAO
         Private _position As Integer
         Private _fields As Fields
 
-        Friend Sub New(ByVal db As Database, ByVal sql As String)
+        Friend Sub New(ByVal db As Database, ByVal sql As String, ByVal values() As Object)
             _db = db
             Dim m As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(sql, "^\s*SELECT\s.*?\sFROM\s+\[?(\w+)\]?\s*(WHERE|ORDER|$)", Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Singleline)
             Dim withRowId As Boolean = m.Success AndAlso Not sql.ToUpperInvariant().Contains(" JOIN ") AndAlso Not Text.RegularExpressions.Regex.IsMatch(sql, "\b(GROUP|DISTINCT|COUNT|MAX|MIN|SUM)\b", Text.RegularExpressions.RegexOptions.IgnoreCase)
@@ -294,17 +312,18 @@ Namespace DAO
                 sql = Text.RegularExpressions.Regex.Replace(sql, "^\s*SELECT\s", "SELECT rowid AS __rowid, ", Text.RegularExpressions.RegexOptions.IgnoreCase)
             End If
             Using c As SqliteCommand = db.CreateCommand(sql)
+                Database.Bind(c, values)
                 Using r As SqliteDataReader = c.ExecuteReader()
                     Dim first As Integer = If(withRowId, 1, 0)
                     For i As Integer = first To r.FieldCount - 1
                         _names.Add(r.GetName(i))
                     Next
                     While r.Read()
-                        Dim values(r.FieldCount - 1 - first) As Object
+                        Dim row(r.FieldCount - 1 - first) As Object
                         For i As Integer = first To r.FieldCount - 1
-                            values(i - first) = r.GetValue(i)
+                            row(i - first) = r.GetValue(i)
                         Next
-                        _rows.Add(values)
+                        _rows.Add(row)
                         _rowIds.Add(If(withRowId, r.GetValue(0), Nothing))
                     End While
                 End Using

@@ -6,7 +6,7 @@ dotnet build GUIAdmin.sln -nologo -v q -clp:ErrorsOnly
 packages="${NUGET_PACKAGES:-$HOME/.nuget/packages}"
 export MONO_IOMAP=all
 set +e
-mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" tests/GUIAdmin.Tests/bin/Debug/GUIAdmin.Tests.dll -noappdomain "$@" | tee /tmp/guiadmin-tests.log
+mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" tests/GUIAdmin.Tests/bin/Debug/GUIAdmin.Tests.dll "$@" | tee /tmp/guiadmin-tests.log
 status=${PIPESTATUS[0]}
 set -e
 # The plain closing line: N passed, N failed.

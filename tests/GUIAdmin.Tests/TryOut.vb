@@ -1,0 +1,73 @@
+Imports System.IO
+Imports GBasic
+Imports Xunit
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' A try-out folder in the system's temp folder, laid out as start.sh lays it out (shipped schema,
+''' settings and seed data), with the program's globals initialised on it as GGlobal.main does.
+''' </summary>
+Public Class TryOut
+    Implements IDisposable
+
+    Public ReadOnly Property Root As String = Path.Combine(Path.GetTempPath(), "gtryout_" & Guid.NewGuid().ToString("N"))
+
+    Private Shared ReadOnly Bin As String = AppDomain.CurrentDomain.BaseDirectory
+
+    Public Sub New()
+        Directory.CreateDirectory(Root)
+        For Each f As String In Directory.GetFiles(Path.Combine(Bin, "data"), "*", SearchOption.AllDirectories)
+            Dim target As String = Path.Combine(Root, f.Substring(Path.Combine(Bin, "data").Length + 1))
+            Directory.CreateDirectory(Path.GetDirectoryName(target))
+            File.WriteAllText(target, File.ReadAllText(f).Replace("@TRYOUT@", Root))
+        Next
+        File.Copy(Path.Combine(Root, "GBasic.ini"), GGBasic.SettingsFile, True)
+        CreateDatabase("G7/GMessage.mdb", "GMessage")
+        CreateDatabase("Data/DB/GAdmin.mdb", "GAdmin", "GAdmin")
+        CreateDatabase("Data/S2026/DB/GData.mdb", "GData", "GData")
+        Dim gb As GGBasic = New GBGlobal().GB
+        gb.Init(False)
+        UpgradeSupport.InitUpgradeSupport()
+        GGlobal.UI = New GGUIAdmin
+        Assert.True(GGlobal.UI.Init(False))
+    End Sub
+
+    ''' <summary>Builds a database from its shipped schema and, when named, its seed data.</summary>
+    Public Sub CreateDatabase(ByVal file As String, ByVal schema As String, Optional ByVal seed As String = Nothing)
+        Dim script As String = IO.File.ReadAllText(Path.Combine(Bin, "Schema", schema & ".sql"))
+        If seed IsNot Nothing Then script &= vbLf & IO.File.ReadAllText(Path.Combine(Bin, "seed", seed & ".sql"))
+        Assert.True(GMDBDAO.CreateDatabase(Path.Combine(Root, file), script.Replace("@TRYOUT@", Root)))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Call New GData.GDGlobal().GD.DisconnectDB()
+        Dim admin As GMDBDAO = New GAdmin.GAdminGlobal().GADM.Database
+        If admin IsNot Nothing Then admin.Dispose()
+        Directory.Delete(Root, True)
+    End Sub
+End Class
+
+''' <summary>Closes, on the UI thread, the dialogs that the code under test opens, and keeps their captions.</summary>
+Public Class DialogCloser
+    Implements IDisposable
+
+    Public ReadOnly Property Texts As New List(Of String)
+    Private ReadOnly _timer As New Timer With {.Interval = 300}
+
+    Public Sub New()
+        AddHandler _timer.Tick, Sub(s, e)
+                                    For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                        If f.Modal Then
+                                            Texts.Add(f.Text)
+                                            f.Close()
+                                        End If
+                                    Next
+                                End Sub
+        _timer.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _timer.Dispose()
+    End Sub
+End Class

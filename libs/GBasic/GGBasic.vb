@@ -154,8 +154,17 @@ Namespace GBasic
             End Get
         End Property
 
+        ''' <summary>Compacts a closed database file in place (SQLite's VACUUM).</summary>
         Public Function CompactDatabase(ByVal fileName As String, ByVal flag As Boolean) As Boolean
-            Throw New NotImplementedException()
+            Try
+                Using db As New DAO.Database(fileName)
+                    db.Execute("VACUUM")
+                End Using
+                Return True
+            Catch ex As Exception
+                _error.InitWithString(ex.Message, GDeclaration.EErrorLevel.ELError, "GGBasic", "CompactDatabase", fileName, ex.GetType().Name, 0, "")
+                Return False
+            End Try
         End Function
 
         Public Function ZIPFiles(ByVal rootPath As String, ByVal files As GCollectionString, ByVal zipFile As String, ByVal b1 As Boolean, ByVal b2 As Boolean, ByVal b3 As Boolean, ByVal s1 As String, ByVal s2 As String, ByVal factor As GDeclaration.EZipFactor, ByVal b4 As Boolean) As Boolean

@@ -105,8 +105,20 @@ Namespace GBasic
             If commit Then _base.CommitTrans() Else _base.Rollback()
         End Sub
 
+        ''' <summary>Checks the file's integrity, then rebuilds it; a damaged file is reported, not changed.</summary>
         Public Function Repair(ByVal path As String) As Boolean
-            Throw New NotImplementedException()
+            Try
+                Using db As New DAO.Database(path)
+                    Using c = db.CreateCommand("PRAGMA integrity_check")
+                        Dim result As String = CStr(c.ExecuteScalar())
+                        If result <> "ok" Then Throw New InvalidOperationException("The database is damaged: " & result)
+                    End Using
+                    db.Execute("VACUUM")
+                End Using
+                Return True
+            Catch ex As Exception
+                Return Fail(ex, "Repair", path)
+            End Try
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose

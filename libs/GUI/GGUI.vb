@@ -291,54 +291,84 @@ Namespace GUI
         End Sub
     End Class
 
+    ''' <summary>The house grid styles.</summary>
     Public Class GTDBGrid
+        ''' <summary>Plain white cells, a light header and whole-row selection.</summary>
         Public Shared Sub SetStandardStyle(ByVal grid As C1TrueDBGrid, ByVal flag As Boolean)
-            Throw New NotImplementedException()
+            grid.BackgroundColor = SystemColors.Window
+            grid.BorderStyle = BorderStyle.FixedSingle
+            grid.SelectionMode = DataGridViewSelectionMode.FullRowSelect
+            grid.ColumnHeadersDefaultCellStyle.BackColor = SystemColors.Control
+            grid.EnableHeadersVisualStyles = False
         End Sub
 
         Public Shared Sub SetFlatStyle(ByVal grid As C1TrueDBGrid)
-            Throw New NotImplementedException()
+            SetStandardStyle(grid, False)
+            grid.ColumnHeadersBorderStyle = DataGridViewHeaderBorderStyle.Single
+            grid.CellBorderStyle = DataGridViewCellBorderStyle.SingleHorizontal
         End Sub
     End Class
 
-    ''' <summary>A 2-D table, 0-based, bound to a grid; unset cells read as DBNull.</summary>
+    ''' <summary>
+    ''' A 2-D table, 0-based, kept in a DataTable that a grid binds to: a grid row (its Bookmark) is
+    ''' a row here. Unset cells read as DBNull; resizing keeps the data.
+    ''' </summary>
     Public Class GXArray
+        Private ReadOnly _table As New DataTable
+
+        ''' <summary>Sizes the table to rows row0..rowN and columns col0..colN (rowN = -1: no row).</summary>
         Public Sub [ReDim](ByVal row0 As Integer, ByVal rowN As Integer, ByVal col0 As Integer, ByVal colN As Integer)
-            Throw New NotImplementedException()
+            While _table.Columns.Count <= colN
+                _table.Columns.Add("C" & _table.Columns.Count, GetType(Object))
+            End While
+            NumberOfRows = rowN + 1
         End Sub
 
         Public Property Value(ByVal row As Integer, ByVal col As Integer) As Object
             Get
-                Throw New NotImplementedException()
+                Return _table.Rows(row)(col)
             End Get
             Set(ByVal v As Object)
-                Throw New NotImplementedException()
+                _table.Rows(row)(col) = If(v, DBNull.Value)
             End Set
         End Property
 
+        ''' <summary>The last index of the rows (1) or of the columns (2).</summary>
         Public Function UpperBound(ByVal dimension As Integer) As Integer
-            Throw New NotImplementedException()
+            Return If(dimension = 1, _table.Rows.Count, _table.Columns.Count) - 1
         End Function
 
         Public Property NumberOfRows As Integer
             Get
-                Throw New NotImplementedException()
+                Return _table.Rows.Count
             End Get
             Set(ByVal v As Integer)
-                Throw New NotImplementedException()
+                While _table.Rows.Count > v
+                    _table.Rows.RemoveAt(_table.Rows.Count - 1)
+                End While
+                While _table.Rows.Count < v
+                    _table.Rows.Add(_table.NewRow())
+                End While
             End Set
         End Property
 
         Public Sub AddColumn(ByVal type As System.Type, ByVal count As Integer)
-            Throw New NotImplementedException()
+            For i As Integer = 1 To count
+                _table.Columns.Add("C" & _table.Columns.Count, type)
+            Next
         End Sub
 
+        ''' <summary>Deletes a row (dimension 1) or a column (dimension 2).</summary>
         Public Sub Delete(ByVal dimension As Integer, ByVal index As Integer)
-            Throw New NotImplementedException()
+            If dimension = 1 Then
+                _table.Rows.RemoveAt(index)
+            Else
+                _table.Columns.RemoveAt(index)
+            End If
         End Sub
 
         Public Sub BindToGrid(ByVal grid As C1TrueDBGrid)
-            Throw New NotImplementedException()
+            grid.DataSource = _table
         End Sub
     End Class
 

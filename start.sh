@@ -21,12 +21,13 @@ if [ ! -d "$tryout" ]; then
   [ -d stubs/data/files ] && cp -r stubs/data/files/. "$tryout/"
   find "$tryout" -name '*.ini' -exec sed -i "s|@TRYOUT@|$tryout|g" {} +
   mkdb G7/GMessage.mdb "$schema/GMessage.sql"
-  mkdb Data/DB/GAdmin.mdb "$schema/GAdmin.sql" "$seed/GAdmin.sql"
-  mkdb Data/S2026/DB/GData.mdb "$schema/GData.sql" "$seed/GData.sql"
+  mkdb Local/Admin/GAdmin.mdb "$schema/GAdmin.sql" "$seed/GAdmin.sql"
+  mkdb Seasons/S2026/DB/GData.mdb "$schema/Season/GData.sql" "$seed/GData.sql"
+  mkdb Seasons/S2026/DB/GAccount.mdb "$schema/Season/GAccount.sql"
 fi
 # The settings file beside the program gives GBasic its folders.
 cp "$tryout/GBasic.ini" "$bin/GBasic.ini"
-export MONO_IOMAP=all
+export MONO_IOMAP=all LANG=en_GB.UTF-8
 # Mono names another process after its executable, so the program runs under a copy of mono named
 # GUIAdmin: that way the check for a second copy running sees the first one.
 [ -x "$bin/GUIAdmin" ] || cp "$(readlink -f "$(command -v mono)")" "$bin/GUIAdmin"

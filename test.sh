@@ -4,7 +4,7 @@ set -euo pipefail
 cd "$(dirname "$0")"
 dotnet build GUIAdmin.sln -nologo -v q -clp:ErrorsOnly
 packages="${NUGET_PACKAGES:-$HOME/.nuget/packages}"
-export MONO_IOMAP=all
+export MONO_IOMAP=all LANG=en_GB.UTF-8
 set +e
 mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" tests/GUIAdmin.Tests/bin/Debug/GUIAdmin.Tests.dll "$@" | tee /tmp/guiadmin-tests.log
 status=${PIPESTATUS[0]}

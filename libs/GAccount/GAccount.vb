@@ -28,8 +28,25 @@ Namespace GAccount
             Throw New NotImplementedException()
         End Function
 
+        Private _db As GMDBDAO
+
+        ''' <summary>The accounting database of the active season, opened when first used.</summary>
+        Public ReadOnly Property Database As GMDBDAO
+            Get
+                If _db Is Nothing OrElse _db.Base Is Nothing Then
+                    _db = New GMDBDAO
+                    _db.Init(New GBGlobal().GB.GPath & "\DB\GAccount.mdb", False)
+                End If
+                Return _db
+            End Get
+        End Property
+
+        Public Sub Disconnect()
+            If _db IsNot Nothing Then _db.Dispose()
+        End Sub
+
         Public Function ExecuteQueryWithResult(ByVal sql As String, ByRef rs As GMDBResultSet, ByRef rowCount As Integer) As Boolean
-            Throw New NotImplementedException()
+            Return Database.Base IsNot Nothing AndAlso Database.ExecuteQueryWithResult(sql, rs, rowCount)
         End Function
     End Class
 

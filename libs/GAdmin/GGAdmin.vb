@@ -83,7 +83,7 @@ Namespace GAdmin
 
         Private _db As GMDBDAO
 
-        ''' <summary>The admin database: GPath\DB\GAdmin.mdb.</summary>
+        ''' <summary>The admin database: GLocalPath\Admin\GAdmin.mdb.</summary>
         Public ReadOnly Property Database As GMDBDAO
             Get
                 Return _db
@@ -93,7 +93,7 @@ Namespace GAdmin
         ''' <summary>Opens the admin database and reads the administrator's login.</summary>
         Public Function Init() As Boolean
             _db = New GMDBDAO
-            If Not _db.Init(New GBGlobal().GB.GPath & "\DB\GAdmin.mdb", False) Then Return False
+            If Not _db.Init(New GBGlobal().GB.GLocalPath & "\Admin\GAdmin.mdb", False) Then Return False
             Return ADMConfig.Load()
         End Function
 
@@ -125,12 +125,14 @@ Namespace GAdmin
             Return _db.ExecuteQueryWithResult(sql, rs, rowCount)
         End Function
 
+        ''' <summary>Closes this program's connections to the season databases.</summary>
         Public Sub DisconnectAll()
-            Throw New NotImplementedException()
+            Call New GDGlobal().GD.DisconnectDB()
+            Call New GAccount.GAGlobal().GA.Disconnect()
         End Sub
 
         Public Sub ConnectAll()
-            Throw New NotImplementedException()
+            Call New GDGlobal().GD.ConnectDB()
         End Sub
 
         Public Function ChangeTarget(ByRef newGPath As String, ByVal userLoggedOn As Boolean) As Boolean

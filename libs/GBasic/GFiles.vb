@@ -62,9 +62,12 @@ Namespace GBasic
             End Get
         End Property
 
+        ''' <summary>A network path is remote; a path whose root exists is on a fixed disk.</summary>
         Public ReadOnly Property DriveType As GDeclaration.EDriveType
             Get
-                Throw New NotImplementedException()
+                If IsRemote Then Return GDeclaration.EDriveType.DTREMOTE
+                Dim root As String = If(Value.Length >= 2 AndAlso Value(1) = ":"c, Value.Substring(0, 2) & "", Path.GetPathRoot(Value))
+                Return If(root <> "" AndAlso Directory.Exists(root), GDeclaration.EDriveType.DTFIXED, GDeclaration.EDriveType.DTUNKNOWN)
             End Get
         End Property
     End Class

@@ -20,7 +20,7 @@ Namespace GData
         Public Property EndDate As New GBDate
     End Class
 
-    ''' <summary>The company data of the active season: GCurrentPath\DB\GData.mdb.</summary>
+    ''' <summary>The company data of the active season: GPath\DB\GData.mdb.</summary>
     Public Class GGData
         Public Property DSN As String = ""
         Public Property CompanyCode As New GBString
@@ -52,7 +52,7 @@ Namespace GData
         Public Function Init() As Boolean
             Dim gb As GGBasic = New GBGlobal().GB
             GSharedPath = gb.GSharedPath
-            DSN = gb.GCurrentPath & "\DB\GData.mdb"
+            DSN = gb.GPath & "\DB\GData.mdb"
             Return ConnectDB()
         End Function
 

@@ -96,20 +96,31 @@ Namespace GUI
             MsgBox(appInfo.GetApplicationTitle(app) & vbCrLf & "Version " & Reflection.Assembly.GetEntryAssembly().GetName().Version.ToString() & vbCrLf & appInfo.GetCopyright(), MsgBoxStyle.Information, appInfo.GetApplicationTitle(app))
         End Sub
 
+        ''' <summary>Returns the condition and shows the field's label in red when it fails.</summary>
         Public Function IsFieldValid(ByVal condition As Boolean, ByVal lbl As Control) As Boolean
-            Throw New NotImplementedException()
+            lbl.ForeColor = If(condition, SystemColors.ControlText, Color.Red)
+            Return condition
         End Function
 
+        ''' <summary>Both texts are dates and the start is not after the end.</summary>
         Public Function IsPeriodFieldValid(ByVal startText As String, ByVal endText As String, ByVal lblStart As Control, ByVal lblEnd As Control) As Boolean
-            Throw New NotImplementedException()
+            Dim startOK As Boolean = IsFieldValid(IsDate(startText), lblStart)
+            Dim endOK As Boolean = IsFieldValid(IsDate(endText), lblEnd)
+            Return startOK AndAlso endOK AndAlso IsFieldValid(CDate(startText) <= CDate(endText), lblEnd)
         End Function
 
+        ''' <summary>The folder picker; "" when cancelled.</summary>
         Public Shared Function ShowFolders(ByVal title As String, ByVal startPath As String) As String
-            Throw New NotImplementedException()
+            Using d As New FolderBrowserDialog With {.Description = title, .SelectedPath = If(startPath, "")}
+                Return If(d.ShowDialog() = DialogResult.OK, d.SelectedPath, "")
+            End Using
         End Function
 
+        ''' <summary>The picture picker; the name is kept when cancelled.</summary>
         Public Shared Sub PicBrowser(ByRef fileName As String)
-            Throw New NotImplementedException()
+            Using d As New OpenFileDialog With {.Filter = "Pictures|*.bmp;*.jpg;*.jpeg;*.gif;*.png|All files|*.*", .FileName = fileName}
+                If d.ShowDialog() = DialogResult.OK Then fileName = d.FileName
+            End Using
         End Sub
 
         Public Shared Function ShowAndSaveRemovableDiskDrive() As Boolean

@@ -34,8 +34,9 @@ Namespace C1.Win.C1TrueDBGrid
         Public Property DisplayValue As Object
     End Class
 
+    ''' <summary>The display texts of a column's values. The forms' lost PropBag turned translation on, so it is on.</summary>
     Public Class ValueItems
-        Public Property Translate As Boolean
+        Public Property Translate As Boolean = True
         Public ReadOnly Property Values As New List(Of ValueItem)
 
         ''' <summary>The display text of a value, or the value itself when none fits.</summary>
@@ -57,7 +58,18 @@ Namespace C1.Win.C1TrueDBGrid
     Public Class C1DataColumn
         Friend Grid As C1TrueDBGrid
         Friend Index As Integer
-        Public Property Caption As String = ""
+        Private _caption As String = ""
+
+        ''' <summary>The header text, shown at once when the column is bound.</summary>
+        Public Property Caption As String
+            Get
+                Return _caption
+            End Get
+            Set(ByVal value As String)
+                _caption = value
+                If Index < Grid.ColumnCount Then CType(Grid, DataGridView).Columns(Index).HeaderText = value
+            End Set
+        End Property
         Public Property DataField As String = ""
         Public ReadOnly Property ValueItems As New ValueItems
 

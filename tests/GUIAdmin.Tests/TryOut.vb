@@ -24,8 +24,8 @@ Public Class TryOut
         Next
         File.Copy(Path.Combine(Root, "GBasic.ini"), GGBasic.SettingsFile, True)
         CreateDatabase("G7/GMessage.mdb", "GMessage")
-        CreateDatabase("Data/DB/GAdmin.mdb", "GAdmin", "GAdmin")
-        CreateDatabase("Data/S2026/DB/GData.mdb", "GData", "GData")
+        CreateDatabase("Local/Admin/GAdmin.mdb", "GAdmin", "GAdmin")
+        CreateDatabase("Seasons/S2026/DB/GData.mdb", "Season/GData", "GData")
         Dim gb As GGBasic = New GBGlobal().GB
         gb.Init(False)
         UpgradeSupport.InitUpgradeSupport()

@@ -19,3 +19,26 @@ INSERT INTO Message VALUES (2,1,'OK'),(2,2,'Cancel'),(2,3,'Password'),(2,4,'User
 (2,7,'The user code or the password is wrong.');
 -- 9: global
 INSERT INTO Message VALUES (9,0,'Some users are still connected to the season databases.'),(9,1,'The program is open on another station.'),(9,2,'Warning');
+-- 5: new or edited season
+INSERT INTO Message VALUES (5,0,'New season'),(5,6,'Choose the folder of the season'),(5,7,'Folder'),(5,9,'The dates are not valid.'),
+(5,10,'Start date'),(5,11,'End date'),(5,12,'Storage'),(5,14,'Season'),(5,15,'New season from'),
+(5,16,'A season cannot be created inside the folder of the current season data.'),(5,17,'Creating the season'),
+(5,18,'The folder has changed.'),(5,19,'The folder is not on a usable disk.'),(5,20,'The season data will be compressed.'),
+(5,21,'The season data will be moved to the new folder. Continue?'),(5,22,'Move the season'),(5,23,'Compress the season'),
+(5,24,'Status'),(5,29,'Moving the season data'),(5,30,'The season data cannot be uncompressed on a remote folder.'),
+(5,31,''),(5,32,'The new period does not cover all the shifts of the season.');
+-- 6: season list
+INSERT INTO Message VALUES (6,0,'Seasons'),(6,2,'Code'),(6,3,'Label'),(6,4,'Start'),(6,5,'End'),(6,7,'Folder'),(6,8,'Status'),
+(6,9,'This season was made by another version and cannot be used as a model.'),(6,13,'Activate'),(6,14,'Close'),
+(6,15,'The season'),(6,16,'is activated. The program will now close.'),(6,17,'Activation'),(6,18,'Activating the season'),
+(6,19,'Make current'),(6,20,'The season has not started yet. Make it current anyway?'),(6,21,'The season has not ended yet. Close it anyway?'),
+(6,22,'Current season'),(6,23,'Close the season'),(6,24,'Make this season the current one?'),(6,25,'is now the current season.'),
+(6,26,'Making the season current'),(6,27,'Done'),(6,28,'Current season'),(6,29,'Create on a folder'),
+(6,30,'The season has not been validated.'),(6,31,'Please validate the season before closing it.');
+-- 7: season status
+INSERT INTO Message VALUES (7,1,'Open'),(7,2,'Current'),(7,3,'Closed'),(7,4,'Copying'),(7,5,'Error');
+-- 8: close season
+INSERT INTO Message VALUES (8,0,'Close the season'),(8,1,'Close'),(8,2,'Cancel'),(8,3,'Keep the shifts'),
+(8,4,'Once closed, the season can no longer be sold.'),(8,5,'Close the current season?'),(8,6,'The season is closed.'),
+(8,7,'Close the current season and keep its shifts?'),(8,8,'Closing the season'),(8,9,'Done'),(8,10,'Folder'),(8,11,'...'),
+(8,12,'Choose the folder of the season'),(8,13,'The season is on a remote folder.');

@@ -135,12 +135,58 @@ Namespace GAdmin
             Call New GDGlobal().GD.ConnectDB()
         End Sub
 
-        Public Function ChangeTarget(ByRef newGPath As String, ByVal userLoggedOn As Boolean) As Boolean
-            Throw New NotImplementedException()
+        Private Shared Function Fail(ByVal text As String, ByVal method As String) As Boolean
+            Call New GBGlobal().GB.Error.InitWithString(text, GBasic.GDeclaration.EErrorLevel.ELError, "GGAdmin", method, "", "", 0, "")
+            Return False
         End Function
 
+        ''' <summary>Writes folders into the settings file and reads them back into GB.</summary>
+        Private Shared Function SaveSettings(ByVal ParamArray keyValues() As String) As Boolean
+            Dim settings As New GConfig
+            settings.Init(GGBasic.SettingsFile)
+            For i As Integer = 0 To keyValues.Length - 1 Step 2
+                If Not settings.WriteString("Path", keyValues(i), keyValues(i + 1)) Then Return False
+            Next
+            Return New GBGlobal().GB.Init(False)
+        End Function
+
+        ''' <summary>
+        ''' Moves the working data (the active season's folder) to a new folder and points the
+        ''' settings at it; the databases are closed for the move and opened again from there.
+        ''' </summary>
+        Public Function ChangeTarget(ByRef newGPath As String, ByVal userLoggedOn As Boolean) As Boolean
+            Dim gb As GGBasic = New GBGlobal().GB
+            Dim oldPath As String = gb.GPath
+            If newGPath = "" OrElse IO.Path.GetFullPath(newGPath).StartsWith(IO.Path.GetFullPath(oldPath) & IO.Path.DirectorySeparatorChar) Then Return Fail("The working data cannot move into " & newGPath, "ChangeTarget")
+            DisconnectAll()
+            Try
+                My.Computer.FileSystem.CopyDirectory(oldPath, newGPath, True)
+            Catch ex As Exception
+                ConnectAll()
+                Return Fail(ex.Message, "ChangeTarget")
+            End Try
+            Dim moved As Boolean = SaveSettings("GPath", newGPath, "GCurrentPath", If(String.Equals(gb.GCurrentPath, oldPath, StringComparison.OrdinalIgnoreCase), newGPath, gb.GCurrentPath))
+            ConnectAll()
+            If Not moved Then Return False
+            IO.Directory.Delete(oldPath, True)
+            Dim season As New GSeason
+            If season.FindActive() AndAlso String.Equals(IO.Path.GetFileName(newGPath), season.Code.Value, StringComparison.OrdinalIgnoreCase) Then
+                season.path.Value = IO.Path.GetDirectoryName(newGPath)
+                Return season.Update()
+            End If
+            Return True
+        End Function
+
+        ''' <summary>Makes newPath the shared folder, creating it when missing.</summary>
         Public Function ChangeGSharedTarget(ByVal newPath As String) As Boolean
-            Throw New NotImplementedException()
+            Try
+                IO.Directory.CreateDirectory(newPath)
+            Catch ex As Exception
+                Return Fail(ex.Message, "ChangeGSharedTarget")
+            End Try
+            If Not SaveSettings("GSharedPath", newPath) Then Return False
+            Call New GDGlobal().GD.Init()
+            Return True
         End Function
 
         Public Function UnLockAccount() As Boolean

@@ -382,9 +382,20 @@ Namespace GData
         Inherits GDeclaration
     End Class
 
+    ''' <summary>The site profile that a cash desk may belong to (CashDesk.SiteProfile).</summary>
     Public Class GSiteProfile
+        Public Property Code As New GBString
+
+        ''' <summary>The profile of this machine's cash desk; Nothing when it has none.</summary>
         Public Shared Function FindProfileOfCurrentCashDesk() As GSiteProfile
-            Throw New NotImplementedException()
+            Dim gd As GGData = New GDGlobal().GD
+            Dim desk As New GCashDesk
+            If Not gd.FindMyLocalCashDesk(gd.CompanyCode, desk) Then Return Nothing
+            Dim rs As DAO.Recordset = gd.Database.Read("SELECT SiteProfile FROM CashDesk WHERE CompanyCode=@p0 AND Code=@p1", desk.CompanyCode.Value, desk.Code.Value)
+            If rs Is Nothing OrElse rs.EOF OrElse GBString.ConvertFromSQL(rs.Fields("SiteProfile").Value) = "" Then Return Nothing
+            Dim profile As New GSiteProfile
+            profile.Code.SQLToVB(rs.Fields("SiteProfile").Value)
+            Return profile
         End Function
     End Class
 

@@ -80,8 +80,7 @@ Public Class SeasonTests
     <Fact>
     Public Sub NewSeasonDialogRefusesBadCodesAndAFolderInsideTheCurrentData()
         Using t As New TryOut, closer As New DialogCloser
-            Assert.True(GGlobal.Connect("1", "ADMIN", "admin"))
-            frmAdmin.DefInstance.Show()
+            t.ShowMainWindow("1", "ADMIN", "admin")
             Using f As New frmNewSeason
                 f.Init(True, False, False, "")
                 f.Show()
@@ -98,8 +97,6 @@ Public Class SeasonTests
                 f.cmdCreate.PerformClick()
                 Assert.True(New GSeason().Find(New GBString("S30")))
             End Using
-            frmAdmin.DefInstance.ExitWithoutMsg = True
-            frmAdmin.DefInstance.Close()
         End Using
     End Sub
 

@@ -40,7 +40,20 @@ Public Class TryOut
         Assert.True(GMDBDAO.CreateDatabase(Path.Combine(Root, file), script.Replace("@TRYOUT@", Root)))
     End Sub
 
+    Private _mainWindow As frmAdmin
+
+    ''' <summary>Logs in and shows the main window, which the screens report to; closed at the end.</summary>
+    Public Sub ShowMainWindow(ByVal company As String, ByVal user As String, ByVal password As String)
+        Assert.True(GGlobal.Connect(company, user, password))
+        _mainWindow = frmAdmin.DefInstance
+        _mainWindow.Show()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        If _mainWindow IsNot Nothing Then
+            _mainWindow.ExitWithoutMsg = True
+            _mainWindow.Close()
+        End If
         Call New GData.GDGlobal().GD.DisconnectDB()
         Dim admin As GMDBDAO = New GAdmin.GAdminGlobal().GADM.Database
         If admin IsNot Nothing Then admin.Dispose()

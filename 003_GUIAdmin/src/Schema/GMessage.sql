@@ -42,3 +42,10 @@ INSERT INTO Message VALUES (8,0,'Close the season'),(8,1,'Close'),(8,2,'Cancel')
 (8,4,'Once closed, the season can no longer be sold.'),(8,5,'Close the current season?'),(8,6,'The season is closed.'),
 (8,7,'Close the current season and keep its shifts?'),(8,8,'Closing the season'),(8,9,'Done'),(8,10,'Folder'),(8,11,'...'),
 (8,12,'Choose the folder of the season'),(8,13,'The season is on a remote folder.');
+-- 4: configuration
+INSERT INTO Message VALUES (4,0,'Configuration'),(4,3,'Folders'),(4,4,'Background picture'),(4,6,''),(4,7,'Interface'),(4,8,'Administrator'),
+(4,9,'Login'),(4,10,'Password'),(4,11,'Working folder'),(4,13,'Working folder'),(4,14,'Move the working data to the new folder?'),
+(4,15,'A user is working on this cash desk. Move the working data anyway?'),(4,16,'The working folder must be on a fixed or network disk.'),
+(4,17,'Working folder'),(4,18,'Moving the working data'),(4,19,'Picture'),(4,20,'Shared folder'),(4,21,'Supervision refresh (seconds)'),
+(4,22,'Supervision refresh'),(4,23,'Enter a number of seconds.'),(4,24,'The refresh time must be greater than zero.'),
+(4,25,'The new folder already exists.');

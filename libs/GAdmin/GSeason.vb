@@ -176,50 +176,181 @@ Namespace GAdmin
         End Function
     End Class
 
-    ''' <summary>One backup archive of a season: a zip file.</summary>
+    ''' <summary>
+    ''' One backup archive of a season: a zip file named &lt;season&gt;_&lt;date&gt;.zip holding the
+    ''' chosen files of the season folder (DB\, INI\) and of the shared folder (Shared\), with its
+    ''' content recorded in the entry Backup.ini.
+    ''' </summary>
     Public Class GBackup
+        Private Const ContentEntry As String = "Backup.ini"
+
         Public ReadOnly Property FileName As String
 
         Public Sub New(ByVal fileName As String)
             Me.FileName = fileName
         End Sub
 
+        Private Shared Function Fail(ByVal text As String, ByVal method As String) As Boolean
+            Call New GBGlobal().GB.Error.InitWithString(text, GBasic.GDeclaration.EErrorLevel.ELError, "GBackup", method, "", "", 0, "")
+            Return False
+        End Function
+
+        ''' <summary>The database file of each season content; EDBDataOnly is the company data with the season's settings.</summary>
+        Private Shared ReadOnly DatabaseFiles As New Dictionary(Of GDeclaration.EBackupContent, String) From {
+            {GDeclaration.EBackupContent.EDBDataOnly, "GData.mdb"}, {GDeclaration.EBackupContent.GDTA_DB, "GDta.mdb"},
+            {GDeclaration.EBackupContent.GSTOCK_DB, "GStock.mdb"}, {GDeclaration.EBackupContent.GGCLIENT_DB, "GGClient.mdb"},
+            {GDeclaration.EBackupContent.GSALE_DB, "GSale.mdb"}, {GDeclaration.EBackupContent.GRENT_DB, "GRent.mdb"},
+            {GDeclaration.EBackupContent.GACCOUNT_DB, "GAccount.mdb"}, {GDeclaration.EBackupContent.GINVOICING_DB, "GInvoicing.mdb"}}
+
+        ''' <summary>The archive entries (relative names) and files of one content of a season.</summary>
+        Private Shared Function Files(ByVal content As GDeclaration.EBackupContent, ByVal seasonPath As String) As Dictionary(Of String, String)
+            Dim result As New Dictionary(Of String, String)
+            If content = GDeclaration.EBackupContent.Dta Then
+                Dim sharedFolder As String = New GBGlobal().GB.GSharedPath
+                If IO.Directory.Exists(sharedFolder) Then
+                    For Each f As String In IO.Directory.GetFiles(sharedFolder, "*", IO.SearchOption.AllDirectories)
+                        result("Shared/" & f.Substring(sharedFolder.Length + 1).Replace("\", "/")) = f
+                    Next
+                End If
+            ElseIf DatabaseFiles.ContainsKey(content) Then
+                result("DB/" & DatabaseFiles(content)) = seasonPath & "\DB\" & DatabaseFiles(content)
+                If content = GDeclaration.EBackupContent.EDBDataOnly AndAlso IO.Directory.Exists(seasonPath & "\INI") Then
+                    For Each f As String In IO.Directory.GetFiles(seasonPath & "\INI")
+                        result("INI/" & IO.Path.GetFileName(f)) = f
+                    Next
+                End If
+            End If
+            Return result
+        End Function
+
+        Private Shared Iterator Function Contents(ByVal content As GDeclaration.EBackupContent) As IEnumerable(Of GDeclaration.EBackupContent)
+            For Each c As GDeclaration.EBackupContent In [Enum].GetValues(GetType(GDeclaration.EBackupContent))
+                If c <> 0 AndAlso (content And c) = c Then Yield c
+            Next
+        End Function
+
+        ''' <summary>A new archive name for the active season: &lt;season&gt;_yyyyMMdd_HHmmss.zip.</summary>
         Public Shared Function GetNewFileName() As String
-            Throw New NotImplementedException()
+            Return New GBGlobal().GB.ActiveSeasonCode & "_" & Now.ToString("yyyyMMdd_HHmmss") & ".zip"
         End Function
 
+        ''' <summary>The archives of that season in the folder, newest first.</summary>
         Public Shared Function GetBackups(ByVal folder As String, ByVal seasonCode As String) As List(Of GBackup)
-            Throw New NotImplementedException()
+            Dim result As New List(Of GBackup)
+            If IO.Directory.Exists(folder) Then
+                For Each f As String In IO.Directory.GetFiles(folder, seasonCode & "_*.zip").OrderByDescending(Function(n) n)
+                    result.Add(New GBackup(f))
+                Next
+            End If
+            Return result
         End Function
 
+        ''' <summary>What this installation can back up: the active season's databases that exist, and the shared files.</summary>
         Public Shared Function GetAllowedContent(ByVal company As GCompany) As GDeclaration.EBackupContent
-            Throw New NotImplementedException()
+            Dim gb As GGBasic = New GBGlobal().GB
+            Dim allowed As GDeclaration.EBackupContent = GDeclaration.EBackupContent.TNone
+            For Each c As GDeclaration.EBackupContent In DatabaseFiles.Keys
+                If IO.File.Exists(gb.GPath & "\DB\" & DatabaseFiles(c)) Then allowed = allowed Or c
+            Next
+            If IO.Directory.Exists(gb.GSharedPath) Then allowed = allowed Or GDeclaration.EBackupContent.Dta
+            Return allowed
         End Function
 
+        ''' <summary>What this archive holds, as recorded in it.</summary>
         Public Function GetBackupContent(ByVal company As GCompany) As GDeclaration.EBackupContent
-            Throw New NotImplementedException()
+            Try
+                Using zip As IO.Compression.ZipArchive = IO.Compression.ZipFile.OpenRead(FileName)
+                    Dim entry As IO.Compression.ZipArchiveEntry = zip.GetEntry(ContentEntry)
+                    If entry Is Nothing Then Return GDeclaration.EBackupContent.TNone
+                    Using r As New IO.StreamReader(entry.Open())
+                        Dim line As String = r.ReadToEnd().Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).FirstOrDefault(Function(l) l.StartsWith("Content="))
+                        Return CType(If(line Is Nothing, 0, CInt(line.Substring(8))), GDeclaration.EBackupContent)
+                    End Using
+                End Using
+            Catch ex As IO.InvalidDataException
+                Fail(ex.Message, "GetBackupContent")
+                Return GDeclaration.EBackupContent.TNone
+            End Try
         End Function
 
         Public Shared Function GetContentLabel(ByVal content As GDeclaration.EBackupContent) As String
-            Throw New NotImplementedException()
+            Select Case content
+                Case GDeclaration.EBackupContent.TNone : Return "Nothing"
+                Case GDeclaration.EBackupContent.EDBDataOnly : Return "Company data and season settings"
+                Case GDeclaration.EBackupContent.Dta : Return "Shared files (all seasons)"
+                Case Else : Return DatabaseFiles(content) & " database"
+            End Select
         End Function
 
+        ''' <summary>The shared files belong to every season; the rest to one season.</summary>
         Public Shared Function IsSeasonData(ByVal content As GDeclaration.EBackupContent) As Boolean
-            Throw New NotImplementedException()
+            Return content <> GDeclaration.EBackupContent.Dta
         End Function
 
+        ''' <summary>Writes the archive with the chosen content of the season and records that content in it.</summary>
         Public Function Archive(ByVal companyCode As String, ByVal season As GSeason, ByVal content As GDeclaration.EBackupContent) As Boolean
-            Throw New NotImplementedException()
+            Try
+                IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(FileName))
+                Using zip As IO.Compression.ZipArchive = IO.Compression.ZipFile.Open(FileName, IO.Compression.ZipArchiveMode.Create)
+                    For Each c As GDeclaration.EBackupContent In Contents(content)
+                        For Each f As KeyValuePair(Of String, String) In Files(c, season.GetDataPath())
+                            If IO.File.Exists(f.Value) Then
+                                Using source As New IO.FileStream(f.Value, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite), target As IO.Stream = zip.CreateEntry(f.Key).Open()
+                                    source.CopyTo(target)
+                                End Using
+                            End If
+                        Next
+                    Next
+                    Using w As New IO.StreamWriter(zip.CreateEntry(ContentEntry).Open())
+                        w.Write("[Backup]" & vbCrLf & "Content=" & CInt(content) & vbCrLf & "Season=" & season.Code.Value & vbCrLf & "Company=" & companyCode & vbCrLf)
+                    End Using
+                End Using
+                LogFile.Log(GBasicCS.TraceLevel.Information, "Archive {0} of season {1}: {2}", FileName, season.Code.Value, content)
+                Return True
+            Catch ex As Exception
+                Return Fail(ex.Message, "Archive")
+            End Try
         End Function
 
+        ''' <summary>Puts the chosen parts of the archive back into the season's folder (and the shared folder).</summary>
         Public Function Restore(ByVal companyCode As String, ByVal season As GSeason, ByVal content As GDeclaration.EBackupContent) As Boolean
-            Throw New NotImplementedException()
+            Dim gadm As GGAdmin = New GAdminGlobal().GADM
+            gadm.DisconnectAll()
+            Try
+                Using zip As IO.Compression.ZipArchive = IO.Compression.ZipFile.OpenRead(FileName)
+                    For Each c As GDeclaration.EBackupContent In Contents(content And GetBackupContent(Nothing))
+                        For Each entry As IO.Compression.ZipArchiveEntry In zip.Entries
+                            If Not BelongsTo(entry.FullName, c) Then Continue For
+                            Dim target As String = If(c = GDeclaration.EBackupContent.Dta, New GBGlobal().GB.GSharedPath & "\" & entry.FullName.Substring(7), season.GetDataPath() & "\" & entry.FullName)
+                            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(target))
+                            IO.Compression.ZipFileExtensions.ExtractToFile(entry, target, True)
+                        Next
+                    Next
+                End Using
+                LogFile.Log(GBasicCS.TraceLevel.Information, "Restore {0} into season {1}: {2}", FileName, season.Code.Value, content)
+                Return True
+            Catch ex As Exception
+                Return Fail(ex.Message, "Restore")
+            Finally
+                gadm.ConnectAll()
+            End Try
+        End Function
+
+        Private Shared Function BelongsTo(ByVal entryName As String, ByVal content As GDeclaration.EBackupContent) As Boolean
+            If content = GDeclaration.EBackupContent.Dta Then Return entryName.StartsWith("Shared/")
+            Return entryName = "DB/" & DatabaseFiles(content) OrElse (content = GDeclaration.EBackupContent.EDBDataOnly AndAlso entryName.StartsWith("INI/"))
         End Function
 
         Public Function Delete() As Boolean
-            Throw New NotImplementedException()
+            Try
+                IO.File.Delete(FileName)
+                Return True
+            Catch ex As Exception
+                Return Fail(ex.Message, "Delete")
+            End Try
         End Function
 
+        ''' <summary>The archive as the list shows it: its file name.</summary>
         Public Overrides Function ToString() As String
             Return IO.Path.GetFileName(FileName)
         End Function

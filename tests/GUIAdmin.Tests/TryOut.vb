@@ -26,6 +26,7 @@ Public Class TryOut
         CreateDatabase("G7/GMessage.mdb", "GMessage")
         CreateDatabase("Local/Admin/GAdmin.mdb", "GAdmin", "GAdmin")
         CreateDatabase("Seasons/S2026/DB/GData.mdb", "Season/GData", "GData")
+        CreateDatabase("Seasons/S2026/DB/GAccount.mdb", "Season/GAccount")
         Dim gb As GGBasic = New GBGlobal().GB
         gb.Init(False)
         UpgradeSupport.InitUpgradeSupport()

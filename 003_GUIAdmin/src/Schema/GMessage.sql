@@ -49,3 +49,9 @@ INSERT INTO Message VALUES (4,0,'Configuration'),(4,3,'Folders'),(4,4,'Backgroun
 (4,17,'Working folder'),(4,18,'Moving the working data'),(4,19,'Picture'),(4,20,'Shared folder'),(4,21,'Supervision refresh (seconds)'),
 (4,22,'Supervision refresh'),(4,23,'Enter a number of seconds.'),(4,24,'The refresh time must be greater than zero.'),
 (4,25,'The new folder already exists.');
+-- 11: save and restore
+INSERT INTO Message VALUES (11,0,'Save the season'),(11,1,'Save'),(11,2,'Restore'),(11,4,'...'),(11,5,'Backup folder'),(11,6,'Archives'),
+(11,7,'Choose the backup folder'),(11,9,'Season saved'),(11,11,'Keep this choice as the default content?'),
+(11,12,'The chosen data of the season will be replaced by the archive. Continue?'),(11,13,'Restore'),(11,16,'SQL Server backup folder');
+-- 25: backup content
+INSERT INTO Message VALUES (25,0,'Content'),(25,1,'Season data'),(25,2,'Data of all seasons');

@@ -22,8 +22,13 @@ if [ ! -d "$tryout" ]; then
   find "$tryout" -name '*.ini' -exec sed -i "s|@TRYOUT@|$tryout|g" {} +
   mkdb G7/GMessage.mdb "$schema/GMessage.sql"
   mkdb Local/Admin/GAdmin.mdb "$schema/GAdmin.sql" "$seed/GAdmin.sql"
-  mkdb Seasons/S2026/DB/GData.mdb "$schema/Season/GData.sql" "$seed/GData.sql"
-  mkdb Seasons/S2026/DB/GAccount.mdb "$schema/Season/GAccount.sql"
+  for sql in "$schema"/Season/*.sql; do
+    name=$(basename "$sql" .sql)
+    mkdb "Seasons/S2026/DB/$name.mdb" "$sql" $( [ -f "$seed/$name.sql" ] && echo "$seed/$name.sql" )
+  done
+  for sql in $(cd "$seed/shifts" && find . -name '*.sql'); do
+    mkdb "Seasons/S2026/DB/${sql%.sql}.mdb" "$schema/Shift.sql" "$seed/shifts/$sql"
+  done
 fi
 # The settings file beside the program gives GBasic its folders.
 cp "$tryout/GBasic.ini" "$bin/GBasic.ini"

@@ -2,18 +2,24 @@ Option Strict Off
 Option Explicit On
 
 ''' <summary>
-''' The GUISale library object: Init opens the database that holds table SCashStateControl into MDB
-''' and the message catalogue into MMessage; Disconnect closes them.
+''' The GUISale library object: Init opens the season's database that holds table
+''' SCashStateControl (GPath\DB\GGUISale.mdb) into MDB and the message catalogue
+''' (G7Path\GMessage.mdb) into MMessage; Disconnect closes them. A failure leaves its error in the
+''' libraries' shared error object.
 ''' </summary>
 Public Class GGGGUISale
     Public Property InitOk As Boolean
 
     Public Function Init() As Boolean
-        Throw New NotImplementedException()
+        MDB = New GBasic.GMDBDAO
+        MMessage = New GBasic.GMMessage
+        InitOk = MDB.Init(MyGBasic.GPath & "\DB\GGUISale.mdb", False) AndAlso MMessage.Init(MyGBasic.G7Path & "\GMessage.mdb")
+        Return InitOk
     End Function
 
     Public Sub Disconnect()
-        Throw New NotImplementedException()
+        If MDB IsNot Nothing Then MDB.Dispose()
+        InitOk = False
     End Sub
 End Class
 

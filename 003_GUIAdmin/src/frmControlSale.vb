@@ -494,7 +494,7 @@ Partial Friend Class frmControlSale
         ' throws.
         If X.Value(row, CSTATE) = GAdmin.GDeclaration.EControlCashStateStatus.Conformable Then
             shiftPathFileName = GBasicGBGlobal_definst.GB.GPath _
-                            & "\Db\" _
+                            & "\DB\" _
                             & GGlobal.UI.Company.Code.Value _
                             & "\" _
                             & GGlobal.UI.Company.Code.Value _
@@ -502,7 +502,7 @@ Partial Friend Class frmControlSale
                             & ".mdb"
         Else
             shiftPathFileName = GBasicGBGlobal_definst.GB.GPath _
-                            & "\Db\" _
+                            & "\DB\" _
                             & GGlobal.UI.Company.Code.Value _
                             & "\" _
                             & sDate.DateFormatStringRevDB _
@@ -880,11 +880,71 @@ Partial Friend Class frmControlSale
     End Sub
 
     ''' <summary>
-    ''' Fills the grid with the company's shifts in the states ticked in the filters, with their
-    ''' missing, not conformable and damaged flags.
+    ''' Fills the grid with the company's shifts (CCashState rows of the control-sale database) in
+    ''' the states ticked in the filters, each with its missing, not conformable and damaged flags
+    ''' and a comment that says why. The ticked states also go to the report through tSelect.
     ''' </summary>
     Private Sub RefreshList()
-        Throw New NotImplementedException()
+        Dim MDB As New GBasic.GMDBDAO
+        Dim rs As DAO.Recordset = Nothing
+        Dim count As Integer
+        Dim row As Integer
+        Dim CCashState As GAdmin.GCCashState
+        Dim shiftPathFileName As String = ""
+        Dim damaged As Boolean
+        Dim cause As String
+        Dim comment As String
+        ' 0 selects nothing, so an unticked state is left out of the list and the report.
+        tSelect(0) = IIf(chkSelStop.Checked Or chkSelAll.Checked, 1, 0)
+        tSelect(1) = IIf(chkSelTrans.Checked Or chkSelAll.Checked, 2, 0)
+        tSelect(2) = IIf((chkSelAcc.Checked And GGlobal.UI.IsCentral) Or chkSelAll.Checked, 3, 0)
+        tSelect(3) = IIf(chkSelAll.Checked, 4, 0)
+        X.Redim(0, -1, 0, 13)
+        If MDB.Init(GAdminGAdminGlobal_definst.GADM.ControlSale.strPathControlSale, False) Then
+            If MDB.ExecuteQueryWithResult("SELECT * FROM CCashState WHERE CompanyCode" & GGlobal.UI.Company.Code.VBtoSQLEgal _
+                    & " AND ControlState IN (" & tSelect(0) & "," & tSelect(1) & "," & tSelect(2) & "," & tSelect(3) & ")" _
+                    & " ORDER BY CashDeskCode, AccountingDate, PositionNumber", rs, count) Then
+                X.Redim(0, count - 1, 0, 13)
+                For row = 0 To count - 1
+                    CCashState = New GAdmin.GCCashState
+                    InitCCashState(CCashState, rs)
+                    ' A row known only by its reference takes user, model, desk and position from it.
+                    If CCashState.CashDeskCode.Value = "" Then DecodePosition(CCashState.InternalRef.Value, CCashState)
+                    X.Value(row, CCASHDESK) = CCashState.CashDeskCode.Value
+                    X.Value(row, CCREATIONDATE) = CCashState.CreationDate
+                    X.Value(row, CACCOUNTDATE) = CCashState.AccountingDate
+                    X.Value(row, CPOSITION) = CCashState.CashDeskCode.Value & Format(CCashState.PositionNumber, "00")
+                    X.Value(row, CTURNOVER) = CCashState.TurnOver
+                    X.Value(row, CSTATE) = CStr(CCashState.ControlState)
+                    X.Value(row, CAJUSTED) = CCashState.IsAjusted
+                    X.Value(row, CINTERNALREF) = CCashState.InternalRef.Value
+                    X.Value(row, CSTATUS) = CCashState.Status
+                    X.Value(row, CCOMPANY) = CCashState.CompanyCode.Value
+                    Call GetShiftName(row, shiftPathFileName)
+                    cause = ""
+                    X.Value(row, CMISSING) = Not ShiftExisting(shiftPathFileName)
+                    X.Value(row, CNOTCONFORMABLE) = Not ShiftConformable(CCashState.CompanyCode.Value, CCashState.InternalRef.Value, shiftPathFileName, damaged, cause)
+                    X.Value(row, CDAMAGED) = damaged
+                    comment = CCashState.Comment
+                    If X.Value(row, CMISSING) Then comment = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ECommentMissing)) & " " & comment
+                    If X.Value(row, CNOTCONFORMABLE) Then comment = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ECommentNotConformable)) & " " & cause & " " & comment
+                    If damaged Then comment = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ECommentDamaged)) & " " & comment
+                    X.Value(row, CCOMMENT) = Trim(comment)
+                    rs.MoveNext()
+                Next
+                rs.Close()
+            End If
+            MDB.Dispose()
+        End If
+        GSaleGSLGlobal_definst.GSL.DisconnectSCashState()
+        X.BindToGrid(List)
+        List.Refresh()
+        ' RowColChange skips an empty list, so the button is cleared here.
+        If X.NumberOfRows = 0 Then
+            cmdUnlock.Enabled = False
+        Else
+            UpdateUnlockButton(List.Bookmark)
+        End If
     End Sub
 
 End Class

@@ -193,8 +193,16 @@ Namespace GAdmin
             Throw New NotImplementedException()
         End Function
 
+        ''' <summary>
+        ''' Unlocks the company's sale from a date on: its accounting of the shifts from that date is
+        ''' removed and their control records lose the OnAccount bit, so they are accounted again.
+        ''' </summary>
         Public Function UnLockCashState(ByVal companyCode As GBString, ByVal fromDate As GBDate) As Boolean
-            Throw New NotImplementedException()
+            Dim account As GMDBDAO = New GAccount.GAGlobal().GA.Database
+            If account.Base Is Nothing OrElse Not account.Execute("DELETE FROM CashState WHERE CompanyCode=@p0 AND AccountingDate>=@p1", companyCode.Value, fromDate.Value.Date) Then Return False
+            Using records As New GMDBDAO
+                Return records.Init(New GBGlobal().GB.GPath & "\DB\GGUISale.mdb", False) AndAlso records.Execute("UPDATE SCashStateControl SET Status=Status & ~@p2 WHERE CompanyCode=@p0 AND AccountingDate>=@p1", companyCode.Value, fromDate.Value.Date, CInt(GSale.GDeclaration.ECashStateStatus.OnAccount))
+            End Using
         End Function
 
         Public Function CheckSCashState(ByVal companyCode As GBString, ByVal cashState As GConfig) As Boolean
@@ -226,32 +234,107 @@ Namespace GAdmin
         End Sub
     End Class
 
-    ''' <summary>The control-sale database: one CCashState row per shift with its control state.</summary>
+    ''' <summary>
+    ''' The control-sale list (GPath\DB\GControlSale.mdb): one CCashState row per shift with its
+    ''' control state, built from the shift control records (SCashStateControl of GGUISale.mdb) and
+    ''' carried between desks on a removable drive.
+    ''' </summary>
     Public Class GControlSale
-        Public Property strPathControlSale As String = ""
+        Private _db As GMDBDAO
+
+        Public ReadOnly Property strPathControlSale As String
+            Get
+                Return New GBGlobal().GB.GPath & "\DB\GControlSale.mdb"
+            End Get
+        End Property
+
+        Private Shared Function Fail(ByVal text As String, ByVal method As String) As Boolean
+            Call New GBGlobal().GB.Error.InitWithString(text, GBasic.GDeclaration.EErrorLevel.ELError, "GControlSale", method, "", "", 0, "")
+            Return False
+        End Function
 
         Public Function ConnectGControlSale() As Boolean
-            Throw New NotImplementedException()
+            _db = New GMDBDAO
+            Return _db.Init(strPathControlSale, False)
         End Function
 
         Public Sub DisconnectGControlSale()
-            Throw New NotImplementedException()
+            If _db IsNot Nothing Then _db.Dispose()
         End Sub
 
+        ''' <summary>The control state of a shift status: not stopped, not transmitted, not accounted, or conformable.</summary>
+        Public Shared Function ControlStateOf(ByVal status As Integer) As GDeclaration.EControlCashStateStatus
+            If (status And GSale.GDeclaration.ECashStateStatus.SCSOpen) <> 0 Then Return GDeclaration.EControlCashStateStatus.NonStopped
+            If (status And GSale.GDeclaration.ECashStateStatus.SCSTransmitted) = 0 Then Return GDeclaration.EControlCashStateStatus.NonTransmitted
+            If (status And GSale.GDeclaration.ECashStateStatus.OnAccount) = 0 Then Return GDeclaration.EControlCashStateStatus.NonAccounted
+            Return GDeclaration.EControlCashStateStatus.Conformable
+        End Function
+
+        Private Shared ReadOnly Columns As String() = {"CompanyCode", "InternalRef", "UserCode", "CashDeskCode", "CashDeskModelCode", "CreationDate", "PositionNumber", "AccountingDate", "NumFirstTicket", "NumLastTicket", "Status", "TurnOver"}
+
+        ''' <summary>Adds or updates one shift row; a row read from another control list keeps its control state.</summary>
+        Private Function Store(ByVal rs As DAO.Recordset, ByVal controlState As Integer) As Boolean
+            Dim values As New List(Of Object)
+            For Each c As String In Columns
+                values.Add(rs.Fields(c).Value)
+            Next
+            values.Add(controlState)
+            If _db.Read("SELECT InternalRef FROM CCashState WHERE CompanyCode=@p0 AND InternalRef=@p1", values(0), values(1)).EOF Then
+                Return _db.Execute("INSERT INTO CCashState (" & String.Join(",", Columns) & ",ControlState) VALUES (@p0,@p1,@p2,@p3,@p4,@p5,@p6,@p7,@p8,@p9,@p10,@p11,@p12)", values.ToArray())
+            End If
+            Return _db.Execute("UPDATE CCashState SET UserCode=@p2,CashDeskCode=@p3,CashDeskModelCode=@p4,CreationDate=@p5,PositionNumber=@p6,AccountingDate=@p7,NumFirstTicket=@p8,NumLastTicket=@p9,Status=@p10,TurnOver=@p11,ControlState=@p12 WHERE CompanyCode=@p0 AND InternalRef=@p1", values.ToArray())
+        End Function
+
+        ''' <summary>Rebuilds the rows of the company (of this desk unless central) from a database of shift control records.</summary>
+        Private Function LoadFrom(ByVal source As String, ByVal companyCode As GBString, ByVal cashDeskCode As GBString, ByVal reset As Boolean) As Boolean
+            Dim central As Boolean = New GAdminGlobal().GADM.IsCentral
+            If reset AndAlso Not _db.Execute("DELETE FROM CCashState WHERE CompanyCode=@p0 AND (@p1 OR CashDeskCode=@p2)", companyCode.Value, central, cashDeskCode.Value) Then Return False
+            Using records As New GMDBDAO
+                If Not records.Init(source, False) Then Return False
+                Dim rs As DAO.Recordset = records.Read("SELECT * FROM SCashStateControl WHERE CompanyCode=@p0 AND (@p1 OR CashDeskCode=@p2)", companyCode.Value, central, cashDeskCode.Value)
+                If rs Is Nothing Then Return False
+                While Not rs.EOF
+                    If Not Store(rs, ControlStateOf(CInt(rs.Fields("Status").Value))) Then Return False
+                    rs.MoveNext()
+                End While
+            End Using
+            Return True
+        End Function
+
         Public Function InitControlSale(ByVal companyCode As GBString, ByVal cashDeskCode As GBString, ByVal reset As Boolean) As Boolean
-            Throw New NotImplementedException()
+            Return LoadFrom(New GBGlobal().GB.GPath & "\DB\GGUISale.mdb", companyCode, cashDeskCode, reset)
         End Function
 
-        Public Function SendControlSale(ByVal companyCode As GBString, ByVal cashDeskCode As GBString) As Boolean
-            Throw New NotImplementedException()
-        End Function
-
-        Public Function ReceiveControlSale(ByVal companyCode As GBString) As Boolean
-            Throw New NotImplementedException()
-        End Function
-
+        ''' <summary>A central server takes the shift control records of the shared sale database.</summary>
         Public Function UpdateWithSharedDb(ByVal companyCode As GBString, ByVal cashDeskCode As GBString) As Boolean
-            Throw New NotImplementedException()
+            Return LoadFrom(New GBGlobal().GB.GSharedPath & "\DB\GGUISale.mdb", companyCode, cashDeskCode, False)
+        End Function
+
+        ''' <summary>A cash desk copies its control list onto the chosen removable drive.</summary>
+        Public Function SendControlSale(ByVal companyCode As GBString, ByVal cashDeskCode As GBString) As Boolean
+            Try
+                IO.File.Copy(strPathControlSale, IO.Path.Combine(GUI.GGUI.RemovableDrive, "GControlSale_" & companyCode.Value & "_" & cashDeskCode.Value & ".mdb"), True)
+                Return True
+            Catch ex As Exception
+                Return Fail(ex.Message, "SendControlSale")
+            End Try
+        End Function
+
+        ''' <summary>The central desk takes the company's rows of every control list on the chosen removable drive.</summary>
+        Public Function ReceiveControlSale(ByVal companyCode As GBString) As Boolean
+            Dim files As String() = IO.Directory.GetFiles(GUI.GGUI.RemovableDrive, "GControlSale_" & companyCode.Value & "_*.mdb")
+            If files.Length = 0 Then Return Fail("No control list of company " & companyCode.Value & " on " & GUI.GGUI.RemovableDrive, "ReceiveControlSale")
+            For Each f As String In files
+                Using received As New GMDBDAO
+                    If Not received.Init(f, False) Then Return False
+                    Dim rs As DAO.Recordset = received.Read("SELECT * FROM CCashState WHERE CompanyCode=@p0", companyCode.Value)
+                    While rs IsNot Nothing AndAlso Not rs.EOF
+                        If Not Store(rs, CInt(rs.Fields("ControlState").Value)) Then Return False
+                        rs.MoveNext()
+                    End While
+                End Using
+            Next
+            Return True
         End Function
     End Class
 
@@ -314,8 +397,29 @@ Namespace GAdmin
     End Class
 
     Public Class GMReset
+        ''' <summary>Deletes all sale data of the desk: its shift files, their supervision files, control records and control rows.</summary>
         Public Function InitSale(ByVal companyCode As String, ByVal cashDeskCode As String) As Boolean
-            Throw New NotImplementedException()
+            Dim gb As GGBasic = New GBGlobal().GB
+            Dim gsl As GSale.GGSale = New GSale.GSLGlobal().GSL
+            gsl.DisconnectSCashState()
+            Try
+                For Each shift As GSale.GSCashState In gsl.LoadCashStates(New GBString(companyCode), False)
+                    If shift.CashDeskCode.Value = cashDeskCode Then
+                        IO.File.Delete(shift.GetFileName())
+                        IO.File.Delete(gb.GPath & "\Supervision\" & shift.InternalRef.Value & ".txt")
+                    End If
+                Next
+            Catch ex As Exception
+                gb.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.ELError, "GMReset", "InitSale", "", "", 0, "")
+                Return False
+            End Try
+            For Each target As String() In {New String() {"GGUISale.mdb", "SCashStateControl"}, New String() {"GControlSale.mdb", "CCashState"}}
+                Using db As New GMDBDAO
+                    If IO.File.Exists(gb.GPath & "\DB\" & target(0)) AndAlso Not (db.Init(gb.GPath & "\DB\" & target(0), False) AndAlso db.Execute("DELETE FROM " & target(1) & " WHERE CompanyCode=@p0 AND CashDeskCode=@p1", companyCode, cashDeskCode)) Then Return False
+                End Using
+            Next
+            LogFile.Log(GBasicCS.TraceLevel.Information, "Init sale of cash desk {0} of company {1}", cashDeskCode, companyCode)
+            Return True
         End Function
 
         Public Function ResetRentals() As Boolean

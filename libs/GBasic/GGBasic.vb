@@ -148,9 +148,14 @@ Namespace GBasic
             Return Left(s & Space(width), width)
         End Function
 
+        ''' <summary>True when the active season has the current status (2) in the admin database.</summary>
         Public ReadOnly Property IsSeasonCurrent As Boolean
             Get
-                Throw New NotImplementedException()
+                Using admin As New GMDBDAO
+                    If Not admin.Init(GLocalPath & "\Admin\GAdmin.mdb", False) Then Return False
+                    Dim rs As DAO.Recordset = admin.Read("SELECT Status FROM Season WHERE Code=@p0", ActiveSeasonCode)
+                    Return rs IsNot Nothing AndAlso Not rs.EOF AndAlso CInt(rs.Fields("Status").Value) = 2
+                End Using
             End Get
         End Property
 

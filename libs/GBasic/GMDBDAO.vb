@@ -164,8 +164,30 @@ Namespace GBasic
         Public Property SQLServer As String = ""
         Public Property SQLDatabase As String = ""
 
+        ''' <summary>The DSN of an Access database file; Nothing when the file is not there.</summary>
+        Public Shared Function OfAccessFile(ByVal fileName As String) As GDsn
+            If Not IO.File.Exists(fileName) Then Return Nothing
+            Dim dsn As New GDsn
+            dsn.InitAccess(IO.Path.GetFileNameWithoutExtension(fileName), fileName)
+            Return dsn
+        End Function
+
+        ''' <summary>The registered data sources: GLocalPath\ODBC.ini, a section each.</summary>
+        Private Shared Function Registry() As GConfig
+            Dim ini As New GConfig
+            ini.Init(New GBGlobal().GB.GLocalPath & "\ODBC.ini")
+            Return ini
+        End Function
+
         Public Function Find(ByVal dsnName As String) As Boolean
-            Throw New NotImplementedException()
+            Dim kind As Integer
+            If Not Registry().ReadLong(dsnName, "Type", 0, kind) Then Return False
+            Name = dsnName
+            Type = CType(kind, GDeclaration.EDBDriverType)
+            Registry().ReadString(dsnName, "DBQ", "", _AccessDBQ, False)
+            Registry().ReadString(dsnName, "Server", "", _SQLServer, False)
+            Registry().ReadString(dsnName, "Database", "", _SQLDatabase, False)
+            Return True
         End Function
 
         Public Sub InitAccess(ByVal dsnName As String, ByVal mdbPath As String)
@@ -175,11 +197,12 @@ Namespace GBasic
         End Sub
 
         Public Function AddNew(ByVal flag As Boolean) As Boolean
-            Throw New NotImplementedException()
+            Dim ini As GConfig = Registry()
+            Return ini.WriteLong(Name, "Type", Type) AndAlso ini.WriteString(Name, "DBQ", AccessDBQ) AndAlso ini.WriteString(Name, "Server", SQLServer) AndAlso ini.WriteString(Name, "Database", SQLDatabase)
         End Function
 
         Public Function Delete(ByVal flag As Boolean) As Boolean
-            Throw New NotImplementedException()
+            Return Registry().WriteSection(Name, 0, New String() {}, New String() {})
         End Function
     End Class
 

@@ -26,11 +26,16 @@ Namespace GSale
         End Enum
     End Class
 
-    ''' <summary>The sale library: one shift (cash state) at a time, each shift one database file.</summary>
+    ''' <summary>
+    ''' The sale library. A shift (cash state) is one database file, its SCashState row and its
+    ''' operations; shift files lie under GPath\DB\&lt;company&gt;\. One shift is connected at a time.
+    ''' </summary>
     Public Class GGSale
         Implements IDatabaseConfigurator
 
         Public Property SCashState As GSCashState
+
+        Private _shift As GMDBDAO
 
         Public ReadOnly Property [Error] As GError
             Get
@@ -39,31 +44,79 @@ Namespace GSale
         End Property
 
         Public Function GetDSN(ByVal companyCode As String) As GDsn Implements IDatabaseConfigurator.GetDSN
-            Throw New NotImplementedException()
+            Return GDsn.OfAccessFile(New GBGlobal().GB.GPath & "\DB\GSale.mdb")
         End Function
 
-        Public Sub CalculateTurnOver(ByVal currency As Object, ByVal filter As Object, ByRef turnover As Double, ByRef turnover2 As Double, ByVal flag As Boolean)
-            Throw New NotImplementedException()
-        End Sub
+        ''' <summary>Reads the SCashState row of a shift file; the file stays connected.</summary>
+        Private Shared Function ReadShift(ByVal fileName As String, ByVal db As GMDBDAO) As GSCashState
+            If Not db.Init(fileName, False) Then Return Nothing
+            Dim rs As DAO.Recordset = db.Read("SELECT * FROM SCashState")
+            If rs Is Nothing OrElse rs.EOF Then Return Nothing
+            Dim shift As New GSCashState With {.FileName = fileName}
+            shift.CompanyCode.SQLToVB(rs.Fields("CompanyCode").Value)
+            shift.InternalRef.SQLToVB(rs.Fields("InternalRef").Value)
+            shift.UserCode.SQLToVB(rs.Fields("UserCode").Value)
+            shift.CashDeskCode.SQLToVB(rs.Fields("CashDeskCode").Value)
+            shift.CashDeskModelCode.SQLToVB(rs.Fields("CashDeskModelCode").Value)
+            shift.PositionNumber = CInt(rs.Fields("PositionNumber").Value)
+            shift.NumFirstTicket = CInt(rs.Fields("NumFirstTicket").Value)
+            shift.NumLastTicket = CInt(rs.Fields("NumLastTicket").Value)
+            shift.AccountingDate.SQLToVB(rs.Fields("AccountingDate").Value)
+            shift.CreationDate.SQLToVB(rs.Fields("CreationDate").Value)
+            shift.Status = CType(rs.Fields("Status").Value, GDeclaration.ECashStateStatus)
+            shift.Signature = GBString.ConvertFromSQL(rs.Fields("Signature").Value)
+            Return shift
+        End Function
 
-        Public Function LoadCashStates(ByVal companyCode As GBString, ByVal pendingOnly As Boolean) As GCollectionGSCashState
-            Throw New NotImplementedException()
+        ''' <summary>Connects a shift file and loads it into SCashState; False when it can't be read (damaged).</summary>
+        Public Function GetSCashStateFromFile(ByVal fileName As String) As Boolean
+            DisconnectSCashState()
+            _shift = New GMDBDAO
+            SCashState = ReadShift(fileName, _shift)
+            Return SCashState IsNot Nothing
         End Function
 
         Public Function ConnectSCashState(ByVal shift As GSCashState, ByVal accountingDate As GBDate) As Boolean
-            Throw New NotImplementedException()
+            Return GetSCashStateFromFile(shift.GetFileName())
         End Function
 
         Public Sub DisconnectSCashState()
-            Throw New NotImplementedException()
+            If _shift IsNot Nothing Then _shift.Dispose()
+            _shift = Nothing
         End Sub
 
-        Public Function GetSCashStateFromFile(ByVal fileName As String) As Boolean
-            Throw New NotImplementedException()
+        Friend ReadOnly Property Shift As GMDBDAO
+            Get
+                Return _shift
+            End Get
+        End Property
+
+        ''' <summary>The turnover of the connected shift: the sum of its operations in that currency.</summary>
+        Public Sub CalculateTurnOver(ByVal currency As Object, ByVal filter As Object, ByRef turnover As Double, ByRef turnover2 As Double, ByVal flag As Boolean)
+            Dim code As String = If(currency Is Nothing, "", CType(currency, GData.GCurrency).Code.Value)
+            Dim rs As DAO.Recordset = _shift.Read("SELECT SUM(Amount) AS Total FROM SOperation WHERE CurrencyCode=@p0 OR CurrencyCode IS NULL OR @p0=''", code)
+            turnover = If(rs Is Nothing OrElse rs.EOF OrElse IsDBNull(rs.Fields("Total").Value), 0, CDbl(rs.Fields("Total").Value))
+            turnover2 = turnover
+        End Sub
+
+        ''' <summary>The company's shifts on this desk; with pendingOnly, those not transmitted yet.</summary>
+        Public Function LoadCashStates(ByVal companyCode As GBString, ByVal pendingOnly As Boolean) As GCollectionGSCashState
+            Dim result As New GCollectionGSCashState
+            Dim folder As String = New GBGlobal().GB.GPath & "\DB\" & companyCode.Value
+            If Not IO.Directory.Exists(folder) Then Return result
+            For Each f As String In IO.Directory.GetFiles(folder, "*.mdb", IO.SearchOption.AllDirectories)
+                Using db As New GMDBDAO
+                    Dim shift As GSCashState = ReadShift(f, db)
+                    If shift IsNot Nothing AndAlso Not (pendingOnly AndAlso (shift.Status And GDeclaration.ECashStateStatus.SCSTransmitted) <> 0) Then result.Add(shift)
+                End Using
+            Next
+            Return result
         End Function
 
+        ''' <summary>Stops (closes) the connected shift.</summary>
         Public Function StopCashDesk(ByVal creationDate As GBDate, ByVal flag As Boolean) As Boolean
-            Throw New NotImplementedException()
+            SCashState.Status = SCashState.Status And Not GDeclaration.ECashStateStatus.SCSOpen
+            Return _shift.Execute("UPDATE SCashState SET Status=@p0, ClosingDate=@p1 WHERE InternalRef=@p2", CInt(SCashState.Status), Now, SCashState.InternalRef.Value)
         End Function
 
         Public Function FindSOperationTransaction(ByVal transactionCode As Integer, ByVal sope As GSOperation) As Boolean
@@ -71,7 +124,7 @@ Namespace GSale
         End Function
     End Class
 
-    ''' <summary>One shift: the SCashState row of its database.</summary>
+    ''' <summary>One shift: the SCashState row of its database file.</summary>
     Public Class GSCashState
         Public Property CompanyCode As New GBString
         Public Property InternalRef As New GBString
@@ -85,13 +138,15 @@ Namespace GSale
         Public Property CreationDate As New GBDate
         Public Property Status As GDeclaration.ECashStateStatus
         Public Property Signature As String = ""
+        Friend Property FileName As String = ""
 
+        ''' <summary>Writes the status and signature back to the connected shift file.</summary>
         Public Function Update(ByVal commit As Boolean, ByVal flag As Boolean) As Boolean
-            Throw New NotImplementedException()
+            Return New GSLGlobal().GSL.Shift.Execute("UPDATE SCashState SET Status=@p0, Signature=@p1 WHERE InternalRef=@p2", CInt(Status), Signature, InternalRef.Value)
         End Function
 
         Public Function GetFileName() As String
-            Throw New NotImplementedException()
+            Return FileName
         End Function
 
         Public Function FindFirstPaymentOperationFromTransaction(ByVal transactionCode As Integer, ByVal sope As GSOperation) As Boolean

@@ -123,8 +123,15 @@ Namespace GUI
             End Using
         End Sub
 
+        ''' <summary>The removable drive chosen last: a folder.</summary>
+        Public Shared Property RemovableDrive As String = ""
+
+        ''' <summary>The user picks the removable drive (a folder) for a transfer; False when cancelled.</summary>
         Public Shared Function ShowAndSaveRemovableDiskDrive() As Boolean
-            Throw New NotImplementedException()
+            Dim folder As String = ShowFolders("Removable drive", RemovableDrive)
+            If folder = "" Then Return False
+            RemovableDrive = folder
+            Return True
         End Function
     End Class
 
@@ -428,12 +435,30 @@ Namespace GUI
             End Set
         End Property
 
+        ''' <summary>Setting 1 shows the report: its query runs on the database of the DSN named in Connect.</summary>
         Public Property Action As Integer
             Get
                 Return 0
             End Get
             Set(ByVal v As Integer)
-                Throw New NotImplementedException()
+                If v <> 1 Then Exit Property
+                Dim dsn As New GBasic.GDsn
+                Dim name As String = Text.RegularExpressions.Regex.Match(Connect, "DSN=([^;]*)").Groups(1).Value
+                If Not IO.File.Exists(ReportFileName) OrElse Not dsn.Find(name) Then
+                    GErrorMessage.DisplaySingleMessage("The report " & ReportFileName & " cannot be shown.")
+                    Exit Property
+                End If
+                Dim parameters As New Dictionary(Of String, String)
+                Dim texts As New List(Of String) From {ReportTitle}
+                For Each formula As String In _formulas.OrderBy(Function(p) p.Key).Select(Function(p) p.Value)
+                    texts.Add(formula)
+                Next
+                For Each field As String In _parameters.OrderBy(Function(p) p.Key).Select(Function(p) p.Value)
+                    Dim parts As String() = field.Split(";"c)
+                    parameters(parts(0)) = parts(1)
+                    texts.Add(parts(0) & " = " & parts(1))
+                Next
+                ReportEngine.ReportPreview.Show(WindowTitle, texts, ReportEngine.ReportPreview.Rows(IO.File.ReadAllText(ReportFileName), dsn.AccessDBQ, parameters))
             End Set
         End Property
     End Class

@@ -25,8 +25,15 @@ Public Class TryOut
         File.Copy(Path.Combine(Root, "GBasic.ini"), GGBasic.SettingsFile, True)
         CreateDatabase("G7/GMessage.mdb", "GMessage")
         CreateDatabase("Local/Admin/GAdmin.mdb", "GAdmin", "GAdmin")
-        CreateDatabase("Seasons/S2026/DB/GData.mdb", "Season/GData", "GData")
-        CreateDatabase("Seasons/S2026/DB/GAccount.mdb", "Season/GAccount")
+        For Each schema As String In Directory.GetFiles(Path.Combine(Bin, "Schema", "Season"), "*.sql")
+            Dim name As String = Path.GetFileNameWithoutExtension(schema)
+            CreateDatabase("Seasons/S2026/DB/" & name & ".mdb", "Season/" & name, If(File.Exists(Path.Combine(Bin, "seed", name & ".sql")), name, Nothing))
+        Next
+        Dim shifts As String = Path.Combine(Bin, "seed", "shifts")
+        For Each seed As String In Directory.GetFiles(shifts, "*.sql", SearchOption.AllDirectories)
+            Dim name As String = seed.Substring(shifts.Length + 1, seed.Length - shifts.Length - 5)
+            CreateDatabase("Seasons/S2026/DB/" & name & ".mdb", "Shift", "shifts/" & name)
+        Next
         Dim gb As GGBasic = New GBGlobal().GB
         gb.Init(False)
         UpgradeSupport.InitUpgradeSupport()

@@ -55,3 +55,22 @@ INSERT INTO Message VALUES (11,0,'Save the season'),(11,1,'Save'),(11,2,'Restore
 (11,12,'The chosen data of the season will be replaced by the archive. Continue?'),(11,13,'Restore'),(11,16,'SQL Server backup folder');
 -- 25: backup content
 INSERT INTO Message VALUES (25,0,'Content'),(25,1,'Season data'),(25,2,'Data of all seasons');
+-- 0: shift control records (GGGUISale)
+INSERT INTO Message VALUES (0,0,'The shift reference differs from its control record.'),(0,1,'The first ticket number differs from the control record.'),
+(0,2,'The last ticket number differs from the control record.'),(0,3,'The shift status differs from the control record.'),
+(0,4,'The turnover differs from the control record.'),(0,5,'Several shifts are open for this user and cash desk.');
+-- 10: shift control
+INSERT INTO Message VALUES (10,0,'Shift control'),(10,1,'Close'),(10,2,'Send'),(10,3,'Receive'),(10,4,'Print'),(10,5,'Reset'),
+(10,6,'Cash desk'),(10,7,'Created'),(10,8,'Accounting date'),(10,9,'Position'),(10,10,'Turnover'),(10,11,'State'),(10,12,'Adjusted'),
+(10,13,'All'),(10,14,'Not accounted'),(10,15,'Not transmitted'),(10,16,'Not stopped'),(10,17,'Sending the shift control...'),
+(10,18,'Receiving the shift control...'),(10,19,'Resetting the shift control...'),(10,20,'The shift control has been sent.'),
+(10,21,'The shift control has been received.'),(10,22,'The shift control has been reset.'),(10,23,'Reset the shift control?'),
+(10,24,'List'),(10,25,'Delete'),(10,26,'This position cannot be deleted.'),(10,27,'Comment'),(10,28,'Unlock'),(10,29,'Unlock the shift'),
+(10,30,'Unlock the selected shift and put it on account?'),(10,31,'The shift has been unlocked.'),(10,32,'Missing.'),
+(10,33,'Not conformable:'),(10,34,'Damaged.'),(10,35,'Update'),(10,36,'Update the shift control from the shared sale data');
+-- 12: shift control states
+INSERT INTO Message VALUES (12,1,'Not stopped'),(12,2,'Not transmitted'),(12,3,'Not accounted'),(12,4,'Conformable');
+-- 13: shift control report
+INSERT INTO Message VALUES (13,0,'Shift control'),(13,1,'Printed on'),(13,3,'Yes'),(13,4,'No');
+-- 14: unlock sale
+INSERT INTO Message VALUES (14,0,'Unlock the sale'),(14,1,'Cancel'),(14,2,'Unlock the sale'),(14,3,'The sale has been unlocked from that date.'),(14,4,'OK'),(14,5,'From date');

@@ -1,0 +1,2 @@
+-- A season's shift control records (<season folder>\DB\GGUISale.mdb), written by GGGUISale.
+CREATE TABLE SCashStateControl (CompanyCode VARCHAR(10) NOT NULL, InternalRef VARCHAR(40) NOT NULL, UserCode VARCHAR(10), CashDeskCode VARCHAR(10), CashDeskModelCode VARCHAR(10), CreationDate DATETIME, PositionNumber INTEGER NOT NULL DEFAULT 0, AccountingDate DATETIME, NumFirstTicket INTEGER NOT NULL DEFAULT 0, NumLastTicket INTEGER NOT NULL DEFAULT 0, Status INTEGER NOT NULL DEFAULT 0, TurnOver DOUBLE NOT NULL DEFAULT 0, PRIMARY KEY (CompanyCode, InternalRef));

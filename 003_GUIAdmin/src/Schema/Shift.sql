@@ -1,0 +1,3 @@
+-- A shift (cash state) database, written by the cash desk's sale program: its SCashState row and its operations.
+CREATE TABLE SCashState (CompanyCode VARCHAR(10) NOT NULL, InternalRef VARCHAR(40) NOT NULL PRIMARY KEY, UserCode VARCHAR(10), CashDeskCode VARCHAR(10), CashDeskModelCode VARCHAR(10), PositionNumber INTEGER NOT NULL DEFAULT 0, NumFirstTicket INTEGER NOT NULL DEFAULT 0, NumLastTicket INTEGER NOT NULL DEFAULT 0, AccountingDate DATETIME, CreationDate DATETIME, ClosingDate DATETIME, Status INTEGER NOT NULL DEFAULT 1, Signature VARCHAR(40));
+CREATE TABLE SOperation (TransactionCode INTEGER NOT NULL, CompanyCode VARCHAR(10), CurrencyCode VARCHAR(3), Amount DOUBLE NOT NULL DEFAULT 0, ContractCustomerCode VARCHAR(10));

@@ -1,0 +1,128 @@
+Imports GBasic
+Imports GGGUISale
+Imports Xunit
+
+''' <summary>The shift control records of GGGUISale and the shift control screen, on the try-out shifts.</summary>
+Public Class ShiftControlTests
+
+    Private Shared ReadOnly Property GSL As GSale.GGSale
+        Get
+            Return New GSale.GSLGlobal().GSL
+        End Get
+    End Property
+
+    Private Shared Function ShiftFile(ByVal t As TryOut, ByVal name As String) As String
+        Return t.Root & "/Seasons/S2026/DB/1/" & name & ".mdb"
+    End Function
+
+    Private Shared Function Record(ByVal internalRef As String) As GSCashStateControl
+        Dim cs As New GSCashStateControl
+        Assert.True(GSCashStateControl.FindSCashStateControlFromInternalRef(New GBString("1"), New GBString(internalRef), cs))
+        Return cs
+    End Function
+
+    <Fact>
+    Public Sub VerifyReportsEachMismatchWithItsMessage()
+        Using t As New TryOut
+            Assert.True(UpgradeSupport.MyGGUISale.Init())
+            Assert.True(GSL.GetSCashStateFromFile(ShiftFile(t, "20261214/1-0202")))
+            Assert.True(Record("CASH-00000-02-2").VerifySCashStateFromSCashStateControl())
+            ' Each change makes one check fail; a closed live shift is compared on its status.
+            Dim changes As New List(Of Action(Of GSCashStateControl)) From {
+                Sub(cs) cs.InternalRef.Value = "OTHER", Sub(cs) cs.NumFirstTicket = 1, Sub(cs) cs.NumLastTicket = 99,
+                Sub(cs) GSL.SCashState.Status = GSale.GDeclaration.ECashStateStatus.SCSClosed, Sub(cs) cs.TurnOver.Value = 49}
+            For code As Integer = 0 To 4
+                Assert.True(GSL.GetSCashStateFromFile(ShiftFile(t, "20261214/1-0202")))
+                Dim cs As GSCashStateControl = Record("CASH-00000-02-2")
+                changes(code)(cs)
+                Assert.False(cs.VerifySCashStateFromSCashStateControl())
+                Assert.Equal(GGlobal.MMessage.FindMessage(0, code), New GBGlobal().GB.Error.message.Message)
+            Next
+            UpgradeSupport.MyGGUISale.Disconnect()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AddUpdateAndUpdateStatusWriteTheRowAndTheSupervisionFile()
+        Using t As New TryOut
+            Assert.True(UpgradeSupport.MyGGUISale.Init())
+            Dim file As String = ShiftFile(t, "20261216/1-0107")
+            Assert.True(GMDBDAO.CreateDatabase(file, IO.File.ReadAllText(AppDomain.CurrentDomain.BaseDirectory & "/Schema/Shift.sql") &
+                "INSERT INTO SCashState VALUES ('1','ADM-00000-01-7','ADM','01','00000',7,1,3,'2026-12-16','2026-12-16 08:00:00',NULL,1,'');" &
+                "INSERT INTO SOperation VALUES (1,'1','EUR',12.5,NULL);"))
+            Assert.True(GSL.GetSCashStateFromFile(file))
+            Dim cs As New GSCashStateControl
+            Assert.True(cs.AddNew(True))
+            Assert.Equal(12.5, Record("ADM-00000-01-7").TurnOver.Value)
+            Dim superv As New GConfig
+            superv.Init(New GBGlobal().GB.GPath & "/Supervision/ADM-00000-01-7.txt")
+            Dim turnover As Double
+            Assert.True(superv.ReadDouble("General", "Turnover", 0, turnover))
+            Assert.Equal(12.5, turnover)
+            GSL.SCashState.NumLastTicket = 9
+            Assert.True(cs.Update(True))
+            Assert.Equal(9, Record("ADM-00000-01-7").NumLastTicket)
+            cs.Status = GSale.GDeclaration.ECashStateStatus.OnAccount
+            Assert.True(cs.UpdateStatus(True))
+            Assert.Equal(GSale.GDeclaration.ECashStateStatus.OnAccount, Record("ADM-00000-01-7").Status)
+            Dim status As String = Nothing
+            Assert.True(superv.ReadString("General", "Status", "", status, False))
+            Assert.Equal(CStr(CInt(GSale.GDeclaration.ECashStateStatus.OnAccount)), status)
+            Dim nextTicket As Integer
+            Assert.True(GSCashStateControl.FindNumFirstTicket(New GBString("1"), New GBString("ADM"), New GBString("00000"), New GBString("01"), nextTicket))
+            Assert.Equal(10, nextTicket)
+            Assert.False(GSCashStateControl.FindNumFirstTicket(New GBString("1"), New GBString("NOBODY"), New GBString("00000"), New GBString("01"), nextTicket))
+            Assert.Equal(1, nextTicket)
+            UpgradeSupport.MyGGUISale.Disconnect()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CurrentShiftIsFoundWhenOneIsOpenAndRefusedWhenTwoAre()
+        Using t As New TryOut
+            Assert.True(UpgradeSupport.MyGGUISale.Init())
+            Dim current As GSCashStateControl = Nothing
+            Dim args = {New GBString("1"), New GBString("CASH"), New GBString("02"), New GBString("00000")}
+            Assert.True(GSCashStateControl.FindCurrentSCashStateControl(args(0), args(1), args(2), args(3), current))
+            Assert.Equal("CASH-00000-02-3", current.InternalRef.Value)
+            Assert.True(GSCashStateControl.FindCurrentSCashStateControl(args(0), New GBString("NOBODY"), args(2), args(3), current))
+            Assert.Null(current)
+            Using db As New GMDBDAO
+                Assert.True(db.Init(New GBGlobal().GB.GPath & "/DB/GGUISale.mdb", False))
+                Assert.True(db.Execute("INSERT INTO SCashStateControl (CompanyCode, InternalRef, UserCode, CashDeskCode, CashDeskModelCode, Status, TurnOver) VALUES ('1','CASH-00000-02-9','CASH','02','00000',1,0)"))
+            End Using
+            Assert.False(GSCashStateControl.FindCurrentSCashStateControl(args(0), args(1), args(2), args(3), current))
+            Assert.Equal(GGlobal.MMessage.FindMessage(0, 5), New GBGlobal().GB.Error.message.Message)
+            Assert.Equal(2, GSCashStateControl.FindPendingShifts(False))
+            Assert.Equal(0, GSCashStateControl.FindPendingShifts(True))
+            UpgradeSupport.MyGGUISale.Disconnect()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ShiftControlListFlagsMissingNotConformableAndDamagedShifts()
+        Using t As New TryOut
+            t.ShowMainWindow("1", "CASH", "cash123")
+            Using f As New frmControlSale
+                f.Show()
+                f.chkSelAll.Checked = True
+                f.cmdList.PerformClick()
+                Dim flags As New Dictionary(Of String, String)
+                For Each row As DataGridViewRow In f.List.Rows
+                    flags(CStr(row.Cells(8).Value)) = String.Join(",", row.Cells(5).Value, row.Cells(10).Value, row.Cells(11).Value, row.Cells(12).Value)
+                Next
+                Assert.Equal("2,False,True,False", flags("CASH-00000-02-1"))
+                Assert.Equal("3,False,False,False", flags("CASH-00000-02-2"))
+                Assert.Equal("1,False,False,False", flags("CASH-00000-02-3"))
+                Assert.Equal("2,False,False,True", flags("CASH-00000-02-4"))
+                Assert.Equal("2,True,False,False", flags("CASH-00000-02-5"))
+                f.chkSelAll.Checked = False
+                f.chkSelStop.Checked = True
+                f.chkSelTrans.Checked = False
+                f.cmdList.PerformClick()
+                Assert.Equal(1, f.List.RowCount)
+            End Using
+        End Using
+    End Sub
+
+End Class

@@ -199,9 +199,9 @@ Namespace GAdmin
         ''' </summary>
         Public Function UnLockCashState(ByVal companyCode As GBString, ByVal fromDate As GBDate) As Boolean
             Dim account As GMDBDAO = New GAccount.GAGlobal().GA.Database
-            If account.Base Is Nothing OrElse Not account.Execute("DELETE FROM CashState WHERE CompanyCode=@p0 AND AccountingDate>=@p1", companyCode.Value, fromDate.Value.Date) Then Return False
+            If account.Base Is Nothing OrElse Not account.Execute("DELETE FROM CashState WHERE CompanyCode=@p0 AND date(AccountingDate)>=date(@p1)", companyCode.Value, fromDate.Value) Then Return False
             Using records As New GMDBDAO
-                Return records.Init(New GBGlobal().GB.GPath & "\DB\GGUISale.mdb", False) AndAlso records.Execute("UPDATE SCashStateControl SET Status=Status & ~@p2 WHERE CompanyCode=@p0 AND AccountingDate>=@p1", companyCode.Value, fromDate.Value.Date, CInt(GSale.GDeclaration.ECashStateStatus.OnAccount))
+                Return records.Init(New GBGlobal().GB.GPath & "\DB\GGUISale.mdb", False) AndAlso records.Execute("UPDATE SCashStateControl SET Status=Status & ~@p2 WHERE CompanyCode=@p0 AND date(AccountingDate)>=date(@p1)", companyCode.Value, fromDate.Value, CInt(GSale.GDeclaration.ECashStateStatus.OnAccount))
             End Using
         End Function
 
@@ -262,12 +262,12 @@ Namespace GAdmin
             If _db IsNot Nothing Then _db.Dispose()
         End Sub
 
-        ''' <summary>The control state of a shift status: not stopped, not transmitted, not accounted, or conformable.</summary>
+        ''' <summary>The control state of a shift status: on account (conformable), not stopped, not transmitted or not accounted.</summary>
         Public Shared Function ControlStateOf(ByVal status As Integer) As GDeclaration.EControlCashStateStatus
+            If (status And GSale.GDeclaration.ECashStateStatus.OnAccount) <> 0 Then Return GDeclaration.EControlCashStateStatus.Conformable
             If (status And GSale.GDeclaration.ECashStateStatus.SCSOpen) <> 0 Then Return GDeclaration.EControlCashStateStatus.NonStopped
             If (status And GSale.GDeclaration.ECashStateStatus.SCSTransmitted) = 0 Then Return GDeclaration.EControlCashStateStatus.NonTransmitted
-            If (status And GSale.GDeclaration.ECashStateStatus.OnAccount) = 0 Then Return GDeclaration.EControlCashStateStatus.NonAccounted
-            Return GDeclaration.EControlCashStateStatus.Conformable
+            Return GDeclaration.EControlCashStateStatus.NonAccounted
         End Function
 
         Private Shared ReadOnly Columns As String() = {"CompanyCode", "InternalRef", "UserCode", "CashDeskCode", "CashDeskModelCode", "CreationDate", "PositionNumber", "AccountingDate", "NumFirstTicket", "NumLastTicket", "Status", "TurnOver"}

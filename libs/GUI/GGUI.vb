@@ -186,7 +186,7 @@ Namespace GUI
         End Function
 
         Public Shared Function Question(ByVal msg As String, ByVal title As String, ByVal style As MsgBoxStyle) As MsgBoxResult
-            Return MsgBox(msg, style Or MsgBoxStyle.Question, title)
+            Return MsgBox(msg, style Or MsgBoxStyle.YesNo Or MsgBoxStyle.Question, title)
         End Function
 
         Public Shared Sub Information(ByVal msg As String, ByVal title As String)

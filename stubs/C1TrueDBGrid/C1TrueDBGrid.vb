@@ -67,7 +67,10 @@ Namespace C1.Win.C1TrueDBGrid
             End Get
             Set(ByVal value As String)
                 _caption = value
-                If Index < Grid.ColumnCount Then CType(Grid, DataGridView).Columns(Index).HeaderText = value
+                If Index < Grid.ColumnCount Then
+                    CType(Grid, DataGridView).Columns(Index).HeaderText = value
+                    CType(Grid, DataGridView).Columns(Index).Visible = Grid.Splits(0).DisplayColumns(Index).Visible AndAlso value <> ""
+                End If
             End Set
         End Property
         Public Property DataField As String = ""
@@ -242,7 +245,9 @@ Namespace C1.Win.C1TrueDBGrid
                 c.SortMode = DataGridViewColumnSortMode.Programmatic
                 If i < Columns.Count AndAlso Columns(i).Caption <> "" Then c.HeaderText = Columns(i).Caption
                 Dim dc As C1DisplayColumn = split.DisplayColumns(i)
-                c.Visible = dc.Visible
+                ' The lost PropBag hid the data-only columns: those the code gives no caption.
+                c.Visible = dc.Visible AndAlso i < Columns.Count AndAlso Columns(i).Caption <> ""
+
                 If dc.Width > 0 Then c.Width = dc.Width
                 c.Resizable = If(dc.AllowSizing, DataGridViewTriState.True, DataGridViewTriState.False)
             Next
@@ -274,8 +279,11 @@ Namespace C1.Win.C1TrueDBGrid
             MyBase.OnCellFormatting(e)
             If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Exit Sub
             If e.ColumnIndex < Columns.Count AndAlso Columns(e.ColumnIndex).ValueItems.Translate Then
-                e.Value = Columns(e.ColumnIndex).ValueItems.Lookup(e.Value)
-                e.FormattingApplied = True
+                Dim shown As Object = Columns(e.ColumnIndex).ValueItems.Lookup(e.Value)
+                If shown IsNot e.Value Then
+                    e.Value = CStr(shown)
+                    e.FormattingApplied = True
+                End If
             End If
             If FetchRowStyles Then
                 Dim rowArgs As New FetchRowStyleEventArgs With {.Row = e.RowIndex}
@@ -371,7 +379,8 @@ Namespace C1.Win.C1TrueDBGrid.BaseGrid
                 Return RowTemplate.Height
             End Get
             Set(ByVal value As Integer)
-                RowTemplate.Height = Math.Max(value, 3)
+                ' The grid draws no text in a row lower than its font needs.
+                RowTemplate.Height = Math.Max(value, Font.Height + 6)
             End Set
         End Property
 

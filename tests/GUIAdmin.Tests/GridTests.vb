@@ -9,7 +9,7 @@ Public Class GridTests
         Using f As New Form, grid As New C1TrueDBGrid
             f.Controls.Add(grid)
             grid.Columns(0).Caption = "Code"
-            grid.Columns(1).ValueItems.Translate = True
+            grid.Columns(1).Caption = "State"
             grid.Columns(1).ValueItems.Values.Add(New ValueItem With {.Value = "1", .DisplayValue = "Open"})
             grid.Splits(0).DisplayColumns(2).Visible = False
             Dim x As New GUI.GXArray
@@ -39,6 +39,7 @@ Public Class GridTests
         Using f As New Form, grid As New C1TrueDBGrid
             f.Controls.Add(grid)
             Dim changes As Integer
+            grid.Columns(0).Caption = "Name"
             AddHandler grid.RowColChange, Sub(s, e) changes += 1
             Dim x As New GUI.GXArray
             x.ReDim(0, 2, 0, 1)

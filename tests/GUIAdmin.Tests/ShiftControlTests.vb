@@ -116,6 +116,13 @@ Public Class ShiftControlTests
                 Assert.Equal("1,False,False,False", flags("CASH-00000-02-3"))
                 Assert.Equal("2,False,False,True", flags("CASH-00000-02-4"))
                 Assert.Equal("2,True,False,False", flags("CASH-00000-02-5"))
+                Assert.True(UpgradeSupport.MyGGUISale.Init())
+                Dim missing As GSCashStateControl = Record("CASH-00000-02-5")
+                missing.Status = GSale.GDeclaration.ECashStateStatus.OnAccount
+                Assert.True(missing.UpdateStatus(True))
+                Assert.True(New GAdmin.GAdminGlobal().GADM.ControlSale.InitControlSale(New GBString("1"), New GBString("02"), False))
+                f.cmdList.PerformClick()
+                Assert.Equal("4", f.List.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(8).Value) = "CASH-00000-02-5").Cells(5).Value)
                 f.chkSelAll.Checked = False
                 f.chkSelStop.Checked = True
                 f.chkSelTrans.Checked = False
@@ -125,4 +132,36 @@ Public Class ShiftControlTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub UnlockSaleRemovesTheAccountingFromTheDateOn()
+        Using t As New TryOut
+            Dim account As GMDBDAO = New GAccount.GAGlobal().GA.Database
+            Assert.True(account.Execute("INSERT INTO CashState (CompanyCode, InternalRef, AccountingDate) VALUES ('1','A','2026-12-13'),('1','B','2026-12-14'),('2','C','2026-12-14')"))
+            Assert.True(UpgradeSupport.MyGGUISale.Init())
+            For Each ref As String In {"CASH-00000-02-4", "CASH-00000-02-1"}
+                Dim cs As GSCashStateControl = Record(ref)
+                cs.Status = cs.Status Or GSale.GDeclaration.ECashStateStatus.OnAccount
+                Assert.True(cs.UpdateStatus(True))
+            Next
+            Assert.True(New GAdmin.GAdminGlobal().GADM.UnLockCashState(New GBString("1"), New GBDate(#2026-12-14#)))
+            Assert.Equal({"A", "C"}, account.Read("SELECT InternalRef FROM CashState ORDER BY InternalRef").Rows())
+            Assert.Equal(GSale.GDeclaration.ECashStateStatus.OnAccount, Record("CASH-00000-02-4").Status)
+            Assert.Equal(GSale.GDeclaration.ECashStateStatus.SCSClosed, Record("CASH-00000-02-1").Status)
+            UpgradeSupport.MyGGUISale.Disconnect()
+        End Using
+    End Sub
+
 End Class
+
+Friend Module RecordsetValues
+    ''' <summary>The first column of every row.</summary>
+    <Runtime.CompilerServices.Extension>
+    Public Function Rows(ByVal rs As DAO.Recordset) As String()
+        Dim values As New List(Of String)
+        While Not rs.EOF
+            values.Add(CStr(rs.Fields(0).Value))
+            rs.MoveNext()
+        End While
+        Return values.ToArray()
+    End Function
+End Module

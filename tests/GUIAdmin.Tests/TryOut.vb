@@ -62,7 +62,7 @@ Public Class TryOut
             _mainWindow.ExitWithoutMsg = True
             _mainWindow.Close()
         End If
-        Call New GData.GDGlobal().GD.DisconnectDB()
+        Call New GAdmin.GAdminGlobal().GADM.DisconnectAll()
         Dim admin As GMDBDAO = New GAdmin.GAdminGlobal().GADM.Database
         If admin IsNot Nothing Then admin.Dispose()
         Directory.Delete(Root, True)

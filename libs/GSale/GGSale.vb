@@ -15,14 +15,14 @@ Namespace GSale
     End Class
 
     Public Class GDeclaration
-        ''' <summary>Bit flags of a shift's status.</summary>
+        ''' <summary>Bit flags of a shift's status, as the supervision files show them too.</summary>
         <Flags>
         Public Enum ECashStateStatus
-            SCSClosed = 0
             SCSOpen = &H1
-            SCSPictureMade = &H2
+            SCSClosed = &H2
             SCSTransmitted = &H4
             OnAccount = &H8
+            SCSPictureMade = &H10
         End Enum
     End Class
 
@@ -115,7 +115,7 @@ Namespace GSale
 
         ''' <summary>Stops (closes) the connected shift.</summary>
         Public Function StopCashDesk(ByVal creationDate As GBDate, ByVal flag As Boolean) As Boolean
-            SCashState.Status = SCashState.Status And Not GDeclaration.ECashStateStatus.SCSOpen
+            SCashState.Status = (SCashState.Status And Not GDeclaration.ECashStateStatus.SCSOpen) Or GDeclaration.ECashStateStatus.SCSClosed
             Return _shift.Execute("UPDATE SCashState SET Status=@p0, ClosingDate=@p1 WHERE InternalRef=@p2", CInt(SCashState.Status), Now, SCashState.InternalRef.Value)
         End Function
 

@@ -145,7 +145,7 @@ Public Class ShiftControlTests
             Next
             Assert.True(New GAdmin.GAdminGlobal().GADM.UnLockCashState(New GBString("1"), New GBDate(#2026-12-14#)))
             Assert.Equal({"A", "C"}, account.Read("SELECT InternalRef FROM CashState ORDER BY InternalRef").Rows())
-            Assert.Equal(GSale.GDeclaration.ECashStateStatus.OnAccount, Record("CASH-00000-02-4").Status)
+            Assert.Equal(GSale.GDeclaration.ECashStateStatus.SCSClosed Or GSale.GDeclaration.ECashStateStatus.OnAccount, Record("CASH-00000-02-4").Status)
             Assert.Equal(GSale.GDeclaration.ECashStateStatus.SCSClosed, Record("CASH-00000-02-1").Status)
             UpgradeSupport.MyGGUISale.Disconnect()
         End Using

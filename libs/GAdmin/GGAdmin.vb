@@ -205,8 +205,13 @@ Namespace GAdmin
             End Using
         End Function
 
+        ''' <summary>Checks a supervision file of this desk: its accounting date must lie in the season.</summary>
         Public Function CheckSCashState(ByVal companyCode As GBString, ByVal cashState As GConfig) As Boolean
-            Throw New NotImplementedException()
+            Dim accountingDate As Date
+            If Not cashState.ReadDate("General", "AccountingDate", accountingDate) Then Return False
+            Dim period As GDConfig = New GDGlobal().GD.GDConfig
+            If accountingDate.Date >= period.StartDate.Value.Date AndAlso accountingDate.Date <= period.EndDate.Value.Date Then Return True
+            Return Fail("The accounting date " & accountingDate.ToShortDateString() & " of " & cashState.FileName & " is outside the season.", "CheckSCashState")
         End Function
 
         Public Sub ShowDBCreate()

@@ -160,8 +160,22 @@ Namespace GData
             Throw New NotImplementedException()
         End Function
 
+        ''' <summary>The company's cash desks that match a condition, by code.</summary>
+        Friend Function FindCashDesks(ByVal condition As String, ByVal ParamArray values() As Object) As GCollectionGCashDesk
+            Dim result As New GCollectionGCashDesk
+            Dim rs As DAO.Recordset = _db.Read("SELECT * FROM CashDesk WHERE " & condition & " ORDER BY Code", values)
+            While rs IsNot Nothing AndAlso Not rs.EOF
+                Dim desk As New GCashDesk
+                desk.Load(rs)
+                result.Add(desk)
+                rs.MoveNext()
+            End While
+            Return result
+        End Function
+
         Public Function GetAllCashDesks(ByVal companyCode As GBString, ByRef desks As GCollectionGCashDesk) As Boolean
-            Throw New NotImplementedException()
+            desks = FindCashDesks("CompanyCode=@p0", companyCode.Value)
+            Return True
         End Function
 
         Public Function FindCentral(ByVal companyCode As GBString, ByVal cashDesk As GCashDesk) As Boolean
@@ -180,8 +194,11 @@ Namespace GData
         Public Property SymbolFirst As New GBBoolean
         Public Property CFormat As New GBString
 
+        ''' <summary>An amount in this currency's format, with its symbol before or after, spaced or not.</summary>
         Public Function FormatCurr(ByVal amount As Object) As String
-            Throw New NotImplementedException()
+            Dim number As String = Format(CDbl(amount), If(CFormat.Value = "", "#,##0.00", CFormat.Value))
+            Dim blank As String = If(WithBlank.Value, " ", "")
+            Return If(SymbolFirst.Value, CodeAlpha.Value & blank & number, number & blank & CodeAlpha.Value)
         End Function
     End Class
 
@@ -282,12 +299,15 @@ Namespace GData
             Throw New NotImplementedException()
         End Function
 
+        ''' <summary>The desk this one sends its data to (CashDesk.MasterCode); False for a main desk.</summary>
         Public Function FindMaster(ByRef master As GCashDesk, ByVal direction As GDeclaration.ETransmissionDirection) As Boolean
-            Throw New NotImplementedException()
+            Return _masterCode <> "" AndAlso New GDGlobal().GD.FindCashDesk(CompanyCode, New GBString(_masterCode), master)
         End Function
 
+        ''' <summary>The desks whose master is this one.</summary>
         Public Function FindSlaves(ByVal direction As GDeclaration.ETransmissionDirection, ByRef slaves As GCollectionGCashDesk) As Boolean
-            Throw New NotImplementedException()
+            slaves = New GDGlobal().GD.FindCashDesks("CompanyCode=@p0 AND MasterCode=@p1", CompanyCode.Value, Code.Value)
+            Return True
         End Function
     End Class
 

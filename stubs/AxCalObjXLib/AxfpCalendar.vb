@@ -1,5 +1,6 @@
 ' Stand-in for the calendar ActiveX control (AxCalObjXLib / CalObjXLib), which can't be had here:
-' a Windows Forms MonthCalendar with the members and events that mdiSupervCalendar uses.
+' a month grid of Windows Forms labels (Mono's MonthCalendar draws no day numbers here) with the
+' members and events that mdiSupervCalendar uses.
 Imports System.ComponentModel
 
 Namespace CalObjXLib
@@ -48,8 +49,8 @@ Namespace AxCalObjXLib
     End Class
 
     ''' <summary>
-    ''' A month calendar with a text and a colour per day: the days that have a text are shown in
-    ''' bold and listed under the calendar with their text, in their colour.
+    ''' A month calendar drawn as a grid of day cells, each with its number, its text and its colour;
+    ''' a click selects a day, the arrows change the month.
     ''' </summary>
     Public Class AxfpCalendar
         Inherits UserControl
@@ -58,13 +59,16 @@ Namespace AxCalObjXLib
         Public Event Change(ByVal sender As Object, ByVal e As _DfpCalendarEvents_ChangeEvent)
         Public Event DblClick(ByVal sender As Object, ByVal e As _DfpCalendarEvents_DblClickEvent)
 
-        Private ReadOnly _calendar As New MonthCalendar With {.MaxSelectionCount = 1, .Dock = DockStyle.Top, .ShowToday = False}
-        Private ReadOnly _days As New ListView With {.Dock = DockStyle.Fill, .View = View.Details, .FullRowSelect = True, .HeaderStyle = ColumnHeaderStyle.Nonclickable}
+        Private ReadOnly _title As New Label With {.Dock = DockStyle.Fill, .TextAlign = ContentAlignment.MiddleCenter, .Font = New Font(FontFamily.GenericSansSerif, 10, FontStyle.Bold)}
+        Private ReadOnly _grid As New TableLayoutPanel With {.Dock = DockStyle.Fill, .ColumnCount = 7, .RowCount = 7, .CellBorderStyle = TableLayoutPanelCellBorderStyle.Single, .BackColor = Color.White}
+        Private ReadOnly _cells(41) As Label
         Private ReadOnly _texts As New Dictionary(Of Date, String)
         Private ReadOnly _colors As New Dictionary(Of Date, Color)
         Private ReadOnly _monthNames As New Dictionary(Of Short, String)
         Private ReadOnly _dayNames As New Dictionary(Of Short, String)
-        Private _shown As Date
+        Private _selected As Date = Today
+        Private _min As Date = Date.MinValue
+        Private _max As Date = Date.MaxValue
 
         Public Property OcxState As AxHost.State
         Public Property Element As CalObjXLib.ElementConstants
@@ -77,57 +81,80 @@ Namespace AxCalObjXLib
         Public Property DisplayFormat As CalObjXLib.FormatConstants
 
         Public Sub New()
-            _days.Columns.Add("", 400)
-            Controls.Add(_days)
-            Controls.Add(_calendar)
-            _shown = _calendar.SelectionStart
-            AddHandler _calendar.DateChanged, AddressOf OnDateChanged
-            AddHandler _calendar.DoubleClick, Sub(s, e) RaiseEvent DblClick(Me, New _DfpCalendarEvents_DblClickEvent)
-            AddHandler _days.DoubleClick, Sub(s, e) RaiseEvent DblClick(Me, New _DfpCalendarEvents_DblClickEvent)
+            Dim header As New TableLayoutPanel With {.Dock = DockStyle.Top, .Height = 30, .ColumnCount = 3}
+            header.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 40))
+            header.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 100))
+            header.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 40))
+            Dim previous As New Button With {.Text = "<", .Dock = DockStyle.Fill}
+            Dim [next] As New Button With {.Text = ">", .Dock = DockStyle.Fill}
+            AddHandler previous.Click, Sub(s, e) Selected = _selected.AddMonths(-1)
+            AddHandler [next].Click, Sub(s, e) Selected = _selected.AddMonths(1)
+            header.Controls.Add(previous, 0, 0)
+            header.Controls.Add(_title, 1, 0)
+            header.Controls.Add([next], 2, 0)
+            For c As Integer = 0 To 6
+                _grid.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 100 / 7))
+                _grid.Controls.Add(New Label With {.Dock = DockStyle.Fill, .TextAlign = ContentAlignment.MiddleCenter}, c, 0)
+            Next
+            _grid.RowStyles.Add(New RowStyle(SizeType.Absolute, 20))
+            For r As Integer = 1 To 6
+                _grid.RowStyles.Add(New RowStyle(SizeType.Percent, 100 / 6))
+            Next
+            For i As Integer = 0 To 41
+                Dim cell As New Label With {.Dock = DockStyle.Fill, .TextAlign = ContentAlignment.TopLeft, .Margin = New Padding(0)}
+                AddHandler cell.Click, AddressOf CellClick
+                AddHandler cell.DoubleClick, Sub(s, e) RaiseEvent DblClick(Me, New _DfpCalendarEvents_DblClickEvent)
+                _cells(i) = cell
+                _grid.Controls.Add(cell, i Mod 7, 1 + i \ 7)
+            Next
+            Controls.Add(_grid)
+            Controls.Add(header)
+            ShowMonth()
         End Sub
 
-        Private Sub OnDateChanged(ByVal sender As Object, ByVal e As DateRangeEventArgs)
-            Dim previous As Date = _shown
-            _shown = e.Start
-            RaiseEvent Change(Me, New _DfpCalendarEvents_ChangeEvent With {.oldMonth = CShort(previous.Month), .oldYear = CShort(previous.Year), .newMonth = CShort(_shown.Month), .newYear = CShort(_shown.Year), .newDay = CShort(_shown.Day)})
-            ShowDays()
+        Private Sub CellClick(ByVal sender As Object, ByVal e As EventArgs)
+            If TypeOf CType(sender, Label).Tag Is Date Then Selected = CDate(CType(sender, Label).Tag)
         End Sub
 
+        ''' <summary>The chosen day, kept between the first and the last day that can be chosen.</summary>
         Private Property Selected As Date
             Get
-                Return _calendar.SelectionStart.Date
+                Return _selected
             End Get
             Set(ByVal value As Date)
-                If value < _calendar.MinDate Then value = _calendar.MinDate
-                If value > _calendar.MaxDate Then value = _calendar.MaxDate
-                _calendar.SetDate(value)
+                If value < _min Then value = _min
+                If value > _max Then value = _max
+                Dim previous As Date = _selected
+                _selected = value.Date
+                ShowMonth()
+                RaiseEvent Change(Me, New _DfpCalendarEvents_ChangeEvent With {.oldMonth = CShort(previous.Month), .oldYear = CShort(previous.Year), .newMonth = CShort(_selected.Month), .newYear = CShort(_selected.Year), .newDay = CShort(_selected.Day)})
             End Set
         End Property
 
         Public Property Year As Short
             Get
-                Return CShort(Selected.Year)
+                Return CShort(_selected.Year)
             End Get
             Set(ByVal value As Short)
-                Selected = New Date(value, Selected.Month, Math.Min(Selected.Day, Date.DaysInMonth(value, Selected.Month)))
+                Selected = New Date(value, _selected.Month, Math.Min(_selected.Day, Date.DaysInMonth(value, _selected.Month)))
             End Set
         End Property
 
         Public Property Month As Short
             Get
-                Return CShort(Selected.Month)
+                Return CShort(_selected.Month)
             End Get
             Set(ByVal value As Short)
-                Selected = New Date(Selected.Year, value, Math.Min(Selected.Day, Date.DaysInMonth(Selected.Year, value)))
+                Selected = New Date(_selected.Year, value, Math.Min(_selected.Day, Date.DaysInMonth(_selected.Year, value)))
             End Set
         End Property
 
         Public Property Day As Short
             Get
-                Return CShort(Selected.Day)
+                Return CShort(_selected.Day)
             End Get
             Set(ByVal value As Short)
-                Selected = New Date(Selected.Year, Selected.Month, value)
+                Selected = New Date(_selected.Year, _selected.Month, value)
             End Set
         End Property
 
@@ -138,25 +165,27 @@ Namespace AxCalObjXLib
         ''' <summary>The first day that can be chosen, as yyyymmdd.</summary>
         Public Property DateMin As String
             Get
-                Return _calendar.MinDate.ToString("yyyyMMdd")
+                Return _min.ToString("yyyyMMdd")
             End Get
             Set(ByVal value As String)
-                _calendar.MinDate = ParseDay(value)
+                _min = ParseDay(value)
+                ShowMonth()
             End Set
         End Property
 
         Public Property DateMax As String
             Get
-                Return _calendar.MaxDate.ToString("yyyyMMdd")
+                Return _max.ToString("yyyyMMdd")
             End Get
             Set(ByVal value As String)
-                _calendar.MaxDate = ParseDay(value)
+                _max = ParseDay(value)
+                ShowMonth()
             End Set
         End Property
 
         Public Property CurrentDate As String
             Get
-                Return Selected.ToString("yyyyMMdd")
+                Return _selected.ToString("yyyyMMdd")
             End Get
             Set(ByVal value As String)
                 Selected = ParseDay(value)
@@ -166,7 +195,7 @@ Namespace AxCalObjXLib
         ''' <summary>The day that the Element* properties address: a day of the shown month, or the selected day.</summary>
         Private Function ElementDay(ByRef day As Date) As Boolean
             If Element = CalObjXLib.ElementConstants.ElementSelDate Then
-                day = Selected
+                day = _selected
                 Return True
             End If
             If Element <> CalObjXLib.ElementConstants.ElementDate OrElse ElementIndex < 1 OrElse ElementIndex > Date.DaysInMonth(Year, Month) Then Return False
@@ -183,7 +212,7 @@ Namespace AxCalObjXLib
                 Dim day As Date
                 If Not ElementDay(day) Then Exit Property
                 _texts(day) = value
-                ShowDays()
+                ShowMonth()
             End Set
         End Property
 
@@ -196,28 +225,43 @@ Namespace AxCalObjXLib
                 Dim day As Date
                 If ElementDay(day) Then
                     _colors(day) = value
-                    ShowDays()
+                    ShowMonth()
                 End If
             End Set
         End Property
 
         Public Sub set_LongMonthName(ByVal index As Short, ByVal name As String)
             _monthNames(index) = name
+            ShowMonth()
         End Sub
 
         Public Sub set_LongDayName(ByVal index As Short, ByVal name As String)
             _dayNames(index) = name
+            ShowMonth()
         End Sub
 
-        ''' <summary>Bolds the days of the shown month that have a text and lists them with it.</summary>
-        Private Sub ShowDays()
-            Dim days As Date() = _texts.Where(Function(p) p.Key.Year = Year AndAlso p.Key.Month = Month AndAlso p.Value.Trim() <> "").Select(Function(p) p.Key).OrderBy(Function(d) d).ToArray()
-            _calendar.BoldedDates = days
-            _days.Columns(0).Text = If(_monthNames.ContainsKey(Month), _monthNames(Month), "") & " " & Year
-            _days.Items.Clear()
-            For Each d As Date In days
-                Dim dayName As String = If(_dayNames.ContainsKey(CShort(d.DayOfWeek + 1)), _dayNames(CShort(d.DayOfWeek + 1)) & " ", "")
-                _days.Items.Add(New ListViewItem(dayName & d.Day & ": " & _texts(d).Replace(vbCrLf, " ").Replace(vbLf, " ").Trim()) With {.ForeColor = If(_colors.ContainsKey(d), _colors(d), ForeColor)})
+        ''' <summary>Lays the shown month out in the grid, weeks from Sunday.</summary>
+        Private Sub ShowMonth()
+            _title.Text = If(_monthNames.ContainsKey(CShort(_selected.Month)), _monthNames(CShort(_selected.Month)), _selected.ToString("MMMM")) & " " & _selected.Year
+            For c As Short = 0 To 6
+                _grid.GetControlFromPosition(c, 0).Text = If(_dayNames.ContainsKey(CShort(c + 1)), _dayNames(CShort(c + 1)), CType(c, DayOfWeek).ToString())
+            Next
+            Dim first As New Date(_selected.Year, _selected.Month, 1)
+            Dim start As Integer = first.DayOfWeek
+            For i As Integer = 0 To 41
+                Dim cell As Label = _cells(i)
+                Dim d As Date = first.AddDays(i - start)
+                If d.Month <> _selected.Month Then
+                    cell.Text = ""
+                    cell.Tag = Nothing
+                    cell.BackColor = Color.White
+                    Continue For
+                End If
+                cell.Tag = d
+                cell.Text = d.Day & If(_texts.ContainsKey(d), " " & _texts(d), "")
+                cell.Enabled = d >= _min AndAlso d <= _max
+                cell.ForeColor = If(_colors.ContainsKey(d), _colors(d), Color.Black)
+                cell.BackColor = If(d = _selected, Color.LightSteelBlue, Color.White)
             Next
         End Sub
 

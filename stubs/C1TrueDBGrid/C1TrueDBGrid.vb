@@ -374,15 +374,23 @@ Namespace C1.Win.C1TrueDBGrid.BaseGrid
             End Set
         End Property
 
+        Private _rowHeight As Integer
+
+        ''' <summary>The row height; never lower than the font needs, or the grid draws no text in the row.</summary>
         Public Property RowHeight As Integer
             Get
                 Return RowTemplate.Height
             End Get
             Set(ByVal value As Integer)
-                ' The grid draws no text in a row lower than its font needs.
-                RowTemplate.Height = Math.Max(value, Font.Height + 6)
+                _rowHeight = value
+                RowTemplate.Height = Math.Max(value, Font.Height + 10)
             End Set
         End Property
+
+        Protected Overrides Sub OnFontChanged(ByVal e As EventArgs)
+            MyBase.OnFontChanged(e)
+            RowHeight = _rowHeight
+        End Sub
 
         Public Shadows Property MultiSelect As MultiSelectEnum
             Get

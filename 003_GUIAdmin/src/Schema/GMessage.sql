@@ -74,3 +74,16 @@ INSERT INTO Message VALUES (12,1,'Not stopped'),(12,2,'Not transmitted'),(12,3,'
 INSERT INTO Message VALUES (13,0,'Shift control'),(13,1,'Printed on'),(13,3,'Yes'),(13,4,'No');
 -- 14: unlock sale
 INSERT INTO Message VALUES (14,0,'Unlock the sale'),(14,1,'Cancel'),(14,2,'Unlock the sale'),(14,3,'The sale has been unlocked from that date.'),(14,4,'OK'),(14,5,'From date');
+-- 15: supervision calendar
+INSERT INTO Message VALUES (15,0,'Supervision calendar'),(15,1,'OK'),(15,2,'Cancel'),(15,3,'shift(s)');
+-- 16: month and day names
+INSERT INTO Message VALUES (16,0,'January'),(16,1,'February'),(16,2,'March'),(16,3,'April'),(16,4,'May'),(16,5,'June'),(16,6,'July'),
+(16,7,'August'),(16,8,'September'),(16,9,'October'),(16,10,'November'),(16,11,'December'),(16,12,'Sunday'),(16,13,'Monday'),
+(16,14,'Tuesday'),(16,15,'Wednesday'),(16,16,'Thursday'),(16,17,'Friday'),(16,18,'Saturday');
+-- 17: supervision
+INSERT INTO Message VALUES (17,0,'Supervision'),(17,1,'Model'),(17,2,'Cash desk'),(17,3,'User'),(17,4,'Position'),(17,5,'Created'),
+(17,6,'Accounting date'),(17,7,'Open'),(17,8,'Stopped'),(17,9,'Transmitted'),(17,10,'Accounted'),(17,11,'Adjusted'),(17,12,'Turnover'),
+(17,13,'shift(s)'),(17,14,'Refresh interval'),(17,15,'Refresh every how many seconds?'),(17,16,'Refresh interval'),
+(17,17,'Enter a number of seconds.'),(17,18,'The interval must be greater than zero.'),(17,19,'&Settings'),(17,20,'Refresh &interval...'),
+(17,21,'&Refresh'),(17,22,'&On'),(17,23,'O&ff'),(17,24,'Supervision &report'),(17,25,'&Calendar'),(17,26,'&Quit'),(17,27,'Total turnover'),
+(17,28,'Open'),(17,29,'Stopped'),(17,30,'Transmitted'),(17,31,'Accounted'),(17,32,'Adjusted'),(17,33,'Refresh is on'),(17,34,'Refresh is off');

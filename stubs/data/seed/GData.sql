@@ -6,6 +6,7 @@ INSERT INTO Company VALUES ('1','Mountain Lifts',0),('2','Glacier Resort',1);
 INSERT INTO CompanyOption VALUES ('1','SCRMClientManagement');
 INSERT INTO CashDesk VALUES ('1','01','Central desk','0-CEN',1,1,'KEY-01',NULL,0,'00000',NULL),
 ('1','02','Ticket office','1-BIL',0,0,'KEY-02','01',0,'00000',NULL),
+('1','03','Presale','2-INT',0,0,'KEY-03',NULL,0,'00000',NULL),
 ('2','01','Central desk','0-CEN',1,0,'KEY-21',NULL,0,'00000',NULL);
 INSERT INTO Cashier VALUES ('1','ADM','Admin','Anna','adm123',1),('1','CASH','Smith','John','cash123',0),('2','CASH2','Doe','Jane','pw2',0);
 INSERT INTO CashierRight VALUES ('1','CASH','SCRMClientManagement');

@@ -67,10 +67,7 @@ Namespace C1.Win.C1TrueDBGrid
             End Get
             Set(ByVal value As String)
                 _caption = value
-                If Index < Grid.ColumnCount Then
-                    CType(Grid, DataGridView).Columns(Index).HeaderText = value
-                    CType(Grid, DataGridView).Columns(Index).Visible = Grid.Splits(0).DisplayColumns(Index).Visible AndAlso value <> ""
-                End If
+                Grid.ApplyColumns()
             End Set
         End Property
         Public Property DataField As String = ""
@@ -238,15 +235,19 @@ Namespace C1.Win.C1TrueDBGrid
         End Function
 
         ''' <summary>Applies the captions, widths and visibility of the C1 columns to the bound columns.</summary>
-        Private Sub ApplyColumns()
+        Friend Sub ApplyColumns()
             Dim split As Split = Splits(0)
+            ' The lost PropBag hid the data-only columns at the end: those after the last one the code captions.
+            Dim lastCaptioned As Integer = -1
+            For i As Integer = 0 To Columns.Count - 1
+                If Columns(i).Caption <> "" Then lastCaptioned = i
+            Next
             For i As Integer = 0 To ColumnCount - 1
                 Dim c As DataGridViewColumn = MyBase.Columns(i)
                 c.SortMode = DataGridViewColumnSortMode.Programmatic
                 If i < Columns.Count AndAlso Columns(i).Caption <> "" Then c.HeaderText = Columns(i).Caption
                 Dim dc As C1DisplayColumn = split.DisplayColumns(i)
-                ' The lost PropBag hid the data-only columns: those the code gives no caption.
-                c.Visible = dc.Visible AndAlso i < Columns.Count AndAlso Columns(i).Caption <> ""
+                c.Visible = dc.Visible AndAlso (lastCaptioned < 0 OrElse i <= lastCaptioned)
 
                 If dc.Width > 0 Then c.Width = dc.Width
                 c.Resizable = If(dc.AllowSizing, DataGridViewTriState.True, DataGridViewTriState.False)

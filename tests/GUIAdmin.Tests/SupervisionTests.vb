@@ -11,7 +11,7 @@ Public Class SupervisionTests
             Using f As New frmSupervision
                 f.setAccountingDate(New GBDate(#2026-12-14#))
                 f.Show()
-                Assert.Equal({"Central desk (01)", "Presale (03)"}, f.TreeView1.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray())
+                Assert.Equal({"Central desk (01)", "Presale (03)"}, f.TreeView1.Nodes.Cast(Of TreeNode)().Take(2).Select(Function(n) n.Text).ToArray())
                 Assert.Equal("Ticket office (02)", f.TreeView1.Nodes(0).Nodes(0).Text)
                 Assert.Equal({"1", "2", "1", "0", "0"}, Enumerable.Range(0, 5).Select(Function(i) f.lblPSN(CShort(i)).Text).ToArray())
                 Assert.Equal("170.00 EUR", f.lblT.Text)

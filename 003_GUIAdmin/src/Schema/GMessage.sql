@@ -87,3 +87,15 @@ INSERT INTO Message VALUES (17,0,'Supervision'),(17,1,'Model'),(17,2,'Cash desk'
 (17,17,'Enter a number of seconds.'),(17,18,'The interval must be greater than zero.'),(17,19,'&Settings'),(17,20,'Refresh &interval...'),
 (17,21,'&Refresh'),(17,22,'&On'),(17,23,'O&ff'),(17,24,'Supervision &report'),(17,25,'&Calendar'),(17,26,'&Quit'),(17,27,'Total turnover'),
 (17,28,'Open'),(17,29,'Stopped'),(17,30,'Transmitted'),(17,31,'Accounted'),(17,32,'Adjusted'),(17,33,'Refresh is on'),(17,34,'Refresh is off');
+-- 18: automat supervision
+INSERT INTO Message VALUES (18,0,'Supervision of the automats'),(18,1,'Automat'),(18,2,'Time'),(18,3,'State'),(18,4,'Feeder'),
+(18,5,'Receipt'),(18,6,'Last upload'),(18,7,'Force a pause'),(18,8,'End the pause'),(18,9,'End the pause of this automat?'),
+(18,10,'OK'),(18,11,'Out of paper'),(18,12,'Beep'),(18,13,'The automat cannot be reached.'),(18,14,'Read the log'),
+(18,15,'Last operations'),(18,16,'Paper nearly out');
+-- 19: automat states
+INSERT INTO Message VALUES (19,0,'Starting'),(19,1,'In service'),(19,2,'Pause'),(19,3,'Out of order'),(19,4,'Stopped'),
+(19,5,'Forced pause'),(19,6,'Entering pause'),(19,7,'Leaving pause');
+-- 20: feeder states
+INSERT INTO Message VALUES (20,0,'OK'),(20,1,'Empty'),(20,2,'Nearly empty');
+-- 21: pause reasons
+INSERT INTO Message VALUES (21,0,'Reason of the pause'),(21,1,'New reason');

@@ -10,3 +10,6 @@ INSERT INTO CashDesk VALUES ('1','01','Central desk','0-CEN',1,1,'KEY-01',NULL,0
 ('2','01','Central desk','0-CEN',1,0,'KEY-21',NULL,0,'00000',NULL);
 INSERT INTO Cashier VALUES ('1','ADM','Admin','Anna','adm123',1),('1','CASH','Smith','John','cash123',0),('2','CASH2','Doe','Jane','pw2',0);
 INSERT INTO CashierRight VALUES ('1','CASH','SCRMClientManagement');
+-- Self-service machines A1 (networked: its folder stands in for the machine's share), A2 and A3.
+INSERT INTO CashDesk VALUES ('1','A1','Machine at the lift','3-AUT',0,0,'KEY-A1',NULL,1,'00000',NULL),('1','A2','Machine at the car park','3-AUT',0,0,'KEY-A2',NULL,1,'00000',NULL),('1','A3','Machine at the shop','3-AUT',0,0,'KEY-A3',NULL,1,'00000',NULL);
+INSERT INTO TransmissionConfig VALUES ('1','A1',1,0,'@TRYOUT@/Machines/A1',NULL,NULL,NULL);

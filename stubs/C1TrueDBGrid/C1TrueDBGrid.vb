@@ -245,7 +245,7 @@ Namespace C1.Win.C1TrueDBGrid
             For i As Integer = 0 To ColumnCount - 1
                 Dim c As DataGridViewColumn = MyBase.Columns(i)
                 c.SortMode = DataGridViewColumnSortMode.Programmatic
-                If i < Columns.Count AndAlso Columns(i).Caption <> "" Then c.HeaderText = Columns(i).Caption
+                If lastCaptioned >= 0 AndAlso i < Columns.Count Then c.HeaderText = Columns(i).Caption
                 Dim dc As C1DisplayColumn = split.DisplayColumns(i)
                 c.Visible = dc.Visible AndAlso (lastCaptioned < 0 OrElse i <= lastCaptioned)
 

@@ -26,7 +26,7 @@ Friend Class frmDAOConsult
 	
 	Private strConnection As String
 	Private MyDataTable As New DataTable
-	Private OleDbAdapt As System.Data.OleDb.OleDbDataAdapter
+	Private OleDbAdapt As JetOleDb.OleDbDataAdapter
 	
 	Private Sub loadMessage()
 		Dim BasicFile As New GBasic.GBasicFile
@@ -53,7 +53,7 @@ Friend Class frmDAOConsult
 		
 		' The builder generates insert, update and delete commands from the select when Update
 		' runs, and brackets quote column names with spaces or reserved words.
-		Dim builder As System.Data.OleDb.OleDbCommandBuilder = New OleDb.OleDbCommandBuilder(OleDbAdapt)
+		Dim builder As JetOleDb.OleDbCommandBuilder = New JetOleDb.OleDbCommandBuilder(OleDbAdapt)
 		builder.QuotePrefix = "["
 		builder.QuoteSuffix = "]"
 		Try
@@ -75,7 +75,7 @@ Friend Class frmDAOConsult
 		req = "SELECT * FROM [" & Replace(TableName, "]", "]]") & "]"
 		
 		' Creation de l'adaptateur
-		OleDbAdapt = New System.Data.OleDb.OleDbDataAdapter(req, strConnection)
+		OleDbAdapt = New JetOleDb.OleDbDataAdapter(req, strConnection)
 		
 		Try
 			OleDbAdapt.Fill(MyDataTable)

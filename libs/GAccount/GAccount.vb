@@ -25,7 +25,7 @@ Namespace GAccount
         End Sub
 
         Public Function GetDSN(ByVal companyCode As String) As GDsn Implements IDatabaseConfigurator.GetDSN
-            Throw New NotImplementedException()
+            Return GDsn.OfAccessFile(GMDBDAO.SeasonFile("GAccount"))
         End Function
 
         Private _db As GMDBDAO

@@ -234,9 +234,91 @@ Namespace GAdmin
             Throw New NotImplementedException()
         End Sub
 
+        ''' <summary>The database file name of each of the company's databases.</summary>
+        Public Shared ReadOnly DatabaseFiles As New Dictionary(Of GBasic.GDeclaration.EDatabaseDescriptor, String) From {
+            {GBasic.GDeclaration.EDatabaseDescriptor.GDTA_DB, "GDta"}, {GBasic.GDeclaration.EDatabaseDescriptor.GSTOCK_DB, "GStock"},
+            {GBasic.GDeclaration.EDatabaseDescriptor.GGCLIENT_DB, "GGClient"}, {GBasic.GDeclaration.EDatabaseDescriptor.GSALE_DB, "GSale"},
+            {GBasic.GDeclaration.EDatabaseDescriptor.GRENT_DB, "GRent"}, {GBasic.GDeclaration.EDatabaseDescriptor.GACCOUNT_DB, "GAccount"},
+            {GBasic.GDeclaration.EDatabaseDescriptor.GINVOICING_DB, "GInvoicing"}}
+
+        ''' <summary>
+        ''' Creates a missing database of the season: a copy of the demo database (G7Path\ModelDB) in
+        ''' demo mode when there is one, else an empty one from the shipped schema.
+        ''' </summary>
+        Public Shared Function CreateDatabase(ByVal name As String, ByVal createMode As GBasic.GDeclaration.EDBCreateMode) As Boolean
+            Dim target As String = GMDBDAO.SeasonFile(name)
+            Dim demo As String = New GBGlobal().GB.G7Path & "\ModelDB\" & name & ".mdb"
+            If createMode = GBasic.GDeclaration.EDBCreateMode.DEMO_DB AndAlso IO.File.Exists(demo) Then
+                IO.File.Copy(demo, target)
+                Return True
+            End If
+            Return GMDBDAO.CreateDatabase(target, IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Schema", "Season", name & ".sql")))
+        End Function
+
+        ''' <summary>
+        ''' The configuration dialog of one database: where it is; create it when missing; move it (when
+        ''' allowed) and point its data source there; back it up to a folder and restore it from there.
+        ''' </summary>
         Public Sub ShowDBConfig(ByVal id As GBasic.GDeclaration.EDatabaseDescriptor, ByVal companyCode As GBString, ByVal configurator As IDatabaseConfigurator, ByVal createMode As GBasic.GDeclaration.EDBCreateMode, ByVal allowChangeAccessLocation As Boolean, ByVal label As String, ByVal backupLocation As GBString)
-            Throw New NotImplementedException()
+            Dim name As String = DatabaseFiles(id)
+            Using f As New Form With {.Text = label, .FormBorderStyle = FormBorderStyle.FixedDialog, .StartPosition = FormStartPosition.CenterScreen, .ClientSize = New Size(520, 130), .MinimizeBox = False, .MaximizeBox = False}
+                Dim location As New Label With {.Location = New Point(12, 12), .Size = New Size(496, 40)}
+                Dim buttons As New FlowLayoutPanel With {.Location = New Point(12, 70), .Size = New Size(496, 40)}
+                f.Controls.AddRange({location, buttons})
+                Dim Show = Sub()
+                               Dim dsn As GDsn = configurator.GetDSN(companyCode.Value)
+                               location.Text = If(dsn Is Nothing, "The database does not exist.", dsn.AccessDBQ)
+                           End Sub
+                Dim Add = Sub(text As String, enabled As Boolean, action As Func(Of Boolean))
+                              Dim b As New Button With {.Text = text, .AutoSize = True, .Enabled = enabled}
+                              AddHandler b.Click, Sub(s, e)
+                                                      If Not action() Then GUI.GErrorMessage.Display([Error], True)
+                                                      Show()
+                                                  End Sub
+                              buttons.Controls.Add(b)
+                          End Sub
+                Dim exists As Boolean = configurator.GetDSN(companyCode.Value) IsNot Nothing
+                Add(If(createMode = GBasic.GDeclaration.EDBCreateMode.DEMO_DB, "Create (demo)", "Create"), Not exists, Function() CreateDatabase(name, createMode))
+                Add("Change location...", exists AndAlso allowChangeAccessLocation, Function() MoveDatabase(companyCode, configurator, name))
+                Add("Back up...", exists, Function() CopyDatabase(configurator.GetDSN(companyCode.Value).AccessDBQ, backupLocation, True))
+                Add("Restore...", exists, Function() CopyDatabase(configurator.GetDSN(companyCode.Value).AccessDBQ, backupLocation, False))
+                Dim close As New Button With {.Text = "Close", .AutoSize = True, .DialogResult = DialogResult.Cancel}
+                buttons.Controls.Add(close)
+                f.CancelButton = close
+                Show()
+                f.ShowDialog()
+            End Using
         End Sub
+
+        ''' <summary>Moves the database to a chosen folder and registers its data source there.</summary>
+        Private Function MoveDatabase(ByVal companyCode As GBString, ByVal configurator As IDatabaseConfigurator, ByVal name As String) As Boolean
+            Dim current As String = configurator.GetDSN(companyCode.Value).AccessDBQ
+            Dim folder As String = GUI.GGUI.ShowFolders("Location of the database", IO.Path.GetDirectoryName(current))
+            If folder = "" Then Return True
+            Try
+                Dim target As String = IO.Path.Combine(folder, IO.Path.GetFileName(current))
+                If Not String.Equals(IO.Path.GetFullPath(target), IO.Path.GetFullPath(current)) Then IO.File.Copy(current, target, True)
+                Dim dsn As New GDsn
+                dsn.InitAccess(GGCLient.GGGCLient.DsnName(companyCode.Value), target)
+                Return dsn.AddNew(False)
+            Catch ex As Exception
+                Return Fail(ex.Message, "MoveDatabase")
+            End Try
+        End Function
+
+        ''' <summary>Copies the database into the backup folder (chosen, and kept), or back from it.</summary>
+        Private Shared Function CopyDatabase(ByVal database As String, ByVal backupLocation As GBString, ByVal backup As Boolean) As Boolean
+            Dim folder As String = GUI.GGUI.ShowFolders(If(backup, "Back up to", "Restore from"), backupLocation.Value)
+            If folder = "" Then Return True
+            backupLocation.Value = folder
+            Try
+                Dim copy As String = IO.Path.Combine(folder, IO.Path.GetFileName(database))
+                If backup Then IO.File.Copy(database, copy, True) Else IO.File.Copy(copy, database, True)
+                Return True
+            Catch ex As Exception
+                Return Fail(ex.Message, If(backup, "Backup", "Restore"))
+            End Try
+        End Function
     End Class
 
     ''' <summary>
@@ -428,19 +510,21 @@ Namespace GAdmin
         End Function
 
         Public Function ResetRentals() As Boolean
-            Throw New NotImplementedException()
+            Return GMDBDAO.ExecuteIn("GRent", "DELETE FROM Rental")
         End Function
 
         Public Function ResetAllClients() As Boolean
-            Throw New NotImplementedException()
+            Return ResetSalesClients() AndAlso GMDBDAO.ExecuteIn("GGClient", "DELETE FROM Client")
         End Function
 
+        ''' <summary>Deletes the clients' sales and keeps the clients.</summary>
         Public Function ResetSalesClients() As Boolean
-            Throw New NotImplementedException()
+            Return GMDBDAO.ExecuteIn("GGClient", "DELETE FROM ClientSale")
         End Function
 
+        ''' <summary>Deletes the sales of the desk, then all its sale data as InitSale does.</summary>
         Public Function ResetSale(ByVal companyCode As String, ByVal cashDeskCode As String) As Boolean
-            Throw New NotImplementedException()
+            Return GMDBDAO.ExecuteIn("GSale", "DELETE FROM Sale WHERE CompanyCode=@p0 AND CashDeskCode=@p1", companyCode, cashDeskCode) AndAlso InitSale(companyCode, cashDeskCode)
         End Function
     End Class
 

@@ -172,8 +172,23 @@ Namespace GBasic
             End Try
         End Function
 
+        ''' <summary>Zips the listed files, named relative to rootPath (by their file name when it is empty), replacing zipFile.</summary>
         Public Function ZIPFiles(ByVal rootPath As String, ByVal files As GCollectionString, ByVal zipFile As String, ByVal b1 As Boolean, ByVal b2 As Boolean, ByVal b3 As Boolean, ByVal s1 As String, ByVal s2 As String, ByVal factor As GDeclaration.EZipFactor, ByVal b4 As Boolean) As Boolean
-            Throw New NotImplementedException()
+            Try
+                If File.Exists(zipFile) Then File.Delete(zipFile)
+                Using zip As IO.Compression.ZipArchive = IO.Compression.ZipFile.Open(zipFile, IO.Compression.ZipArchiveMode.Create)
+                    For Each f As String In files
+                        Dim entry As String = If(rootPath = "", Path.GetFileName(f), f.Substring(rootPath.TrimEnd("\"c, "/"c).Length + 1))
+                        Using source As New FileStream(f, FileMode.Open, FileAccess.Read, FileShare.ReadWrite), target As Stream = zip.CreateEntry(entry.Replace("\", "/"), If(factor = GDeclaration.EZipFactor.EZipNoCompression, IO.Compression.CompressionLevel.NoCompression, IO.Compression.CompressionLevel.Optimal)).Open()
+                            source.CopyTo(target)
+                        End Using
+                    Next
+                End Using
+                Return True
+            Catch ex As Exception
+                _error.InitWithString(ex.Message, GDeclaration.EErrorLevel.ELError, "GGBasic", "ZIPFiles", zipFile, ex.GetType().Name, 0, "")
+                Return False
+            End Try
         End Function
 
         Public Function LastTicketProducedRead(ByRef value As Integer) As Boolean

@@ -78,6 +78,18 @@ Namespace GBasic
             End Try
         End Function
 
+        ''' <summary>The file of one of the active season's databases: GPath\DB\&lt;name&gt;.mdb.</summary>
+        Public Shared Function SeasonFile(ByVal name As String) As String
+            Return New GBGlobal().GB.GPath & "\DB\" & name & ".mdb"
+        End Function
+
+        ''' <summary>Runs one statement in one of the active season's databases.</summary>
+        Public Shared Function ExecuteIn(ByVal name As String, ByVal sql As String, ByVal ParamArray values() As Object) As Boolean
+            Using db As New GMDBDAO
+                Return db.Init(SeasonFile(name), False) AndAlso db.Execute(sql, values)
+            End Using
+        End Function
+
         ''' <summary>Creates an empty database file and runs a script of SQL statements in it.</summary>
         Public Shared Function CreateDatabase(ByVal fileName As String, ByVal script As String) As Boolean
             Try

@@ -156,8 +156,15 @@ Namespace GData
             Throw New NotImplementedException()
         End Sub
 
+        Private Shared ReadOnly DatabaseNames As New Dictionary(Of GBasic.GDeclaration.EDatabaseDescriptor, String) From {
+            {GBasic.GDeclaration.EDatabaseDescriptor.GDTA_DB, "DTA exchange"}, {GBasic.GDeclaration.EDatabaseDescriptor.GSTOCK_DB, "Stock"},
+            {GBasic.GDeclaration.EDatabaseDescriptor.GGCLIENT_DB, "Clients"}, {GBasic.GDeclaration.EDatabaseDescriptor.GSALE_DB, "Sale"},
+            {GBasic.GDeclaration.EDatabaseDescriptor.GRENT_DB, "Rental"}, {GBasic.GDeclaration.EDatabaseDescriptor.GACCOUNT_DB, "Accounting"},
+            {GBasic.GDeclaration.EDatabaseDescriptor.GINVOICING_DB, "Invoicing"}}
+
+        ''' <summary>The display name of one of the company's databases.</summary>
         Public Function FindMsgDatabaseDescriptor(ByVal id As GBasic.GDeclaration.EDatabaseDescriptor) As String
-            Throw New NotImplementedException()
+            Return DatabaseNames(id)
         End Function
 
         ''' <summary>The company's cash desks that match a condition, by code.</summary>

@@ -18,7 +18,7 @@ Namespace GGRental
         Implements IDatabaseConfigurator
 
         Public Function GetDSN(ByVal companyCode As String) As GDsn Implements IDatabaseConfigurator.GetDSN
-            Throw New NotImplementedException()
+            Return GDsn.OfAccessFile(GMDBDAO.SeasonFile("GRent"))
         End Function
     End Class
 

@@ -25,7 +25,7 @@ Namespace GInvoicing
         End Sub
 
         Public Function GetDSN(ByVal companyCode As String) As GDsn Implements IDatabaseConfigurator.GetDSN
-            Throw New NotImplementedException()
+            Return GDsn.OfAccessFile(GMDBDAO.SeasonFile("GInvoicing"))
         End Function
     End Class
 

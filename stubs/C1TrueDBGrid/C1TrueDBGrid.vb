@@ -206,10 +206,10 @@ Namespace C1.Win.C1TrueDBGrid
             _Columns = New C1DataColumnCollection(Me)
         End Sub
 
-        ''' <summary>The index of the current row, -1 when there is none.</summary>
+        ''' <summary>The index of the current row: the first row until one is chosen, -1 when there are none.</summary>
         Public Property Bookmark As Integer
             Get
-                Return If(CurrentCell Is Nothing, -1, CurrentCell.RowIndex)
+                Return If(CurrentCell Is Nothing, If(RowCount > 0, 0, -1), CurrentCell.RowIndex)
             End Get
             Set(ByVal value As Integer)
                 If value < 0 OrElse value >= RowCount Then Exit Property
@@ -265,9 +265,23 @@ Namespace C1.Win.C1TrueDBGrid
             MyBase.Refresh()
         End Sub
 
+        Private _binding As Boolean
+
+        ''' <summary>The data; binding it raises no RowColChange, the rows may not be filled yet.</summary>
+        Public Shadows Property DataSource As Object
+            Get
+                Return MyBase.DataSource
+            End Get
+            Set(ByVal value As Object)
+                _binding = True
+                MyBase.DataSource = value
+                _binding = False
+            End Set
+        End Property
+
         Protected Overrides Sub OnCurrentCellChanged(ByVal e As EventArgs)
             MyBase.OnCurrentCellChanged(e)
-            RaiseEvent RowColChange(Me, New RowColChangeEventArgs With {.LastRow = _lastRow})
+            If Not _binding Then RaiseEvent RowColChange(Me, New RowColChangeEventArgs With {.LastRow = _lastRow})
             _lastRow = Bookmark
         End Sub
 
@@ -387,6 +401,12 @@ Namespace C1.Win.C1TrueDBGrid.BaseGrid
                 RowTemplate.Height = Math.Max(value, Font.Height + 10)
             End Set
         End Property
+
+        ''' <summary>Commits the row being edited when the focus leaves the grid, as the OK buttons behind it expect.</summary>
+        Protected Overrides Sub OnLeave(ByVal e As EventArgs)
+            MyBase.OnLeave(e)
+            If DataSource IsNot Nothing Then BindingContext(DataSource, DataMember).EndCurrentEdit()
+        End Sub
 
         Protected Overrides Sub OnFontChanged(ByVal e As EventArgs)
             MyBase.OnFontChanged(e)

@@ -69,19 +69,23 @@ Public Class TryOut
     End Sub
 End Class
 
-''' <summary>Closes, on the UI thread, the dialogs that the code under test opens, and keeps their captions.</summary>
+''' <summary>
+''' Closes, on the UI thread, the dialogs that the code under test opens, and keeps their captions;
+''' with an answer, it clicks the dialog's button of that text (such as "Yes") instead.
+''' </summary>
 Public Class DialogCloser
     Implements IDisposable
 
     Public ReadOnly Property Texts As New List(Of String)
     Private ReadOnly _timer As New Timer With {.Interval = 300}
 
-    Public Sub New()
+    Public Sub New(Optional ByVal answer As String = Nothing)
         AddHandler _timer.Tick, Sub(s, e)
                                     For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                         If f.Modal Then
                                             Texts.Add(f.Text)
-                                            f.Close()
+                                            Dim button As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = answer)
+                                            If button IsNot Nothing Then button.PerformClick() Else f.Close()
                                         End If
                                     Next
                                 End Sub

@@ -99,3 +99,14 @@ INSERT INTO Message VALUES (19,0,'Starting'),(19,1,'In service'),(19,2,'Pause'),
 INSERT INTO Message VALUES (20,0,'OK'),(20,1,'Empty'),(20,2,'Nearly empty');
 -- 21: pause reasons
 INSERT INTO Message VALUES (21,0,'Reason of the pause'),(21,1,'New reason');
+-- 22: database tool
+INSERT INTO Message VALUES (22,0,'Database tool'),(22,1,'Databases'),(22,2,'Repair'),(22,3,'Consult'),(22,4,'Database'),(22,5,'Description'),
+(22,6,'The database has been repaired.'),(22,7,'Repair'),(22,8,'The database has been compacted.'),(22,9,'Compact'),(22,10,'Compact'),
+(22,11,'Describe'),(22,12,'Zip as');
+-- 23: database list
+INSERT INTO Message VALUES (23,0,'Databases'),(23,1,'Location');
+-- 26: database reset
+INSERT INTO Message VALUES (26,1,'Reset databases'),(26,2,'Done:'),(26,3,'The ticked data will be deleted. Continue?'),(26,4,'Sale of this cash desk'),
+(26,5,'Sale of the central desk'),(26,6,'Clients'),(26,7,'All the clients'),(26,8,'The clients'' sales only'),(26,9,'Rentals'),(26,10,'Stock'),
+(26,11,'All the stock data'),(26,12,'Stock flows and contingents'),(26,13,'DTA'),(26,14,'DTA sales'),(26,15,'DTA clients not in the client database'),
+(26,16,'Back up the DTA data first');

@@ -1,0 +1,1 @@
+INSERT INTO Rental VALUES ('1','R-1','CL1','2026-12-14','2026-12-16');

@@ -1,0 +1,101 @@
+Imports GBasic
+Imports Xunit
+
+''' <summary>The database tool, the table consult and the database resets, on the try-out databases.</summary>
+Public Class DatabaseToolTests
+
+    <Fact>
+    Public Sub DescribeShowsTablesWithCountsFieldsAndKeys()
+        Using t As New TryOut
+            t.ShowMainWindow("1", "ADM", "adm123")
+            Using f As New frmDAO
+                f.Show()
+                f.txtDBPath.Text = New GBGlobal().GB.GPath & "/DB/GData.mdb"
+                f.cmdDescribe.PerformClick()
+                Dim root As TreeNode = f.TreeView.Nodes(0)
+                Assert.StartsWith("GDATA - v", root.Text)
+                Dim company As TreeNode = root.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Company (2)")
+                Dim code As TreeNode = company.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text.StartsWith("Code "))
+                Assert.EndsWith("Varchar(10) not null", code.Text)
+                Assert.Equal(5, code.ImageIndex)
+                Dim cashDesk As TreeNode = root.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text.StartsWith("CashDesk ("))
+                Assert.Contains(cashDesk.Nodes.Cast(Of TreeNode)(), Function(n) n.Text.EndsWith("Foreign key (CompanyCode)"))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ConsultedTableIsEditedAfterUnlockAndSaved()
+        Using t As New TryOut
+            t.ShowMainWindow("1", "ADM", "adm123")
+            Dim mdb As New GMDBDAO
+            Assert.True(mdb.Init(New GBGlobal().GB.GPath & "/DB/GData.mdb", False))
+            Using f As New frmDAOConsult With {.MDB = mdb, .TableName = "Company"}
+                f.Show()
+                Assert.False(f.TDBGrid.AllowUpdate)
+                GetType(frmDAOConsult).GetField("AllowUpd", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, True)
+                GetType(frmDAOConsult).GetMethod("UpdateContext", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, Nothing)
+                Assert.True(f.TDBGrid.AllowUpdate)
+                f.TDBGrid.Rows(0).Cells("Name").Value = "Renamed lifts"
+                f.TDBGrid.EndEdit()
+                f.BindingContext(f.TDBGrid.DataSource).EndCurrentEdit()
+                f.cmdOK.PerformClick()
+            End Using
+            Using check As New GMDBDAO
+                Assert.True(check.Init(New GBGlobal().GB.GPath & "/DB/GData.mdb", False))
+                Assert.Equal("Renamed lifts", check.Read("SELECT Name FROM Company WHERE Code='1'").Fields("Name").Value)
+            End Using
+        End Using
+    End Sub
+
+    Private Shared Function Count(ByVal database As String, ByVal sql As String) As Integer
+        Using db As New GMDBDAO
+            Assert.True(db.Init(GMDBDAO.SeasonFile(database), False))
+            Return CInt(db.Read(sql).Fields(0).Value)
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub EachResetEmptiesItsTables()
+        Using t As New TryOut
+            Dim reset As New GAdmin.GMReset
+            Assert.True(reset.ResetSalesClients())
+            Assert.Equal(0, Count("GGClient", "SELECT COUNT(*) FROM ClientSale"))
+            Assert.Equal(2, Count("GGClient", "SELECT COUNT(*) FROM Client"))
+            Assert.True(reset.ResetAllClients())
+            Assert.Equal(0, Count("GGClient", "SELECT COUNT(*) FROM Client"))
+            Assert.True(reset.ResetRentals())
+            Assert.Equal(0, Count("GRent", "SELECT COUNT(*) FROM Rental"))
+            Assert.True(GStock.GGStock.ResetAllFlows("1", GStock.GDeclaration.EFlowType.EFAll, True))
+            Assert.True(GStock.GGStock.ResetAllContingent(New GBString("1"), True))
+            Assert.Equal(0, Count("GStock", "SELECT COUNT(*) FROM StockFlow"))
+            Assert.Equal(0, Count("GStock", "SELECT SUM(Used) FROM Contingent"))
+            Assert.Equal(2, Count("GStock", "SELECT COUNT(*) FROM Stock"))
+            Assert.True(GStock.GGStock.ResetAllData("1", True))
+            Assert.Equal(0, Count("GStock", "SELECT COUNT(*) FROM Stock"))
+            Assert.True(GDta.GGDta.ResetSales(New GBString("1"), True))
+            Assert.Equal(0, Count("GDta", "SELECT COUNT(*) FROM DTASale"))
+            Assert.True(reset.ResetSale("1", "02"))
+            Assert.Equal(1, Count("GSale", "SELECT COUNT(*) FROM Sale"))
+            Assert.False(IO.File.Exists(New GBGlobal().GB.GPath & "/DB/1/20261214/1-0201.mdb"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DtaClientResetClearsCodesOfUnknownClients()
+        Using t As New TryOut, closer As New DialogCloser("Yes")
+            t.ShowMainWindow("1", "ADM", "adm123")
+            Using f As New frmDatabaseReset
+                f.Show()
+                f.chkResetSale.Checked = False
+                f.chkResetDtaClient.Checked = True
+                f.cmdOK.PerformClick()
+            End Using
+            Using db As New GMDBDAO
+                Assert.True(db.Init(GMDBDAO.SeasonFile("GDta"), False))
+                Assert.Equal({"CL1", ""}, db.Read("SELECT ClientCode FROM B2CContact ORDER BY ContactId").Rows())
+            End Using
+        End Using
+    End Sub
+
+End Class

@@ -189,8 +189,9 @@ Namespace GAdmin
             Return True
         End Function
 
+        ''' <summary>Clears the accounting lock that an interrupted accounting leaves behind.</summary>
         Public Function UnLockAccount() As Boolean
-            Throw New NotImplementedException()
+            Return GMDBDAO.ExecuteIn("GAccount", "DELETE FROM AccountLock")
         End Function
 
         ''' <summary>
@@ -214,25 +215,146 @@ Namespace GAdmin
             Return Fail("The accounting date " & accountingDate.ToShortDateString() & " of " & cashState.FileName & " is outside the season.", "CheckSCashState")
         End Function
 
+        ''' <summary>Creates the databases of the active season that don't exist yet, from the shipped schema, and says which.</summary>
         Public Sub ShowDBCreate()
-            Throw New NotImplementedException()
+            Dim created As New List(Of String)
+            For Each name As String In DatabaseFiles.Values
+                If IO.File.Exists(GMDBDAO.SeasonFile(name)) Then Continue For
+                If Not CreateDatabase(name, GBasic.GDeclaration.EDBCreateMode.DB_CREATION) Then
+                    GUI.GErrorMessage.Display([Error], True)
+                    Exit Sub
+                End If
+                created.Add(name)
+            Next
+            MsgBox(If(created.Count = 0, "All the databases exist.", "Created: " & String.Join(", ", created)), MsgBoxStyle.Information)
         End Sub
 
+        ''' <summary>Copies the rows of a database the user picks into the season's database of the same name.</summary>
         Public Sub ShowDBTransfert()
-            Throw New NotImplementedException()
+            Dim source As String
+            Using pick As New OpenFileDialog With {.Title = "Database to transfer", .Filter = "Databases (*.mdb)|*.mdb"}
+                If pick.ShowDialog() <> DialogResult.OK Then Exit Sub
+                source = pick.FileName
+            End Using
+            If TransferDatabase(source) Then
+                MsgBox("Transferred: " & IO.Path.GetFileName(source), MsgBoxStyle.Information)
+            Else
+                GUI.GErrorMessage.Display([Error], True)
+            End If
         End Sub
 
+        ''' <summary>Replaces the rows of each table of the season's database by those of the same table in source.</summary>
+        Public Shared Function TransferDatabase(ByVal source As String) As Boolean
+            Using db As New GMDBDAO
+                If Not db.Init(GMDBDAO.SeasonFile(IO.Path.GetFileNameWithoutExtension(source)), False) OrElse Not db.Execute("ATTACH DATABASE @p0 AS source", source) Then Return False
+                Dim tables As New List(Of String)
+                Dim rs As DAO.Recordset = db.Read("SELECT name FROM source.sqlite_master WHERE type='table' AND name IN (SELECT name FROM main.sqlite_master WHERE type='table')")
+                Do While rs IsNot Nothing AndAlso Not rs.EOF
+                    tables.Add(CStr(rs.Fields("name").Value))
+                    rs.MoveNext()
+                Loop
+                For Each table As String In tables
+                    If Not db.Execute("DELETE FROM main.[" & table & "]") OrElse Not db.Execute("INSERT INTO main.[" & table & "] SELECT * FROM source.[" & table & "]") Then Return False
+                Next
+                Return rs IsNot Nothing
+            End Using
+        End Function
+
+        ''' <summary>Lists the company's shifts with their date, state and turnover.</summary>
         Public Sub ShowCSAnalyserList(ByVal companyCode As GBString)
-            Throw New NotImplementedException()
+            Using db As New GMDBDAO
+                If db.Init(GMDBDAO.SeasonFile("GGUISale"), False) Then ShowRows("Cash-state analyser", db.Read("SELECT AccountingDate, CashDeskCode, InternalRef, Status, TurnOver FROM SCashStateControl WHERE CompanyCode=@p0 ORDER BY AccountingDate, InternalRef", companyCode.Value), "TurnOver")
+            End Using
         End Sub
 
+        ''' <summary>Lists the company's accounted shifts (CashState) with their total.</summary>
         Public Sub ShowAccountAnalyser(ByVal companyCode As GBString)
-            Throw New NotImplementedException()
+            Using db As New GMDBDAO
+                If db.Init(GMDBDAO.SeasonFile("GAccount"), False) Then ShowRows("Account analyser", db.Read("SELECT AccountingDate, CashDeskCode, InternalRef, TurnOver FROM CashState WHERE CompanyCode=@p0 ORDER BY AccountingDate, InternalRef", companyCode.Value), "TurnOver")
+            End Using
         End Sub
 
-        Public Sub ShowToolsEncryption()
-            Throw New NotImplementedException()
+        ''' <summary>Shows the rows of rs in a list, with a last row of the total of the column totalField.</summary>
+        Private Sub ShowRows(ByVal title As String, ByVal rs As DAO.Recordset, ByVal totalField As String)
+            If rs Is Nothing Then
+                GUI.GErrorMessage.Display([Error], True)
+                Exit Sub
+            End If
+            Using f As New Form With {.Text = title, .StartPosition = FormStartPosition.CenterScreen, .ClientSize = New Size(640, 360)}
+                Dim list As New ListView With {.View = View.Details, .FullRowSelect = True, .Dock = DockStyle.Fill}
+                Dim close As New Button With {.Text = "Close", .Dock = DockStyle.Bottom, .DialogResult = DialogResult.Cancel}
+                f.Controls.AddRange({list, close})
+                f.CancelButton = close
+                For i As Integer = 0 To rs.Fields.Count - 1
+                    list.Columns.Add(rs.Fields(i).Name, 120)
+                Next
+                Dim total As Double
+                Do While Not rs.EOF
+                    Dim item As New ListViewItem(CStr(If(IsDBNull(rs.Fields(0).Value), "", rs.Fields(0).Value)))
+                    For i As Integer = 1 To rs.Fields.Count - 1
+                        item.SubItems.Add(CStr(If(IsDBNull(rs.Fields(i).Value), "", rs.Fields(i).Value)))
+                    Next
+                    total += Val(rs.Fields(totalField).Value)
+                    list.Items.Add(item)
+                    rs.MoveNext()
+                Loop
+                Dim last As ListViewItem = list.Items.Add("Total")
+                For i As Integer = 1 To rs.Fields.Count - 1
+                    last.SubItems.Add(If(rs.Fields(i).Name = totalField, total.ToString("N2"), ""))
+                Next
+                f.ShowDialog()
+            End Using
         End Sub
+
+        ''' <summary>Encrypts and decrypts a text with the database password as the key.</summary>
+        Public Sub ShowToolsEncryption()
+            Using f As New Form With {.Text = "Encryption", .StartPosition = FormStartPosition.CenterScreen, .FormBorderStyle = FormBorderStyle.FixedDialog, .ClientSize = New Size(480, 150)}
+                Dim input As New TextBox With {.Location = New Point(12, 12), .Width = 456}
+                Dim output As New TextBox With {.Location = New Point(12, 44), .Width = 456, .ReadOnly = True}
+                Dim buttons As New FlowLayoutPanel With {.Location = New Point(12, 84), .Size = New Size(456, 40)}
+                f.Controls.AddRange({input, output, buttons})
+                Dim Add = Sub(text As String, action As Func(Of String, String))
+                              Dim b As New Button With {.Text = text, .AutoSize = True}
+                              AddHandler b.Click, Sub(s, e)
+                                                      Try
+                                                          output.Text = action(input.Text)
+                                                      Catch ex As Exception
+                                                          output.Text = ex.Message
+                                                      End Try
+                                                  End Sub
+                              buttons.Controls.Add(b)
+                          End Sub
+                Add("Encrypt", AddressOf Encrypt)
+                Add("Decrypt", AddressOf Decrypt)
+                Dim close As New Button With {.Text = "Close", .AutoSize = True, .DialogResult = DialogResult.Cancel}
+                buttons.Controls.Add(close)
+                f.CancelButton = close
+                f.ShowDialog()
+            End Using
+        End Sub
+
+        Private Shared Function Cipher() As Security.Cryptography.Aes
+            Dim aes As Security.Cryptography.Aes = Security.Cryptography.Aes.Create()
+            Using key As New Security.Cryptography.Rfc2898DeriveBytes(New GBGlobal().GB.Password, Text.Encoding.UTF8.GetBytes("GBasic.GAdmin"), 1000)
+                aes.Key = key.GetBytes(32)
+                aes.IV = key.GetBytes(16)
+            End Using
+            Return aes
+        End Function
+
+        Public Shared Function Encrypt(ByVal plain As String) As String
+            Using aes As Security.Cryptography.Aes = Cipher(), encryptor = aes.CreateEncryptor()
+                Dim data As Byte() = Text.Encoding.UTF8.GetBytes(plain)
+                Return Convert.ToBase64String(encryptor.TransformFinalBlock(data, 0, data.Length))
+            End Using
+        End Function
+
+        Public Shared Function Decrypt(ByVal encrypted As String) As String
+            Using aes As Security.Cryptography.Aes = Cipher(), decryptor = aes.CreateDecryptor()
+                Dim data As Byte() = Convert.FromBase64String(encrypted)
+                Return Text.Encoding.UTF8.GetString(decryptor.TransformFinalBlock(data, 0, data.Length))
+            End Using
+        End Function
 
         ''' <summary>The database file name of each of the company's databases.</summary>
         Public Shared ReadOnly DatabaseFiles As New Dictionary(Of GBasic.GDeclaration.EDatabaseDescriptor, String) From {
@@ -478,8 +600,13 @@ Namespace GAdmin
     End Class
 
     Public Class GMCompactDB
+        ''' <summary>Compacts the databases of the active season.</summary>
         Public Function Compact(ByVal companyCode As String) As Boolean
-            Throw New NotImplementedException()
+            Dim gb As GGBasic = New GBGlobal().GB
+            For Each file As String In IO.Directory.GetFiles(gb.GPath & "\DB", "*.mdb")
+                If Not gb.CompactDatabase(file, False) Then Return False
+            Next
+            Return True
         End Function
     End Class
 

@@ -191,12 +191,31 @@ Namespace GBasic
             End Try
         End Function
 
+        ''' <summary>The counter file of the last ticket this desk produced.</summary>
+        Private ReadOnly Property LastTicketProducedFile As String
+            Get
+                Return GLocalPath & "\LastTicketProduced.txt"
+            End Get
+        End Property
+
         Public Function LastTicketProducedRead(ByRef value As Integer) As Boolean
-            Throw New NotImplementedException()
+            Try
+                value = CInt(IO.File.ReadAllText(LastTicketProducedFile).Trim())
+                Return True
+            Catch ex As Exception
+                _error.InitWithString(ex.Message, GDeclaration.EErrorLevel.ELError, "GGBasic", "LastTicketProducedRead", LastTicketProducedFile, ex.GetType().Name, 0, "")
+                Return False
+            End Try
         End Function
 
         Public Function LastTicketProducedStore(ByVal value As Integer) As Boolean
-            Throw New NotImplementedException()
+            Try
+                IO.File.WriteAllText(LastTicketProducedFile, value.ToString())
+                Return True
+            Catch ex As Exception
+                _error.InitWithString(ex.Message, GDeclaration.EErrorLevel.ELError, "GGBasic", "LastTicketProducedStore", LastTicketProducedFile, ex.GetType().Name, 0, "")
+                Return False
+            End Try
         End Function
 
         ''' <summary>Builds an external id from its parts: "code|part|part".</summary>

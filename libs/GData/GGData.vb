@@ -152,8 +152,9 @@ Namespace GData
             Return Fail("The resetting password is wrong.", "ControlResettingPassword")
         End Function
 
+        ''' <summary>Clears the temporary inventory data of the desks' open shifts.</summary>
         Public Sub ResetTmpCashDeskOpen()
-            Throw New NotImplementedException()
+            _db.Execute("DELETE FROM TmpCashDeskOpen")
         End Sub
 
         Private Shared ReadOnly DatabaseNames As New Dictionary(Of GBasic.GDeclaration.EDatabaseDescriptor, String) From {

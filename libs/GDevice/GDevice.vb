@@ -36,8 +36,11 @@ Namespace GDevice
             Throw New NotImplementedException()
         End Function
 
+        ''' <summary>Stores the desk's last ticket number in the device settings (GLocalPath\Device.ini).</summary>
         Public Function SaveLastTicketNumber(ByVal companyCode As GBString, ByVal cashDeskCode As GBString, ByVal number As Integer) As Boolean
-            Throw New NotImplementedException()
+            Dim settings As New GConfig
+            settings.Init(New GBGlobal().GB.GLocalPath & "\Device.ini")
+            Return settings.WriteLong("LastTicketNumber", companyCode.Value & "-" & cashDeskCode.Value, number)
         End Function
     End Class
 

@@ -20,8 +20,18 @@ Namespace GWGClient
             Return True
         End Function
 
+        ''' <summary>Lets the user choose the company's client database, and points its data source there.</summary>
         Public Sub ShowCommuteDB(ByVal companyCode As GBString)
-            Throw New NotImplementedException()
+            Dim dsn As New GDsn
+            Using pick As New OpenFileDialog With {.Title = "Client database", .Filter = "Databases (*.mdb)|*.mdb"}
+                If pick.ShowDialog() <> DialogResult.OK Then Exit Sub
+                dsn.InitAccess(GGCLient.GGGCLient.DsnName(companyCode.Value), pick.FileName)
+            End Using
+            If dsn.AddNew(False) Then
+                MsgBox("The client database is now " & dsn.AccessDBQ, MsgBoxStyle.Information)
+            Else
+                GUI.GErrorMessage.Display(New GBGlobal().GB.Error, True)
+            End If
         End Sub
     End Class
 

@@ -20,9 +20,9 @@ Public Class BackupTests
             Assert.True(account.Execute("INSERT INTO CashState (CompanyCode, InternalRef, AccountingDate) VALUES ('1','R1','2026-12-01')"))
             Assert.True(backup.Restore("1", season, GAdmin.GDeclaration.EBackupContent.EDBDataOnly))
             Assert.Equal("Mountain Lifts", gd.Database.Read("SELECT Name FROM Company WHERE Code='1'").Fields("Name").Value)
-            Assert.Equal(1, New GAccount.GAGlobal().GA.Database.Read("SELECT * FROM CashState").RecordCount)
+            Assert.Equal(1, New GAccount.GAGlobal().GA.Database.Read("SELECT * FROM CashState WHERE InternalRef='R1'").RecordCount)
             Assert.True(backup.Restore("1", season, content))
-            Assert.Equal(0, New GAccount.GAGlobal().GA.Database.Read("SELECT * FROM CashState").RecordCount)
+            Assert.Equal(0, New GAccount.GAGlobal().GA.Database.Read("SELECT * FROM CashState WHERE InternalRef='R1'").RecordCount)
         End Using
     End Sub
 

@@ -48,7 +48,7 @@ Public Class DatabaseToolTests
         End Using
     End Sub
 
-    Private Shared Function Count(ByVal database As String, ByVal sql As String) As Integer
+    Friend Shared Function Count(ByVal database As String, ByVal sql As String) As Integer
         Using db As New GMDBDAO
             Assert.True(db.Init(GMDBDAO.SeasonFile(database), False))
             Return CInt(db.Read(sql).Fields(0).Value)

@@ -13,3 +13,4 @@ INSERT INTO CashierRight VALUES ('1','CASH','SCRMClientManagement');
 -- Self-service machines A1 (networked: its folder stands in for the machine's share), A2 and A3.
 INSERT INTO CashDesk VALUES ('1','A1','Machine at the lift','3-AUT',0,0,'KEY-A1',NULL,1,'00000',NULL),('1','A2','Machine at the car park','3-AUT',0,0,'KEY-A2',NULL,1,'00000',NULL),('1','A3','Machine at the shop','3-AUT',0,0,'KEY-A3',NULL,1,'00000',NULL);
 INSERT INTO TransmissionConfig VALUES ('1','A1',1,0,'@TRYOUT@/Machines/A1',NULL,NULL,NULL);
+INSERT INTO TmpCashDeskOpen VALUES ('1','02','2026-12-15 08:00:00');

@@ -10,3 +10,4 @@ CREATE TABLE CashDesk (CompanyCode VARCHAR(10) NOT NULL REFERENCES Company(Code)
 CREATE TABLE Cashier (CompanyCode VARCHAR(10) NOT NULL REFERENCES Company(Code), Code VARCHAR(10) NOT NULL, Name VARCHAR(50), Surname VARCHAR(50), Password VARCHAR(50), IsAdmin BIT NOT NULL DEFAULT 0, PRIMARY KEY (CompanyCode, Code));
 CREATE TABLE CashierRight (CompanyCode VARCHAR(10) NOT NULL, CashierCode VARCHAR(10) NOT NULL, RightCode VARCHAR(40) NOT NULL, PRIMARY KEY (CompanyCode, CashierCode, RightCode));
 CREATE TABLE TransmissionConfig (CompanyCode VARCHAR(10) NOT NULL, CashDeskCode VARCHAR(10) NOT NULL, CurrentTransmission INTEGER NOT NULL DEFAULT 0, UseFTP BIT NOT NULL DEFAULT 0, NetworkPath VARCHAR(255), FTPHost VARCHAR(100), FTPUser VARCHAR(50), FTPPassword VARCHAR(50), PRIMARY KEY (CompanyCode, CashDeskCode));
+CREATE TABLE TmpCashDeskOpen (CompanyCode VARCHAR(10) NOT NULL, CashDeskCode VARCHAR(10) NOT NULL, OpenDate DATETIME, PRIMARY KEY (CompanyCode, CashDeskCode));

@@ -26,6 +26,9 @@ if [ ! -d "$tryout" ]; then
     name=$(basename "$sql" .sql)
     mkdb "Seasons/S2026/DB/$name.mdb" "$sql" $( [ -f "$seed/$name.sql" ] && echo "$seed/$name.sql" )
   done
+  # The self-service machine's folders (Kiosk/): its model databases and an empty season.
+  for name in GData GSafe GSDControl GACDTA; do mkdb "Kiosk/G7/ModelDB/$name.mdb" "$schema/Season/$name.sql"; done
+  mkdir -p "$tryout/Kiosk/Seasons/S2026/DB"
   for sql in $(cd "$seed/shifts" && find . -name '*.sql'); do
     mkdb "Seasons/S2026/DB/${sql%.sql}.mdb" "$schema/Shift.sql" "$seed/shifts/$sql"
   done

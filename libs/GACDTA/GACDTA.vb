@@ -32,8 +32,22 @@ Namespace GACDTA
     Public Class GAccessControlDTA
         Inherits GSDControl.GAccessControl
 
+        ''' <summary>The identification service of the back end named by the DTA config, logged in; Nothing when it can't be reached.</summary>
+        Friend Shared Function Service(ByVal url As Func(Of GCConfig, String)) As DTABackEnd.DTAService
+            Dim config As GCConfig = GCConfig.Find()
+            If config Is Nothing Then Return Nothing
+            Return DTABackEnd.DTAService.Connect(url(config), config.UserName, config.Password)
+        End Function
+
+        ''' <summary>Asks the permission service whether the key card that was read may take a new permission.</summary>
         Public Function ValidateDataCarrier(ByVal companyCode As String, ByVal dc As GKDLibCS.RFDataCarrier, ByVal t As GData.GTicket, ByVal pg As GData.GPriceGroup, ByVal flag As Boolean, ByRef iv As IdentificationValidationEnum) As Result
-            Throw New NotImplementedException()
+            Dim backEnd As DTABackEnd.DTAService = Service(Function(c) c.PermissionServiceURL)
+            If backEnd Is Nothing Then Return New Result With {.ErrorMessage = "The permission service can't be reached."}
+            Dim id As String = dc.Descriptor.ToString()
+            backEnd.Record("ValidateDataCarrier " & companyCode & " " & id)
+            Dim card As String() = backEnd.Rows("cards").Find(Function(r) r(0) = id)
+            iv = If(card Is Nothing, IdentificationValidationEnum.UnknownIdentification, CType(CInt(card(1)), IdentificationValidationEnum))
+            Return New Result With {.Value = True}
         End Function
 
         Public Function GetReservation(ByVal companyCode As String, ByVal number As String, ByVal isWebShop As Boolean) As GOrder
@@ -61,7 +75,7 @@ Namespace GACDTA
         End Function
 
         Public Function FindConfig() As Object
-            Throw New NotImplementedException()
+            Return GCConfig.Find()
         End Function
     End Class
 
@@ -83,8 +97,24 @@ Namespace GACDTA
         Public Property EncodingMode As GSDControl.GAccessControl.EncodingModeEnum
         Public Property WorkingClient As WorkingClientEnum
 
+        ''' <summary>The stored configuration; Nothing when DTA is not configured.</summary>
+        Public Shared Function Find() As GCConfig
+            Using db As New GMDBDAO
+                If Not db.Init(GMDBDAO.SeasonFile("GACDTA"), False) Then Return Nothing
+                Dim rs As DAO.Recordset = db.Read("SELECT * FROM DTAConfig")
+                If rs Is Nothing OrElse rs.EOF Then Return Nothing
+                Dim text As Func(Of String, String) = Function(name) GBString.ConvertFromSQL(rs.Fields(name).Value)
+                Return New GCConfig With {.ShortName = text("ShortName"), .UserName = text("UserName"), .Password = text("Password"),
+                    .InventoryServiceURL = text("InventoryServiceURL"), .PermissionServiceURL = text("PermissionServiceURL"), .SalesServiceURL = text("SalesServiceURL"),
+                    .ContactServiceURL = text("ContactServiceURL"), .PointOfSaleName = text("PointOfSaleName"),
+                    .EncodingMode = CType(CInt(rs.Fields("EncodingMode").Value), GSDControl.GAccessControl.EncodingModeEnum), .WorkingClient = CType(CInt(rs.Fields("WorkingClient").Value), WorkingClientEnum)}
+            End Using
+        End Function
+
+        ''' <summary>Stores this configuration in place of the one before.</summary>
         Public Function Update() As Boolean
-            Throw New NotImplementedException()
+            Return GMDBDAO.ExecuteIn("GACDTA", "DELETE FROM DTAConfig") AndAlso GMDBDAO.ExecuteIn("GACDTA", "INSERT INTO DTAConfig VALUES (@p0,@p1,@p2,@p3,@p4,@p5,@p6,@p7,@p8,@p9)",
+                ShortName, UserName, Password, InventoryServiceURL, PermissionServiceURL, SalesServiceURL, ContactServiceURL, CInt(EncodingMode), PointOfSaleName, CInt(WorkingClient))
         End Function
     End Class
 
@@ -96,7 +126,8 @@ Namespace GACDTA
         Public Property LastCall As Date
 
         Public Function Update() As Boolean
-            Throw New NotImplementedException()
+            Return GMDBDAO.ExecuteIn("GACDTA", "DELETE FROM NotificationConfig") AndAlso GMDBDAO.ExecuteIn("GACDTA", "INSERT INTO NotificationConfig VALUES (@p0,@p1,@p2,@p3,@p4)",
+                ShortName, UserName, Password, ConfigurationServiceURL, If(LastCall = Date.MinValue, CObj(DBNull.Value), LastCall))
         End Function
     End Class
 
@@ -123,21 +154,47 @@ Namespace GACDTA
         Public Property OrderItems As New List(Of GOrderItem)
     End Class
 
+    ''' <summary>A contractor whose catalogue is imported from DTA: a child company of the company.</summary>
     Public Class GContractorCatalogue
+        Public Property CompanyCode As New GBString
+        Public Property ChildCompanyCode As New GBString
         Public Property CatalogId As New GBString
         Public Property Name As New GBString
+        Public Property Version As New GBString
         Public Property SaleEnabled As New GBBoolean
 
+        Private Shared Function Read(ByVal where As String, ByVal ParamArray values() As Object) As List(Of GContractorCatalogue)
+            Using db As New GMDBDAO
+                If Not db.Init(GMDBDAO.SeasonFile("GACDTA"), False) Then Return Nothing
+                Dim rs As DAO.Recordset = db.Read("SELECT * FROM ContractorCatalogue WHERE " & where & " ORDER BY CatalogId", values)
+                If rs Is Nothing Then Return Nothing
+                Dim list As New List(Of GContractorCatalogue)
+                Do While Not rs.EOF
+                    Dim c As New GContractorCatalogue
+                    c.CompanyCode.SQLToVB(rs.Fields("CompanyCode").Value)
+                    c.ChildCompanyCode.SQLToVB(rs.Fields("ChildCompanyCode").Value)
+                    c.CatalogId.SQLToVB(rs.Fields("CatalogId").Value)
+                    c.Name.SQLToVB(rs.Fields("Name").Value)
+                    c.Version.SQLToVB(rs.Fields("Version").Value)
+                    c.SaleEnabled.Value = CBool(rs.Fields("SaleEnabled").Value)
+                    list.Add(c)
+                    rs.MoveNext()
+                Loop
+                Return list
+            End Using
+        End Function
+
         Public Shared Function GetContractor(ByVal companyCode As GBString, ByVal childCompanyCode As GBString) As GContractorCatalogue
-            Throw New NotImplementedException()
+            Dim list As List(Of GContractorCatalogue) = Read("CompanyCode=@p0 AND ChildCompanyCode=@p1", companyCode.Value, childCompanyCode.Value)
+            Return If(list Is Nothing, Nothing, list.FirstOrDefault())
         End Function
 
         Public Shared Function GetAllContractors(ByVal companyCode As GBString) As List(Of GContractorCatalogue)
-            Throw New NotImplementedException()
+            Return Read("CompanyCode=@p0", companyCode.Value)
         End Function
 
         Public Function Update(ByVal commit As Boolean) As Boolean
-            Throw New NotImplementedException()
+            Return GMDBDAO.ExecuteIn("GACDTA", "INSERT OR REPLACE INTO ContractorCatalogue VALUES (@p0,@p1,@p2,@p3,@p4,@p5)", CompanyCode.Value, ChildCompanyCode.Value, CatalogId.Value, Name.Value, Version.Value, SaleEnabled.Value)
         End Function
     End Class
 

@@ -1,3 +1,5 @@
+Imports GBasic
+
 Namespace GDTAImport
 
     Public Class GDTGlobal
@@ -15,28 +17,75 @@ Namespace GDTAImport
     Public Class GDTAImp
         Public ReadOnly Property Importer As New Importer
 
+        Private _config As GACDTA.GCConfig
+
+        ''' <summary>Reads the DTA config; False when DTA is not configured.</summary>
         Public Function Init() As Boolean
-            Throw New NotImplementedException()
+            _config = GACDTA.GCConfig.Find()
+            If _config IsNot Nothing Then Return True
+            Call New GBGlobal().GB.Error.InitWithString("DTA is not configured.", GBasic.GDeclaration.EErrorLevel.ELError, "GDTAImp", "Init", "", "", 0, "")
+            Return False
         End Function
 
+        ''' <summary>Logs in to the inventory service of the config.</summary>
         Public Function ConnectInventory() As Boolean
-            Throw New NotImplementedException()
+            Importer.Service = DTABackEnd.DTAService.Connect(_config.InventoryServiceURL, _config.UserName, _config.Password)
+            If Importer.Service IsNot Nothing Then Return True
+            Call New GBGlobal().GB.Error.InitWithString("The inventory service " & _config.InventoryServiceURL & " can't be reached.", GBasic.GDeclaration.EErrorLevel.ELError, "GDTAImp", "ConnectInventory", "", "", 0, "")
+            Return False
         End Function
     End Class
 
+    ''' <summary>Compares and imports the catalogues the inventory service offers with the company's contractors.</summary>
     Public Class Importer
         Public Event MessageEvent(ByVal message As String)
 
+        Friend Property Service As DTABackEnd.DTAService
+
+        Private Shared ReadOnly Property CompanyCode As GBString
+            Get
+                Return New GData.GDGlobal().GD.CompanyCode
+            End Get
+        End Property
+
+        ''' <summary>True when the offered catalogues differ from the contractors; False with infoUpToDate when they are the same.</summary>
         Public Function CheckContractors(ByVal flag As Boolean, ByRef infoUpToDate As Boolean) As Boolean
-            Throw New NotImplementedException()
+            Dim local As List(Of GACDTA.GContractorCatalogue) = GACDTA.GContractorCatalogue.GetAllContractors(CompanyCode)
+            If local Is Nothing Then Return False
+            Dim offered As List(Of String()) = Service.Rows("catalogs")
+            infoUpToDate = local.Count = offered.Count AndAlso offered.All(Function(c) local.Exists(Function(l) l.CatalogId.Value = c(0) AndAlso l.Name.Value = c(1) AndAlso l.Version.Value = c(2)))
+            Return Not infoUpToDate
         End Function
 
         Public Function GetCatalogInfos() As List(Of GACDTA.InventoryService.CatalogInfo)
-            Throw New NotImplementedException()
+            Service.Record("GetCatalogInfos")
+            Return Service.Rows("catalogs").Select(Function(c) New GACDTA.InventoryService.CatalogInfo With {.CatalogId = c(0), .Name = c(1)}).ToList()
         End Function
 
+        ''' <summary>Makes the contractors those the service offers: new ones enabled for sale, known ones keeping their flag.</summary>
         Public Function ImportContractors(ByVal flag As Boolean) As Boolean
-            Throw New NotImplementedException()
+            Service.Record("ImportContractors")
+            Dim local As List(Of GACDTA.GContractorCatalogue) = GACDTA.GContractorCatalogue.GetAllContractors(CompanyCode)
+            If local Is Nothing Then Return False
+            Dim offered As List(Of String()) = Service.Rows("catalogs")
+            For Each c As String() In offered
+                RaiseEvent MessageEvent("Importing catalog " & c(1) & "...")
+                Dim contractor As GACDTA.GContractorCatalogue = local.Find(Function(l) l.CatalogId.Value = c(0))
+                If contractor Is Nothing Then
+                    contractor = New GACDTA.GContractorCatalogue
+                    contractor.CompanyCode.Value = CompanyCode.Value
+                    contractor.ChildCompanyCode.Value = c(0)
+                    contractor.CatalogId.Value = c(0)
+                    contractor.SaleEnabled.Value = True
+                End If
+                contractor.Name.Value = c(1)
+                contractor.Version.Value = c(2)
+                If Not contractor.Update(True) Then Return False
+            Next
+            For Each gone As GACDTA.GContractorCatalogue In local.Where(Function(l) Not offered.Exists(Function(c) c(0) = l.CatalogId.Value))
+                If Not GMDBDAO.ExecuteIn("GACDTA", "DELETE FROM ContractorCatalogue WHERE CompanyCode=@p0 AND ChildCompanyCode=@p1", gone.CompanyCode.Value, gone.ChildCompanyCode.Value) Then Return False
+            Next
+            Return True
         End Function
     End Class
 

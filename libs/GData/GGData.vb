@@ -52,13 +52,13 @@ Namespace GData
         Public Function Init() As Boolean
             Dim gb As GGBasic = New GBGlobal().GB
             GSharedPath = gb.GSharedPath
-            DSN = gb.GPath & "\DB\GData.mdb"
             Return ConnectDB()
         End Function
 
-        ''' <summary>Opens the database and reads its configuration, main currency and single company.</summary>
+        ''' <summary>Opens the active season's database and reads its configuration, main currency and single company.</summary>
         Public Function ConnectDB() As Boolean
             DisconnectDB()
+            DSN = New GBGlobal().GB.GPath & "\DB\GData.mdb"
             _db = New GMDBDAO
             If Not _db.Init(DSN, False) Then Return False
             Dim rs As DAO.Recordset = _db.Read("SELECT FrenchFiscalRule, StartDate, EndDate FROM GDConfig")
@@ -86,8 +86,11 @@ Namespace GData
             _db = Nothing
         End Sub
 
+        ''' <summary>Gives a fresh machine database its company and central desk, then reads it again.</summary>
         Public Function InitSkibadgeDTA() As Boolean
-            Throw New NotImplementedException()
+            If NumberOfCompany = 0 AndAlso Not (_db.Execute("INSERT INTO Company (Code, Name) VALUES ('1','DTA')") AndAlso
+                _db.Execute("INSERT INTO CashDesk (CompanyCode, Code, Label, CashDeskType_Code, IsCentral) VALUES ('1','01','Machine','0-CEN',1)")) Then Return False
+            Return ConnectDB()
         End Function
 
         Public ReadOnly Property NumberOfCompany As Integer
@@ -186,8 +189,12 @@ Namespace GData
             Return True
         End Function
 
+        ''' <summary>Fills the given desk with the company's central desk.</summary>
         Public Function FindCentral(ByVal companyCode As GBString, ByVal cashDesk As GCashDesk) As Boolean
-            Throw New NotImplementedException()
+            Dim rs As DAO.Recordset = _db.Read("SELECT * FROM CashDesk WHERE CompanyCode=@p0 AND IsCentral=1", companyCode.Value)
+            If rs Is Nothing OrElse rs.EOF Then Return Fail("No central cash desk in company " & companyCode.Value, "FindCentral")
+            cashDesk.Load(rs)
+            Return True
         End Function
 
         Public Function FindTaxRate(ByVal taxCompanyCode As GBString, ByVal taxCode As GBString, ByVal at As GBDate, ByVal rate As GBDouble) As Boolean
@@ -303,8 +310,9 @@ Namespace GData
             End Get
         End Property
 
+        ''' <summary>Stores the machine settings of the desk.</summary>
         Public Function Update(ByVal commit As Boolean) As Boolean
-            Throw New NotImplementedException()
+            Return New GDGlobal().GD.Database.Execute("UPDATE CashDesk SET AutomatForceDeposit=@p2, AutomatCaskDeskModelCode=@p3, LockKey=@p4 WHERE CompanyCode=@p0 AND Code=@p1", CompanyCode.Value, Code.Value, AutomatForceDeposit.Value, AutomatCaskDeskModelCode.Value, lockKey.Value)
         End Function
 
         ''' <summary>The desk this one sends its data to (CashDesk.MasterCode); False for a main desk.</summary>

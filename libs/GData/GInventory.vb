@@ -113,8 +113,15 @@ Namespace GData
         Public Property Ticket_Code As New GBString
         Public Property MediaKind As GDevice.GDeclaration.MediaKindEnum?
 
+        ''' <summary>The company's supports, as code and company pairs.</summary>
         Public Shared Function MakeItemList(ByVal company As GCompany, ByVal flag As Boolean) As GItemList
-            Throw New NotImplementedException()
+            Dim list As New GItemList
+            Dim rs As DAO.Recordset = New GDGlobal().GD.Database.Read("SELECT Code FROM Support WHERE CompanyCode=@p0 ORDER BY Code", company.Code.Value)
+            Do While rs IsNot Nothing AndAlso Not rs.EOF
+                list.Add(New GItem With {.Code = CStr(rs.Fields("Code").Value), .Suffix = company.Code.Value})
+                rs.MoveNext()
+            Loop
+            Return list
         End Function
     End Class
 
@@ -174,11 +181,18 @@ Namespace GData
         End Function
 
         Public Shared Function GetCompany(ByVal companyCode As Object) As GCompany
-            Throw New NotImplementedException()
+            Dim company As New GCompany
+            Return If(New GDGlobal().GD.FindCompany(New GBString(CStr(If(TypeOf companyCode Is GBString, companyCode.Value, companyCode))), company), company, Nothing)
         End Function
 
         Public Shared Function GetSupport(ByVal key As GCodeAndCompany) As GSupport
-            Throw New NotImplementedException()
+            Dim rs As DAO.Recordset = New GDGlobal().GD.Database.Read("SELECT * FROM Support WHERE CompanyCode=@p0 AND Code=@p1", key.CompanyCode, key.Code)
+            If rs Is Nothing OrElse rs.EOF Then Return Nothing
+            Dim support As New GSupport With {.MediaKind = CType(CInt(rs.Fields("MediaKind").Value), GDevice.GDeclaration.MediaKindEnum)}
+            support.Code.SQLToVB(rs.Fields("Code").Value)
+            support.CompanyCode.SQLToVB(rs.Fields("CompanyCode").Value)
+            support.Ticket_Code.SQLToVB(rs.Fields("Ticket_Code").Value)
+            Return support
         End Function
     End Class
 

@@ -21,19 +21,45 @@ Namespace GDevice
         End Function
 
         Public Function ConnectDB() As Boolean
-            Throw New NotImplementedException()
+            Return Init()
         End Function
 
+        ''' <summary>The settings are a file, written by Save; nothing stays open.</summary>
         Public Sub DisconnectDB()
-            Throw New NotImplementedException()
         End Sub
+
+        Public ReadOnly Property Printers As New List(Of GPrinter)
+        Public ReadOnly Property Readers As New List(Of GReader)
+        ''' <summary>The print and view supports: company, support, printer or reader number, source.</summary>
+        Public ReadOnly Property Supports As New Dictionary(Of GDeclaration.SupportTypeEnum, List(Of String()))
 
         Public Sub ResetPrintersAndReaders()
-            Throw New NotImplementedException()
+            Printers.Clear()
+            Readers.Clear()
+            Supports.Clear()
         End Sub
 
+        ''' <summary>Writes the printers, readers and supports into the season's GDevice.ini (GLocalPath\LocalIni\season).</summary>
         Public Function Save() As Boolean
-            Throw New NotImplementedException()
+            Dim gb As GGBasic = New GBGlobal().GB
+            Dim ini As New GConfig
+            ini.Init(gb.GLocalPath & "\LocalIni\" & gb.ActiveSeasonCode & "\GDevice.ini")
+            Dim ok As Boolean = ini.WriteLong("Device", "PrinterCount", Printers.Count) AndAlso ini.WriteLong("Device", "ReaderCount", Readers.Count)
+            For i As Integer = 0 To Printers.Count - 1
+                Dim p As GPrinter = Printers(i)
+                ok = ok AndAlso ini.WriteLong("Printer" & (i + 1), "Type", p.PrinterTypeCode) AndAlso ini.WriteString("Printer" & (i + 1), "Name", p.PrinterName) AndAlso
+                    ini.WriteString("Printer" & (i + 1), "Connection", p.Connection) AndAlso ini.WriteString("Printer" & (i + 1), "Param", p.Param) AndAlso ini.WriteBoolean("Printer" & (i + 1), "IsLocal", p.IsLocal)
+            Next
+            For i As Integer = 0 To Readers.Count - 1
+                ok = ok AndAlso ini.WriteLong("Reader" & (i + 1), "Printer", Printers.IndexOf(Readers(i).Printer) + 1)
+            Next
+            For Each kind As KeyValuePair(Of GDeclaration.SupportTypeEnum, List(Of String())) In Supports
+                ok = ok AndAlso ini.WriteLong(kind.Key.ToString(), "Count", kind.Value.Count)
+                For i As Integer = 0 To kind.Value.Count - 1
+                    ok = ok AndAlso ini.WriteString(kind.Key.ToString(), "Support" & (i + 1), String.Join(",", kind.Value(i)))
+                Next
+            Next
+            Return ok
         End Function
 
         ''' <summary>Stores the desk's last ticket number in the device settings (GLocalPath\Device.ini).</summary>

@@ -14,7 +14,7 @@ Namespace GDevice
         End Enum
 
         Public Enum EPrinterType
-            EPTKDGateExt = 27
+            EPTKDGateExt = 28
         End Enum
 
         Public Enum MediaKindEnum
@@ -35,15 +35,23 @@ Namespace GDevice
         SwatchGlove = 1
     End Enum
 
+    ''' <summary>A printer model by its number (1 to 28, as the machine's EAutPrinterType and EPrinterType count them).</summary>
     Public Class GPrinterType
         Public Property Code As Integer
 
+        ''' <summary>The key-card and key-detector models that also write swatch gloves.</summary>
+        Private Shared ReadOnly SwatchTypes As Integer() = {17, 27, 28}
+
         Public Shared Function GetKnownPrinterType(ByVal t As Integer) As GPrinterType
-            Throw New NotImplementedException()
+            Return If(t >= 1 AndAlso t <= 28, New GPrinterType With {.Code = t}, Nothing)
         End Function
 
         Public Function IsMediaKindSupported(ByVal k As MediaKind) As Boolean
-            Throw New NotImplementedException()
+            Return k = MediaKind.Paper OrElse SwatchTypes.Contains(Code)
+        End Function
+
+        Public Overrides Function ToString() As String
+            Return "PrinterType" & Code
         End Function
     End Class
 
@@ -60,18 +68,22 @@ Namespace GDevice
             End Get
         End Property
 
+        ''' <summary>Adds the printer to the device configuration (stored by GDev.Save).</summary>
         Public Sub AddNew()
-            Throw New NotImplementedException()
+            Call New GDevGlobal().GDev.Printers.Add(Me)
         End Sub
     End Class
 
+    ''' <summary>A card reader; a key-detector gate reads through its printer.</summary>
     Public Class GReader
+        Public Property Printer As GPrinter
+
         Public Sub SetReaderPrinter(ByVal printer As GPrinter)
-            Throw New NotImplementedException()
+            Me.Printer = printer
         End Sub
 
         Public Sub AddNew()
-            Throw New NotImplementedException()
+            Call New GDevGlobal().GDev.Readers.Add(Me)
         End Sub
     End Class
 
@@ -92,26 +104,46 @@ Namespace GDevice
         Public Shared ReadOnly PaperBack As New PrinterSource(&H4, False)
         Public Shared ReadOnly PaperStack1 As New PrinterSource(&HC, False)
 
+        ''' <summary>The source of an Evolis paper-source setting: a key-card stack for the contactless ones, paper for the others.</summary>
         Public Shared Function GetKnownPrinterSource(ByVal source As EPaperSource) As PrinterSource
-            Throw New NotImplementedException()
+            Select Case source
+                Case EPaperSource.Pap_LEFT, EPaperSource.Pap_DOUBLE_LEFT
+                    Return KeyCardStack
+                Case EPaperSource.Pap_RIGHT
+                    Return KeyCardStack1
+                Case EPaperSource.Pap_INVALID
+                    Return Nothing
+                Case Else
+                    Return Paper
+            End Select
         End Function
     End Class
 
+    ''' <summary>A support printed by a printer from one of its sources.</summary>
     Public Class GDSupport
+        Private ReadOnly _fields As String()
+
         Public Sub New(ByVal companyCode As String, ByVal code As String, ByVal p As GPrinter, ByVal src As PrinterSource)
+            _fields = {companyCode, code, (New GDevGlobal().GDev.Printers.IndexOf(p) + 1).ToString(), src.Value.ToString()}
         End Sub
 
         Public Shared Sub SaveAll(ByVal items As GDSupport(), ByVal type As SupportTypeEnum)
-            Throw New NotImplementedException()
+            Dim dev As GGDevice = New GDevGlobal().GDev
+            dev.Supports(type) = items.Select(Function(i) i._fields).ToList()
         End Sub
     End Class
 
+    ''' <summary>A support read by a reader.</summary>
     Public Class GDSupportView
+        Private ReadOnly _fields As String()
+
         Public Sub New(ByVal companyCode As String, ByVal code As String, ByVal r As GReader, ByVal src As PrinterSource)
+            _fields = {companyCode, code, (New GDevGlobal().GDev.Readers.IndexOf(r) + 1).ToString(), src.Value.ToString()}
         End Sub
 
         Public Shared Sub SaveAll(ByVal items As GDSupportView())
-            Throw New NotImplementedException()
+            Dim dev As GGDevice = New GDevGlobal().GDev
+            dev.Supports(SupportTypeEnum.ViewSupport) = items.Select(Function(i) i._fields).ToList()
         End Sub
     End Class
 

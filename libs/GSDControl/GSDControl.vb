@@ -40,7 +40,7 @@ Namespace GSDControl
         Public Property ReadOnlyModeForCoder As Boolean
 
         Public Function Update() As Boolean
-            Throw New NotImplementedException()
+            Return GMDBDAO.ExecuteIn("GSDControl", "UPDATE CommonConfig SET ReadOnlyModeForCoder=@p0", ReadOnlyModeForCoder)
         End Function
     End Class
 
@@ -60,16 +60,30 @@ Namespace GSDControl
         Public ReadOnly Property CommonConfig As New GCommonConfig
         Public Property MoreInfoPhotoControl As String = ""
 
+        ''' <summary>Reads the common configuration and sets the access control it names.</summary>
         Public Function Init() As Boolean
-            Throw New NotImplementedException()
+            Return ConnectDBAll()
         End Function
 
         Public Function ConnectDBAll() As Boolean
-            Throw New NotImplementedException()
+            Using db As New GMDBDAO
+                If Not db.Init(GMDBDAO.SeasonFile("GSDControl"), False) Then Return False
+                Dim rs As DAO.Recordset = db.Read("SELECT AccessControlType, ReadOnlyModeForCoder, MoreInfoPhotoControl FROM CommonConfig")
+                If rs Is Nothing OrElse rs.EOF Then Return False
+                CommonConfig.ReadOnlyModeForCoder = CBool(rs.Fields("ReadOnlyModeForCoder").Value)
+                MoreInfoPhotoControl = GBString.ConvertFromSQL(rs.Fields("MoreInfoPhotoControl").Value)
+                GAccessControl.CurrentAccessControlType = CType(CInt(rs.Fields("AccessControlType").Value), GAccessControl.AccessControlTypeEnum)
+            End Using
+            If GAccessControl.CurrentAccessControlType <> GAccessControl.AccessControlTypeEnum.DTA Then
+                GAccessControl.CurrentAccessControl = Nothing
+            ElseIf Not TypeOf GAccessControl.CurrentAccessControl Is GACDTA.GAccessControlDTA Then
+                GAccessControl.CurrentAccessControl = New GACDTA.GAccessControlDTA
+            End If
+            Return True
         End Function
 
+        ''' <summary>Each call opens and closes its own connection; nothing stays open.</summary>
         Public Sub DisconnectDBAll()
-            Throw New NotImplementedException()
         End Sub
     End Class
 

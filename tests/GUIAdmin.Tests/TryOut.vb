@@ -41,6 +41,16 @@ Public Class TryOut
         Assert.True(GGlobal.UI.Init(False))
     End Sub
 
+    ''' <summary>Makes the self-service machine's folders (Kiosk/) the settings, with its model databases, as start.sh lays them out.</summary>
+    Public Sub UseKiosk()
+        For Each name As String In {"GData", "GSafe", "GSDControl", "GACDTA"}
+            CreateDatabase("Kiosk/G7/ModelDB/" & name & ".mdb", "Season/" & name)
+        Next
+        Directory.CreateDirectory(Path.Combine(Root, "Kiosk/Seasons/S2026/DB"))
+        File.Copy(Path.Combine(Root, "Kiosk/GBasic.ini"), GGBasic.SettingsFile, True)
+        Call New GBGlobal().GB.Init(False)
+    End Sub
+
     ''' <summary>Builds a database from its shipped schema and, when named, its seed data.</summary>
     Public Sub CreateDatabase(ByVal file As String, ByVal schema As String, Optional ByVal seed As String = Nothing)
         Dim script As String = IO.File.ReadAllText(Path.Combine(Bin, "Schema", schema & ".sql"))

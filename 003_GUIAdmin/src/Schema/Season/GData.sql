@@ -11,3 +11,4 @@ CREATE TABLE Cashier (CompanyCode VARCHAR(10) NOT NULL REFERENCES Company(Code),
 CREATE TABLE CashierRight (CompanyCode VARCHAR(10) NOT NULL, CashierCode VARCHAR(10) NOT NULL, RightCode VARCHAR(40) NOT NULL, PRIMARY KEY (CompanyCode, CashierCode, RightCode));
 CREATE TABLE TransmissionConfig (CompanyCode VARCHAR(10) NOT NULL, CashDeskCode VARCHAR(10) NOT NULL, CurrentTransmission INTEGER NOT NULL DEFAULT 0, UseFTP BIT NOT NULL DEFAULT 0, NetworkPath VARCHAR(255), FTPHost VARCHAR(100), FTPUser VARCHAR(50), FTPPassword VARCHAR(50), PRIMARY KEY (CompanyCode, CashDeskCode));
 CREATE TABLE TmpCashDeskOpen (CompanyCode VARCHAR(10) NOT NULL, CashDeskCode VARCHAR(10) NOT NULL, OpenDate DATETIME, PRIMARY KEY (CompanyCode, CashDeskCode));
+CREATE TABLE Support (CompanyCode VARCHAR(10) NOT NULL, Code VARCHAR(10) NOT NULL, MediaKind INTEGER NOT NULL DEFAULT 0, Ticket_Code VARCHAR(10), PRIMARY KEY (CompanyCode, Code));

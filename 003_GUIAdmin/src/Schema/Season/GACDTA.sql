@@ -1,0 +1,4 @@
+-- A season's DTA database (<season folder>\DB\GACDTA.mdb): the sale-channel and notification settings and the imported contractors' catalogues.
+CREATE TABLE DTAConfig (ShortName VARCHAR(20), UserName VARCHAR(50), Password VARCHAR(50), InventoryServiceURL VARCHAR(255), PermissionServiceURL VARCHAR(255), SalesServiceURL VARCHAR(255), ContactServiceURL VARCHAR(255), EncodingMode INTEGER NOT NULL DEFAULT 0, PointOfSaleName VARCHAR(50), WorkingClient INTEGER NOT NULL DEFAULT 0);
+CREATE TABLE NotificationConfig (ShortName VARCHAR(20), UserName VARCHAR(50), Password VARCHAR(50), ConfigurationServiceURL VARCHAR(255), LastCall DATETIME);
+CREATE TABLE ContractorCatalogue (CompanyCode VARCHAR(10) NOT NULL, ChildCompanyCode VARCHAR(10) NOT NULL, CatalogId VARCHAR(20) NOT NULL, Name VARCHAR(50), Version VARCHAR(20), SaleEnabled BIT NOT NULL DEFAULT 1, PRIMARY KEY (CompanyCode, ChildCompanyCode));

@@ -1,0 +1,40 @@
+Imports GAutomat
+Imports Xunit
+
+''' <summary>The self-service machine's library (part 001) on the machine's folders and the DTA stand-in.</summary>
+Public Class AutomatTests
+
+    Private Shared Function Channel(ByVal t As TryOut, Optional ByVal password As String = "dta123") As SaleChannelConfig
+        Dim dta As String = New Uri(t.Root & "/DTA").AbsoluteUri
+        Return New SaleChannelConfig With {.ShortName = "KIOSK", .UserName = "kiosk", .Password = password, .InventoryServiceURL = dta, .PermissionServiceURL = dta, .SalesServiceURL = dta, .ConfigurationServiceURL = dta}
+    End Function
+
+    <Fact>
+    Public Sub ImportBringsTheCatalogsThatCheckImportNeededThenCompares()
+        Using t As New TryOut
+            t.UseKiosk()
+            Assert.True(GDTAConfigurator.Import(True, New DeviceConfig With {.PrinterType = GAutomat.GDeclaration.EAutPrinterType.EPTVirtualPrinter}, Channel(t), True), GDTAConfigurator.GetLastError())
+            Assert.Equal({"C100 Mountain Lifts True", "C200 Glacier Resort True"}, GDTAConfigurator.GetCatalogs().Select(Function(c) c.CatalogId & " " & c.Name & " " & c.SaleEnabled))
+            Assert.Equal(GDTAConfigurator.CheckImportNeededEnum.UpToDate, GDTAConfigurator.CheckImportNeeded())
+            IO.File.WriteAllText(t.Root & "/DTA/catalogs.txt", "C100;Mountain Lifts;4")
+            Assert.Equal(GDTAConfigurator.CheckImportNeededEnum.ImportNeeded, GDTAConfigurator.CheckImportNeeded())
+            Assert.True(GDTAConfigurator.SetCatalogsEnabledForSale({"C200"}))
+            Assert.Equal({False, True}, GDTAConfigurator.GetCatalogs().Select(Function(c) c.SaleEnabled))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RefusedLoginGivesAConnectionErrorAndItsText()
+        Using t As New TryOut
+            t.UseKiosk()
+            Dim catalogs As Catalog() = Nothing
+            Assert.True(GDTAConfigurator.Import(True, New DeviceConfig With {.PrinterType = GAutomat.GDeclaration.EAutPrinterType.EPTVirtualPrinter}, Channel(t), False))
+            Assert.Equal(GDTAConfigurator.GetCatalogInfosStatusEnum.ErrorConnectionConcentrator, GDTAConfigurator.GetCatalogInfos(Channel(t, "wrong"), catalogs))
+            Assert.Null(catalogs)
+            Assert.Contains("ConnectInventory", GDTAConfigurator.GetLastError())
+            Assert.Equal(GDTAConfigurator.GetCatalogInfosStatusEnum.Success, GDTAConfigurator.GetCatalogInfos(Channel(t), catalogs))
+            Assert.Equal({"[Mountain Lifts]", "[Glacier Resort]"}, catalogs.Select(Function(c) c.Name))
+        End Using
+    End Sub
+
+End Class

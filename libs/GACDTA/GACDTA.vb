@@ -125,6 +125,16 @@ Namespace GACDTA
         Public Property ConfigurationServiceURL As String = ""
         Public Property LastCall As Date
 
+        Public Shared Function Find() As GNotificationConfig
+            Using db As New GMDBDAO
+                If Not db.Init(GMDBDAO.SeasonFile("GACDTA"), False) Then Return Nothing
+                Dim rs As DAO.Recordset = db.Read("SELECT * FROM NotificationConfig")
+                If rs Is Nothing OrElse rs.EOF Then Return Nothing
+                Return New GNotificationConfig With {.ShortName = GBString.ConvertFromSQL(rs.Fields("ShortName").Value), .UserName = GBString.ConvertFromSQL(rs.Fields("UserName").Value),
+                    .Password = GBString.ConvertFromSQL(rs.Fields("Password").Value), .ConfigurationServiceURL = GBString.ConvertFromSQL(rs.Fields("ConfigurationServiceURL").Value)}
+            End Using
+        End Function
+
         Public Function Update() As Boolean
             Return GMDBDAO.ExecuteIn("GACDTA", "DELETE FROM NotificationConfig") AndAlso GMDBDAO.ExecuteIn("GACDTA", "INSERT INTO NotificationConfig VALUES (@p0,@p1,@p2,@p3,@p4)",
                 ShortName, UserName, Password, ConfigurationServiceURL, If(LastCall = Date.MinValue, CObj(DBNull.Value), LastCall))

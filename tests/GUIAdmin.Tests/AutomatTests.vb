@@ -37,4 +37,18 @@ Public Class AutomatTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CardCheckMapsTheServiceAnswers()
+        Using t As New TryOut
+            t.UseKiosk()
+            Assert.True(GDTAConfigurator.Import(True, New DeviceConfig With {.PrinterType = GAutomat.GDeclaration.EAutPrinterType.EPTVirtualPrinter}, Channel(t), False))
+            Assert.True(GAutomat.GDTA.Init())
+            Dim check = Function(id As String) GAutomat.GDTA.ValidateDataCarrier(New GKDLibCS.RFDataCarrier With {.Descriptor = id})
+            Assert.Equal(GAutomat.GDeclaration.DTAValidateDataCarrierStatus.OK, check("04A1B2C3"))
+            Assert.Equal(GAutomat.GDeclaration.DTAValidateDataCarrierStatus.Valid_Permission_on_same_Pool, check("04D4E5F6"))
+            Assert.Equal(GAutomat.GDeclaration.DTAValidateDataCarrierStatus.ChipID_not_supported_by_Contractor, check("FFFF0000"))
+            Assert.Equal(GAutomat.GDeclaration.DTAValidateDataCarrierStatus.ExceptionHasOccured, check(Nothing))
+        End Using
+    End Sub
+
 End Class

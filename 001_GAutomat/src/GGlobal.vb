@@ -88,16 +88,24 @@ End Class
 
 ''' <summary>Ticket helpers of the machine: local link prices, labels, cautions.</summary>
 Public Class GMTicket
+    ''' <summary>The local price of a linked ticket in the price group, in the main currency.</summary>
     Public Function FindPriceLinkTicket(ByVal priceGroup As GData.GPriceGroup, ByVal ticket As GData.GTicket, ByVal usage As Short, ByVal start As GBasic.GBDate, ByRef price As Double) As Boolean
-        Throw New NotImplementedException()
+        Dim found As New GBasic.GBDouble
+        If Not priceGroup.FindPriceWithDate(ticket, usage, GD.MainCurrency.Code, start, found, True) Then Return False
+        price = found.Value
+        Return True
     End Function
 
+    ''' <summary>The ticket's label; the inventory holds one label for all languages.</summary>
     Public Function FindILabel(ByVal language As GDeclaration.ELanguageAutomat, ByVal ticket As GData.GTicket) As String
-        Throw New NotImplementedException()
+        Return ticket.Label.Value
     End Function
 
+    ''' <summary>The caution (deposit) ticket of the support; Nothing when it has none.</summary>
     Public Function GetCaution(ByVal supportCode As String) As GData.GTicket
-        Throw New NotImplementedException()
+        Dim support As GData.GSupport = GData.GDataProxy.GetSupport(New GBasic.GCodeAndCompany(supportCode, GD.CompanyCode.Value))
+        If support Is Nothing OrElse support.Ticket_Code.Value = "" Then Return Nothing
+        Return GData.GTicket.Find(support.CompanyCode.Value, support.Ticket_Code.Value)
     End Function
 End Class
 

@@ -74,6 +74,15 @@ Namespace GACDTA
             Throw New NotImplementedException()
         End Function
 
+        ''' <summary>Every product sold through DTA is access controlled.</summary>
+        Public Overrides Function IsProductControlled(ByVal filter As GSDControl.GProductFilter) As Boolean
+            Return True
+        End Function
+
+        Public Overrides Function GetAccessControlProduct(ByVal filter As GSDControl.GProductFilter) As GSDControl.GProductView
+            Return New GSDControl.GProductView With {.Duration = filter.TicketUsage}
+        End Function
+
         Public Function FindConfig() As Object
             Return GCConfig.Find()
         End Function

@@ -219,12 +219,14 @@ Namespace GBasic
         End Function
 
         ''' <summary>Builds an external id from its parts: "code|part|part".</summary>
+        ''' <summary>A back-end id: the parts' values joined by "|", such as "1|SKI1D|1".</summary>
         Public Shared Function FormatId(ByVal ParamArray parts() As Object) As String
-            Throw New NotImplementedException()
+            Return String.Join("|", parts.Select(Function(p) If(TypeOf p Is GBString, DirectCast(p, GBString).Value, CStr(p))))
         End Function
 
+        ''' <summary>The company part (the first) of an id made by FormatId.</summary>
         Public Shared Function GetChildCompanyCodeFromId(ByVal id As String) As GBString
-            Throw New NotImplementedException()
+            Return New GBString(If(id, "").Split("|"c)(0))
         End Function
     End Class
 

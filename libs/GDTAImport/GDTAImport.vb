@@ -57,6 +57,21 @@ Namespace GDTAImport
             Return Not infoUpToDate
         End Function
 
+        ''' <summary>The inventory tables that a catalogue fills, in the order their rows refer to each other.</summary>
+        Private Shared ReadOnly InventoryTables As String() = {"CustomerType", "ProductType", "Validity", "Support", "Ticket", "PriceGroup", "Price", "LinkTicket", "TaxRate"}
+
+        ''' <summary>Copies the catalogue's inventory rows into the company's tables of GData.</summary>
+        Private Function ImportInventory(ByVal catalogId As String) As Boolean
+            Dim db As GMDBDAO = New GData.GDGlobal().GD.Database
+            For Each table As String In InventoryTables
+                For Each row As String() In Service.Rows(table).Where(Function(r) r(0) = catalogId)
+                    Dim values As Object() = {CObj(CompanyCode.Value)}.Concat(row.Skip(1)).ToArray()
+                    If Not db.Execute("INSERT OR REPLACE INTO " & table & " VALUES (" & String.Join(",", values.Select(Function(v, i) "@p" & i)) & ")", values) Then Return False
+                Next
+            Next
+            Return True
+        End Function
+
         Public Function GetCatalogInfos() As List(Of GACDTA.InventoryService.CatalogInfo)
             Service.Record("GetCatalogInfos")
             Return Service.Rows("catalogs").Select(Function(c) New GACDTA.InventoryService.CatalogInfo With {.CatalogId = c(0), .Name = c(1)}).ToList()
@@ -80,7 +95,7 @@ Namespace GDTAImport
                 End If
                 contractor.Name.Value = c(1)
                 contractor.Version.Value = c(2)
-                If Not contractor.Update(True) Then Return False
+                If Not contractor.Update(True) OrElse Not ImportInventory(c(0)) Then Return False
             Next
             For Each gone As GACDTA.GContractorCatalogue In local.Where(Function(l) Not offered.Exists(Function(c) c(0) = l.CatalogId.Value))
                 If Not GMDBDAO.ExecuteIn("GACDTA", "DELETE FROM ContractorCatalogue WHERE CompanyCode=@p0 AND ChildCompanyCode=@p1", gone.CompanyCode.Value, gone.ChildCompanyCode.Value) Then Return False

@@ -89,7 +89,8 @@ Namespace GData
         ''' <summary>Gives a fresh machine database its company and central desk, then reads it again.</summary>
         Public Function InitSkibadgeDTA() As Boolean
             If NumberOfCompany = 0 AndAlso Not (_db.Execute("INSERT INTO Company (Code, Name) VALUES ('1','DTA')") AndAlso
-                _db.Execute("INSERT INTO CashDesk (CompanyCode, Code, Label, CashDeskType_Code, IsCentral) VALUES ('1','01','Machine','0-CEN',1)")) Then Return False
+                _db.Execute("INSERT INTO CashDesk (CompanyCode, Code, Label, CashDeskType_Code, IsCentral) VALUES ('1','01','Machine','0-CEN',1)") AndAlso
+                _db.Execute("INSERT OR IGNORE INTO Currency VALUES ('EUR','EUR',1,0,1,'#,##0.00')")) Then Return False
             Return ConnectDB()
         End Function
 
@@ -197,8 +198,12 @@ Namespace GData
             Return True
         End Function
 
+        ''' <summary>The tax rate in force on the date.</summary>
         Public Function FindTaxRate(ByVal taxCompanyCode As GBString, ByVal taxCode As GBString, ByVal at As GBDate, ByVal rate As GBDouble) As Boolean
-            Throw New NotImplementedException()
+            Dim rs As DAO.Recordset = _db.Read("SELECT Rate FROM TaxRate WHERE CompanyCode=@p0 AND Code=@p1 AND date(StartDate)<=date(@p2) ORDER BY StartDate DESC", taxCompanyCode.Value, taxCode.Value, at.Value)
+            If rs Is Nothing OrElse rs.EOF Then Return Fail("No tax rate " & taxCode.Value, "FindTaxRate")
+            rate.Value = CDbl(rs.Fields("Rate").Value)
+            Return True
         End Function
     End Class
 

@@ -27,8 +27,45 @@ Namespace GData
         Public Property PriceMode As GDeclaration.ETicketPriceMode
         Public Property SaleValidityRule As GDeclaration.ESaleValidityRule
 
+        ''' <summary>The ticket of that company and code; Nothing when there is none.</summary>
+        Public Shared Function Find(ByVal companyCode As String, ByVal code As String) As GTicket
+            Dim rs As DAO.Recordset = New GDGlobal().GD.Database.Read("SELECT * FROM Ticket WHERE CompanyCode=@p0 AND Code=@p1", companyCode, code)
+            If rs Is Nothing OrElse rs.EOF Then Return Nothing
+            Dim t As New GTicket
+            t.Load(rs)
+            Return t
+        End Function
+
+        Private Sub Load(ByVal rs As DAO.Recordset)
+            For Each field As GBString In {Code, CompanyCode, Label, ProductType_Code, CustomerType_Code, Unit_Code, Support_Code, TaxCode}
+                field.Value = ""
+            Next
+            Code.SQLToVB(rs.Fields("Code").Value)
+            CompanyCode.SQLToVB(rs.Fields("CompanyCode").Value)
+            Label.SQLToVB(rs.Fields("Label").Value)
+            ProductType_Code.SQLToVB(rs.Fields("ProductType_Code").Value)
+            CustomerType_Code.SQLToVB(rs.Fields("CustomerType_Code").Value)
+            Unit_Code.SQLToVB(rs.Fields("Unit_Code").Value)
+            Support_Code.SQLToVB(rs.Fields("Support_Code").Value)
+            TaxCode.SQLToVB(rs.Fields("TaxCode").Value)
+            For Each companyField As GBString In {ProductType_CompanyCode, CustomerType_CompanyCode, Unit_CompanyCode, Support_CompanyCode, Tax_CompanyCode}
+                companyField.Value = CompanyCode.Value
+            Next
+            Printable.Value = CBool(rs.Fields("Printable").Value)
+            TomorrowSaleAllowed.Value = CBool(rs.Fields("TomorrowSaleAllowed").Value)
+            B2CRequired.Value = CBool(rs.Fields("B2CRequired").Value)
+            Valid.Value = CBool(rs.Fields("Valid").Value)
+            MinUnit = CShort(rs.Fields("MinUnit").Value)
+            MaxUnit = CShort(rs.Fields("MaxUnit").Value)
+            SortOrder = CLng(rs.Fields("SortOrder").Value)
+            PriceMode = CType(CInt(rs.Fields("PriceMode").Value), GDeclaration.ETicketPriceMode)
+            SaleValidityRule = CType(CInt(rs.Fields("SaleValidityRule").Value), GDeclaration.ESaleValidityRule)
+        End Sub
+
+        ''' <summary>A validity in days: it ends at the last second of the usage's last day.</summary>
         Public Function CalculateStopValidityDateInPG(ByVal pg As GPriceGroup, ByVal start As GBDate, ByVal usage As Short, ByVal [stop] As GBDate) As Boolean
-            Throw New NotImplementedException()
+            [stop].Value = start.Value.Date.AddDays(usage).AddSeconds(-1)
+            Return True
         End Function
 
         Public Function FindPrintingFormatInPG(ByVal pg As GPriceGroup, ByVal companyCode As GBString, ByVal supportCode As GBString, ByVal printerTypeCode As Object, ByVal type As GDeclaration.EPFType, ByVal pf As GPrintingFormat) As Boolean
@@ -36,27 +73,65 @@ Namespace GData
         End Function
 
         Public Function FindAllLinkTicketsInPG(ByVal pg As GPriceGroup) As GLinkTicket()
-            Throw New NotImplementedException()
+            Return LinkRows(pg).Select(Function(r) New GLinkTicket With {.Ticket = Find(CompanyCode.Value, CStr(r("Link_Code"))), .PrintedOnMainTicket = CBool(r("PrintedOnMainTicket"))}).ToArray()
+        End Function
+
+        Private _links As List(Of Dictionary(Of String, Object))
+        Private _linkIndex As Integer
+
+        ''' <summary>The ticket's link rows in the price group, in their order.</summary>
+        Private Function LinkRows(ByVal pg As GPriceGroup) As List(Of Dictionary(Of String, Object))
+            Dim rows As New List(Of Dictionary(Of String, Object))
+            Dim rs As DAO.Recordset = New GDGlobal().GD.Database.Read("SELECT * FROM LinkTicket WHERE CompanyCode=@p0 AND PriceGroup_Code=@p1 AND Ticket_Code=@p2 ORDER BY SortOrder", CompanyCode.Value, pg.Code.Value, Code.Value)
+            Do While rs IsNot Nothing AndAlso Not rs.EOF
+                Dim row As New Dictionary(Of String, Object)
+                For Each name As String In {"Link_Code", "LinkType", "PrintedOnMainTicket", "FreeLink", "UseUsage", "LinkQuantity", "MoreInfo", "HasCaution"}
+                    row(name) = rs.Fields(name).Value
+                Next
+                rows.Add(row)
+                rs.MoveNext()
+            Loop
+            Return rows
         End Function
 
         Public Function FindFirstLinkTicketInPG(ByVal pg As GPriceGroup, ByVal link As GTicket, ByRef type As GDeclaration.ELinkTicketType, ByVal printedOnMain As GBBoolean, ByVal freeLink As GBBoolean, ByVal useUsage As GBBoolean, ByRef linkQty As Short, ByVal cmi As GBBoolean, ByVal hasCaution As GBBoolean) As Boolean
-            Throw New NotImplementedException()
+            _links = LinkRows(pg)
+            _linkIndex = 0
+            Return FindNextLinkTicketInPG(link, type, printedOnMain, freeLink, useUsage, linkQty, cmi, hasCaution)
         End Function
 
+        ''' <summary>Fills link and the flags with the next linked ticket; False after the last one.</summary>
         Public Function FindNextLinkTicketInPG(ByVal link As GTicket, ByRef type As GDeclaration.ELinkTicketType, ByVal printedOnMain As GBBoolean, ByVal freeLink As GBBoolean, ByVal useUsage As GBBoolean, ByRef linkQty As Short, ByVal cmi As GBBoolean, ByVal hasCaution As GBBoolean) As Boolean
-            Throw New NotImplementedException()
+            Do While _links IsNot Nothing AndAlso _linkIndex < _links.Count
+                Dim row As Dictionary(Of String, Object) = _links(_linkIndex)
+                _linkIndex += 1
+                Dim rs As DAO.Recordset = New GDGlobal().GD.Database.Read("SELECT * FROM Ticket WHERE CompanyCode=@p0 AND Code=@p1", CompanyCode.Value, row("Link_Code"))
+                If rs Is Nothing OrElse rs.EOF Then Continue Do
+                link.Load(rs)
+                type = CType(CInt(row("LinkType")), GDeclaration.ELinkTicketType)
+                printedOnMain.Value = CBool(row("PrintedOnMainTicket"))
+                freeLink.Value = CBool(row("FreeLink"))
+                useUsage.Value = CBool(row("UseUsage"))
+                linkQty = CShort(row("LinkQuantity"))
+                cmi.Value = CBool(row("MoreInfo"))
+                hasCaution.Value = CBool(row("HasCaution"))
+                Return True
+            Loop
+            Return False
         End Function
 
+        ''' <summary>More-infos (such as a photo) are not part of this inventory: there is none to find.</summary>
         Public Function FindFirstLinkMoreInfoInPG(ByVal pg As GPriceGroup, ByVal mi As GMoreInfo, ByVal visible As GBBoolean, ByVal mandatory As GBBoolean, ByVal lastAct As GBDate, ByVal lastTerm As GBDate, Optional ByVal p7 As Object = Nothing, Optional ByVal p8 As Object = Nothing, Optional ByVal active As GBBoolean = Nothing) As Boolean
-            Throw New NotImplementedException()
+            Return False
         End Function
 
         Public Function FindNextLinkMoreInfoInPG(ByVal mi As GMoreInfo, ByVal visible As GBBoolean, ByVal mandatory As GBBoolean, ByVal lastAct As GBDate, ByVal lastTerm As GBDate, Optional ByVal p6 As Object = Nothing, Optional ByVal p7 As Object = Nothing, Optional ByVal active As GBBoolean = Nothing) As Boolean
-            Throw New NotImplementedException()
+            Return False
         End Function
 
+        ''' <summary>The sale authorization: the ticket is valid for sale.</summary>
         Public Function ValidateSale(ByVal d As GBDate) As Boolean
-            Throw New NotImplementedException()
+            Return Valid.Value
         End Function
     End Class
 
@@ -66,8 +141,23 @@ Namespace GData
         Public Property Label As New GBString
         Public Property ExternalRef As New GBString
 
+        Public Shared Function Find(ByVal companyCode As String, ByVal code As String) As GPriceGroup
+            Dim rs As DAO.Recordset = New GDGlobal().GD.Database.Read("SELECT * FROM PriceGroup WHERE CompanyCode=@p0 AND Code=@p1", companyCode, code)
+            If rs Is Nothing OrElse rs.EOF Then Return Nothing
+            Dim pg As New GPriceGroup
+            pg.Code.SQLToVB(rs.Fields("Code").Value)
+            pg.CompanyCode.SQLToVB(rs.Fields("CompanyCode").Value)
+            pg.Label.SQLToVB(rs.Fields("Label").Value)
+            pg.ExternalRef.SQLToVB(rs.Fields("ExternalRef").Value)
+            Return pg
+        End Function
+
+        ''' <summary>The ticket's price for the usage and currency in force on the start date; False when there is none.</summary>
         Public Function FindPriceWithDate(ByVal t As GTicket, ByVal usage As Short, ByVal currencyCode As GBString, ByVal start As GBDate, ByVal price As GBDouble, ByVal flag As Boolean) As Boolean
-            Throw New NotImplementedException()
+            Dim rs As DAO.Recordset = New GDGlobal().GD.Database.Read("SELECT Price FROM Price WHERE CompanyCode=@p0 AND PriceGroup_Code=@p1 AND Ticket_Code=@p2 AND Usage=@p3 AND Currency_Code=@p4 AND date(StartDate)<=date(@p5) ORDER BY StartDate DESC", CompanyCode.Value, Code.Value, t.Code.Value, usage, currencyCode.Value, start.Value)
+            If rs Is Nothing OrElse rs.EOF Then Return False
+            price.Value = CDbl(rs.Fields("Price").Value)
+            Return True
         End Function
     End Class
 
@@ -136,8 +226,15 @@ Namespace GData
             PrinterSource = src
         End Sub
 
+        ''' <summary>The support with the printer and source that the device settings give it; Nothing when no printer prints it.</summary>
         Public Shared Function FindValidPrintSupport(ByVal companyCode As String, ByVal supportCode As String) As GPrintSupport
-            Throw New NotImplementedException()
+            Dim dev As GDevice.GGDevice = New GDevice.GDevGlobal().GDev
+            Dim entries As List(Of String()) = Nothing
+            If Not dev.Supports.TryGetValue(GDevice.GDeclaration.SupportTypeEnum.PrintSupport, entries) Then Return Nothing
+            Dim entry As String() = entries.Find(Function(e) e(0) = companyCode AndAlso e(1) = supportCode)
+            Dim support As GSupport = GDataProxy.GetSupport(New GCodeAndCompany(supportCode, companyCode))
+            If entry Is Nothing OrElse support Is Nothing Then Return Nothing
+            Return New GPrintSupport(support, dev.Printers(CInt(entry(2)) - 1), GDevice.PrinterSource.FromValue(CInt(entry(3))))
         End Function
     End Class
 
@@ -168,16 +265,24 @@ Namespace GData
 
     ''' <summary>Cached reads of inventory rows; Nothing when not found.</summary>
     Public Class GDataProxy
+        Private Shared Function Row(ByVal sql As String, ByVal ParamArray values() As Object) As DAO.Recordset
+            Dim rs As DAO.Recordset = New GDGlobal().GD.Database.Read(sql, values)
+            Return If(rs Is Nothing OrElse rs.EOF, Nothing, rs)
+        End Function
+
         Public Shared Function GetCustomerType(ByVal companyCode As GBString, ByVal code As GBString) As GCustomerType
-            Throw New NotImplementedException()
+            Dim rs As DAO.Recordset = Row("SELECT * FROM CustomerType WHERE CompanyCode=@p0 AND Code=@p1", companyCode.Value, code.Value)
+            Return If(rs Is Nothing, Nothing, New GCustomerType With {.AgeMin = CInt(rs.Fields("AgeMin").Value), .AgeMax = CInt(rs.Fields("AgeMax").Value), .SortOrder = CLng(rs.Fields("SortOrder").Value)})
         End Function
 
         Public Shared Function GetProductType(ByVal companyCode As GBString, ByVal code As GBString) As GProductType
-            Throw New NotImplementedException()
+            Dim rs As DAO.Recordset = Row("SELECT * FROM ProductType WHERE CompanyCode=@p0 AND Code=@p1", companyCode.Value, code.Value)
+            Return If(rs Is Nothing, Nothing, New GProductType With {.SortOrder = CLng(rs.Fields("SortOrder").Value)})
         End Function
 
         Public Shared Function GetValidity(ByVal companyCode As GBString, ByVal code As GBString, ByVal usage As Short) As GValidity
-            Throw New NotImplementedException()
+            Dim rs As DAO.Recordset = Row("SELECT * FROM Validity WHERE CompanyCode=@p0 AND Unit_Code=@p1 AND Usage=@p2", companyCode.Value, code.Value, usage)
+            Return If(rs Is Nothing, Nothing, New GValidity With {.SortOrder = CLng(rs.Fields("SortOrder").Value)})
         End Function
 
         Public Shared Function GetCompany(ByVal companyCode As Object) As GCompany

@@ -105,6 +105,10 @@ Namespace GDevice
         Public Shared ReadOnly PaperStack1 As New PrinterSource(&HC, False)
 
         ''' <summary>The source of an Evolis paper-source setting: a key-card stack for the contactless ones, paper for the others.</summary>
+        Public Shared Function FromValue(ByVal value As Integer) As PrinterSource
+            Return {Paper, OnitContactLess, KeyCardStack, KeyCardStack1, PaperBack, PaperStack1}.FirstOrDefault(Function(s) s.Value = value)
+        End Function
+
         Public Shared Function GetKnownPrinterSource(ByVal source As EPaperSource) As PrinterSource
             Select Case source
                 Case EPaperSource.Pap_LEFT, EPaperSource.Pap_DOUBLE_LEFT

@@ -51,4 +51,31 @@ Public Class AutomatTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TicketPriceAddsCautionAndMandatoryLinkAndDropsOptionalLinkWithoutPrice()
+        Using t As New TryOut
+            t.UseKiosk()
+            Assert.True(GDTAConfigurator.Import(True, New DeviceConfig With {.PrinterType = GAutomat.GDeclaration.EAutPrinterType.EPTVirtualPrinter}, Channel(t), False))
+            Assert.True(New GData.GDGlobal().GD.Init())
+            GAutomat.GGlobal.bUseTPE = True
+            Dim pg As GData.GPriceGroup = GData.GPriceGroup.Find("1", "PUB")
+            Dim price = Function() As Decimal()
+                            Dim info As New GTicketInfo(New GPriceCategory(GAutomat.GDeclaration.EContext.EContextCB, Nothing, pg, Nothing), pg, GData.GTicket.Find("1", "SKI1D"), 1)
+                            Assert.True(info.Init())
+                            Dim total, unit As Decimal
+                            Assert.True(info.GetPriceWithLinkTickets(#12/20/2026#, 1, total, unit), GDTAConfigurator.GetLastError())
+                            Assert.Equal({"INSUR/1"}, info.GetAdditionalProducts().Select(Function(l) l.Id))
+                            Return {unit, total}
+                        End Function
+            GSDControl.GAccessControl.CurrentAccessControlType = GSDControl.GAccessControl.AccessControlTypeEnum.None
+            Assert.Equal({52D, 61D}, price())
+            GSDControl.GAccessControl.CurrentAccessControlType = GSDControl.GAccessControl.AccessControlTypeEnum.DTA
+            Assert.True(GAutomat.GDTA.Init())
+            GAutomat.GGlobal.SOpeTransaction = New GSale.GSOperation With {.TransactionCode = 1}
+            Dim gsl As GSale.GGSale = New GSale.GSLGlobal().GSL
+            gsl.SCashState = New GSale.GSCashState
+            Assert.Equal({49D, 57.5D}, price())
+        End Using
+    End Sub
+
 End Class

@@ -39,12 +39,19 @@ Public Class GSaleInfo
         _ticketInfo = ticketInfo
     End Sub
 
+    ''' <summary>The line can be sold today: the ticket's sale authorization holds.</summary>
     Public Function PrepareSale() As Boolean
-        Throw New NotImplementedException()
+        Return _ticketInfo.IsTicketOKForSale(Now, Today)
     End Function
 
+    ''' <summary>Puts the line of the order item in the basket; an item without quantity is refused.</summary>
     Public Function ValidateSale(ByVal oi As GACDTA.GOrderItem) As Boolean
-        Throw New NotImplementedException()
+        If oi.Operation.Quantity <= 0 Then
+            LogError("ValidateSale: no quantity for " & oi.Ticket.Code.Value)
+            Return False
+        End If
+        SaleInfos.Add(Me)
+        Return True
     End Function
 End Class
 

@@ -50,25 +50,57 @@ Namespace GACDTA
             Return New Result With {.Value = True}
         End Function
 
+        ''' <summary>The reservation of that number from the sales service, its items linked under their main items.</summary>
         Public Function GetReservation(ByVal companyCode As String, ByVal number As String, ByVal isWebShop As Boolean) As GOrder
-            Throw New NotImplementedException()
+            Dim backEnd As DTABackEnd.DTAService = Service(Function(c) c.SalesServiceURL)
+            If backEnd Is Nothing Then Return New GOrder With {.ErrorCode = GetOrderError.ErrCRMNotConnected}
+            backEnd.Record("GetReservation " & number & If(isWebShop, " web shop", ""))
+            Dim rows As List(Of String()) = backEnd.Rows("reservations").FindAll(Function(r) r(0) = number AndAlso r(1) = If(isWebShop, "1", "0"))
+            If rows.Count = 0 Then Return New GOrder With {.ErrorCode = GetOrderError.ErrNoExist}
+            Dim order As New GOrder
+            Dim items As New Dictionary(Of String, GOrderItem)
+            For Each r As String() In rows
+                Dim item As New GOrderItem With {.Ticket = GData.GTicket.Find(companyCode, r(4)), .PriceGroup = GData.GPriceGroup.Find(companyCode, r(5)), .TicketUsage = CShort(r(6))}
+                item.Operation.Quantity = CShort(r(7))
+                item.Operation.TicketPrice.Value = Double.Parse(r(8), Globalization.CultureInfo.InvariantCulture)
+                item.Operation.StartValidityDate.Value = Date.Parse(r(9), Globalization.CultureInfo.InvariantCulture)
+                item.Operation.LinkQuantity = CShort(r(10))
+                If item.Ticket Is Nothing OrElse item.PriceGroup Is Nothing Then Return New GOrder With {.ErrorCode = GetOrderError.ErrInvalidConfirmationNumber}
+                items(r(2)) = item
+                If r(3) = "" Then
+                    order.OrderItems.Add(item)
+                Else
+                    If items(r(3)).LinkedOperations Is Nothing Then items(r(3)).LinkedOperations = New List(Of GOrderItem)
+                    items(r(3)).LinkedOperations.Add(item)
+                End If
+            Next
+            Return order
         End Function
 
+        ''' <summary>Tells the sales service that the reserved order was sold.</summary>
         Public Function CommitReservedOrder(ByVal order As GOrder) As Result
-            Throw New NotImplementedException()
+            Return Send("CommitReservedOrder " & If(order Is Nothing, "", order.OrderItems.Count.ToString()))
         End Function
 
         Public Function UpdateBarcodeId(ByVal order As GOrder) As Result
-            Throw New NotImplementedException()
+            Return Send("UpdateBarcodeId " & If(order Is Nothing, "", order.OrderItems.Count.ToString()))
         End Function
 
         Public Sub RevokePermission(ByVal upid As String, ByVal reason As String)
-            Throw New NotImplementedException()
+            Send("RevokePermission " & upid & " " & reason)
         End Sub
 
         Public Sub BlockDataCarrier(ByVal companyCode As String, ByVal id As SalesService.DataCarrierIdView, ByVal from As Date, ByVal [until] As Date, ByVal reason As String)
-            Throw New NotImplementedException()
+            Send("BlockDataCarrier " & companyCode & " " & id.Id & " " & from.ToString("yyyy-MM-dd") & " " & [until].ToString("yyyy-MM-dd") & " " & reason)
         End Sub
+
+        ''' <summary>Sends a call to the sales service, which records it.</summary>
+        Private Shared Function Send(ByVal text As String) As Result
+            Dim backEnd As DTABackEnd.DTAService = Service(Function(c) c.SalesServiceURL)
+            If backEnd Is Nothing Then Return New Result With {.ErrorMessage = "The DTA sales service can't be reached."}
+            backEnd.Record(text)
+            Return New Result With {.Value = True}
+        End Function
 
         Public Function GetNotification(ByVal since As Date) As ConfigurationService.Notification()
             Throw New NotImplementedException()

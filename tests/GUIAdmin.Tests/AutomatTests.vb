@@ -78,4 +78,22 @@ Public Class AutomatTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ReservationListsItsPrintableLinkedItemsApart()
+        Using t As New TryOut
+            t.UseKiosk()
+            Assert.True(GDTAConfigurator.Import(True, New DeviceConfig With {.PrinterType = GAutomat.GDeclaration.EAutPrinterType.EPTVirtualPrinter}, Channel(t), False))
+            Assert.True(New GData.GDGlobal().GD.Init())
+            Assert.True(GAutomat.GDTA.Init())
+            GAutomat.GGlobal.MyCompany.Code.Value = "1"
+            GAutomat.GGlobal.SaleInfos.Clear()
+            Assert.Equal(GAutomat.GDeclaration.GetReservationsStatus.ErrNoExist, GAutomat.GDTA.GetReservations(GAutomat.GDeclaration.EReservationNumberType.DTAReservationNumber, "R999"))
+            Assert.Equal(GAutomat.GDeclaration.GetReservationsStatus.Success, GAutomat.GDTA.GetReservations(GAutomat.GDeclaration.EReservationNumberType.DTAReservationNumber, "R100"))
+            Assert.Equal(2, GAutomat.GGlobal.SaleInfos.Count)
+            Dim order As GACDTA.GOrder = CType(GetType(GAutomat.GDTA).GetField("_order", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), GACDTA.GOrder)
+            Assert.Equal({"INSUR"}, order.OrderItems(0).LinkedOperations.Select(Function(i) i.Ticket.Code.Value))
+            Assert.True(GAutomat.GDTA.CommitReservedOrder())
+        End Using
+    End Sub
+
 End Class

@@ -115,8 +115,10 @@ Public Class GNotification
     Public ReadOnly Property Time As Date
     Public ReadOnly Property Text As String
 
+    ''' <summary>The notification's text in the language, else its first text.</summary>
     Public Sub New(ByVal notification As GACDTA.ConfigurationService.Notification, ByVal language As GDeclaration.ELanguageAutomat)
-        Throw New NotImplementedException()
+        Time = notification.Time
+        If Not notification.Texts.TryGetValue(language.ToString(), Text) Then Text = notification.Texts.Values.FirstOrDefault()
     End Sub
 
     Public Function CompareTo(ByVal other As Object) As Integer Implements IComparable.CompareTo

@@ -65,7 +65,13 @@ Public Module GGlobal
 
     ''' <summary>ORs in the feeders that the support's printer source uses.</summary>
     Public Sub SetFeederUsed(ByVal sup As GData.GPrintSupport, ByRef feeder1 As Boolean, ByRef feeder2 As Boolean, ByRef both As Boolean)
-        Throw New NotImplementedException()
+        If sup Is Nothing OrElse sup.PrinterSource Is Nothing Then Exit Sub
+        If sup.PrinterSource Is GDevice.PrinterSource.KeyCardStack1 OrElse sup.PrinterSource Is GDevice.PrinterSource.PaperStack1 Then
+            feeder2 = True
+        Else
+            feeder1 = True
+        End If
+        both = feeder1 And feeder2
     End Sub
 
     Public Function FindPriceMainTicket(ByVal priceGroup As GData.GPriceGroup, ByVal ticket As GData.GTicket, ByVal usage As Short, ByVal startValidityDate As GBasic.GBDate, ByVal quantity As Short, ByRef price As Double) As Boolean
@@ -110,9 +116,13 @@ Public Class GMTicket
 End Class
 
 Public Class GMagCard
-    ''' <summary>True when the ticket can't be charged to the magnetic card.</summary>
+    ''' <summary>True when the ticket can't be charged to the magnetic card: those listed, code then usage, in [MagCard] CashTickets of the settings.</summary>
     Public Function IsCashTicket(ByVal ticketCode As String, ByVal minUnit As Short) As Boolean
-        Throw New NotImplementedException()
+        Dim settings As New GBasic.GConfig
+        Dim cashTickets As String = ""
+        settings.Init(GBasic.GGBasic.SettingsFile)
+        settings.ReadString("MagCard", "CashTickets", "", cashTickets, False)
+        Return cashTickets.Split(","c).Contains(ticketCode & minUnit)
     End Function
 End Class
 

@@ -102,8 +102,14 @@ Namespace GACDTA
             Return New Result With {.Value = True}
         End Function
 
+        ''' <summary>The configuration service's notifications since the date (notifications.txt: id;time;language=text|…); Nothing when it can't be reached.</summary>
         Public Function GetNotification(ByVal since As Date) As ConfigurationService.Notification()
-            Throw New NotImplementedException()
+            Dim config As GNotificationConfig = GNotificationConfig.Find()
+            Dim backEnd As DTABackEnd.DTAService = If(config Is Nothing, Nothing, DTABackEnd.DTAService.Connect(config.ConfigurationServiceURL, config.UserName, config.Password))
+            If backEnd Is Nothing Then Return Nothing
+            backEnd.Record("GetNotification " & since.ToString("yyyy-MM-dd HH:mm:ss"))
+            Return backEnd.Rows("notifications").Select(Function(r) New ConfigurationService.Notification With {.Id = r(0), .Time = Date.Parse(r(1), Globalization.CultureInfo.InvariantCulture),
+                .Texts = r(2).Split("|"c).ToDictionary(Function(t) t.Split("="c)(0), Function(t) t.Substring(t.IndexOf("="c) + 1))}).Where(Function(n) n.Time > since).ToArray()
         End Function
 
         ''' <summary>Every product sold through DTA is access controlled.</summary>

@@ -58,7 +58,7 @@ Namespace GDTAImport
         End Function
 
         ''' <summary>The inventory tables that a catalogue fills, in the order their rows refer to each other.</summary>
-        Private Shared ReadOnly InventoryTables As String() = {"CustomerType", "ProductType", "Validity", "Support", "Ticket", "PriceGroup", "Price", "LinkTicket", "TaxRate"}
+        Private Shared ReadOnly InventoryTables As String() = {"CustomerType", "ProductType", "Unit", "Validity", "Support", "Ticket", "PriceGroup", "Price", "LinkTicket", "TaxRate", "PrintingFormat"}
 
         ''' <summary>Copies the catalogue's inventory rows into the company's tables of GData.</summary>
         Private Function ImportInventory(ByVal catalogId As String) As Boolean

@@ -68,8 +68,12 @@ Namespace GData
             Return True
         End Function
 
+        ''' <summary>Fills pf with the ticket's layout for the support and printer type in the price group.</summary>
         Public Function FindPrintingFormatInPG(ByVal pg As GPriceGroup, ByVal companyCode As GBString, ByVal supportCode As GBString, ByVal printerTypeCode As Object, ByVal type As GDeclaration.EPFType, ByVal pf As GPrintingFormat) As Boolean
-            Throw New NotImplementedException()
+            Dim rs As DAO.Recordset = GDataProxy.Row("SELECT Layout FROM PrintingFormat WHERE CompanyCode=@p0 AND PriceGroup_Code=@p1 AND Ticket_Code=@p2 AND Support_Code=@p3 AND PrinterType=@p4 AND Type=@p5", companyCode.Value, pg.Code.Value, Code.Value, supportCode.Value, CInt(printerTypeCode), CInt(type))
+            If rs Is Nothing Then Return False
+            pf.Layout.SQLToVB(rs.Fields("Layout").Value)
+            Return True
         End Function
 
         Public Function FindAllLinkTicketsInPG(ByVal pg As GPriceGroup) As GLinkTicket()
@@ -171,7 +175,7 @@ Namespace GData
         Public Property SortOrder As Long
 
         Public Shared Function FindBestLabel(ByVal companyCode As GBString, ByVal code As GBString, ByVal lang As GDeclaration.ELanguage, ByVal glv As GLabelView) As Boolean
-            Throw New NotImplementedException()
+            Return GDataProxy.Label("SELECT Label FROM CustomerType WHERE CompanyCode=@p0 AND Code=@p1", glv, companyCode.Value, code.Value)
         End Function
     End Class
 
@@ -179,7 +183,7 @@ Namespace GData
         Public Property SortOrder As Long
 
         Public Shared Function FindBestLabel(ByVal companyCode As GBString, ByVal code As GBString, ByVal lang As GDeclaration.ELanguage, ByVal glv As GLabelView) As Boolean
-            Throw New NotImplementedException()
+            Return GDataProxy.Label("SELECT Label FROM ProductType WHERE CompanyCode=@p0 AND Code=@p1", glv, companyCode.Value, code.Value)
         End Function
     End Class
 
@@ -187,13 +191,13 @@ Namespace GData
         Public Property SortOrder As Long
 
         Public Shared Function FindBestLabel(ByVal companyCode As GBString, ByVal code As GBString, ByVal usage As Short, ByVal lang As GDeclaration.ELanguage, ByVal glv As GLabelView) As Boolean
-            Throw New NotImplementedException()
+            Return GDataProxy.Label("SELECT Label FROM Validity WHERE CompanyCode=@p0 AND Unit_Code=@p1 AND Usage=@p2", glv, companyCode.Value, code.Value, usage)
         End Function
     End Class
 
     Public Class GUnit
         Public Shared Function FindBestLabel(ByVal companyCode As GBString, ByVal code As GBString, ByVal lang As GDeclaration.ELanguage, ByVal glv As GLabelView) As Boolean
-            Throw New NotImplementedException()
+            Return GDataProxy.Label("SELECT Label FROM Unit WHERE CompanyCode=@p0 AND Code=@p1", glv, companyCode.Value, code.Value)
         End Function
     End Class
 
@@ -251,6 +255,7 @@ Namespace GData
     End Class
 
     Public Class GPrintingFormat
+        Public Property Layout As New GBString
     End Class
 
     Public Class GLinkTicket
@@ -265,7 +270,15 @@ Namespace GData
 
     ''' <summary>Cached reads of inventory rows; Nothing when not found.</summary>
     Public Class GDataProxy
-        Private Shared Function Row(ByVal sql As String, ByVal ParamArray values() As Object) As DAO.Recordset
+        ''' <summary>Fills glv with the row's label; the inventory holds one label for all languages.</summary>
+        Friend Shared Function Label(ByVal sql As String, ByVal glv As GLabelView, ByVal ParamArray values() As Object) As Boolean
+            Dim rs As DAO.Recordset = Row(sql, values)
+            If rs Is Nothing OrElse GBString.ConvertFromSQL(rs.Fields("Label").Value) = "" Then Return False
+            glv.Label = GBString.ConvertFromSQL(rs.Fields("Label").Value)
+            Return True
+        End Function
+
+        Friend Shared Function Row(ByVal sql As String, ByVal ParamArray values() As Object) As DAO.Recordset
             Dim rs As DAO.Recordset = New GDGlobal().GD.Database.Read(sql, values)
             Return If(rs Is Nothing OrElse rs.EOF, Nothing, rs)
         End Function

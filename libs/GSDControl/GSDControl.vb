@@ -18,11 +18,11 @@ Namespace GSDControl
         Public Shared Property CurrentAccessControl As GAccessControl
 
         Public Overridable Function IsProductControlled(ByVal filter As GProductFilter) As Boolean
-            Throw New NotImplementedException()
+            Return False
         End Function
 
         Public Overridable Function GetAccessControlProduct(ByVal filter As GProductFilter) As GProductView
-            Throw New NotImplementedException()
+            Return Nothing
         End Function
     End Class
 

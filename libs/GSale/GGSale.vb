@@ -119,8 +119,15 @@ Namespace GSale
             Return _shift.Execute("UPDATE SCashState SET Status=@p0, ClosingDate=@p1 WHERE InternalRef=@p2", CInt(SCashState.Status), Now, SCashState.InternalRef.Value)
         End Function
 
+        ''' <summary>Fills sope with the sale operation of the transaction in the connected shift.</summary>
         Public Function FindSOperationTransaction(ByVal transactionCode As Integer, ByVal sope As GSOperation) As Boolean
-            Throw New NotImplementedException()
+            Dim rs As DAO.Recordset = _shift.Read("SELECT * FROM SOperation WHERE TransactionCode=@p0", transactionCode)
+            If rs Is Nothing OrElse rs.EOF Then Return False
+            sope.TransactionCode = transactionCode
+            sope.CompanyCode.SQLToVB(rs.Fields("CompanyCode").Value)
+            sope.ContractCustomerCode.SQLToVB(rs.Fields("ContractCustomerCode").Value)
+            sope.Amount.Value = CDbl(rs.Fields("Amount").Value)
+            Return True
         End Function
     End Class
 
@@ -149,8 +156,14 @@ Namespace GSale
             Return FileName
         End Function
 
+        ''' <summary>Fills sope with the first payment of the transaction in the connected shift.</summary>
         Public Function FindFirstPaymentOperationFromTransaction(ByVal transactionCode As Integer, ByVal sope As GSOperation) As Boolean
-            Throw New NotImplementedException()
+            Dim rs As DAO.Recordset = New GSLGlobal().GSL.Shift.Read("SELECT * FROM SPayment WHERE TransactionCode=@p0 ORDER BY PaymentCode", transactionCode)
+            If rs Is Nothing OrElse rs.EOF Then Return False
+            sope.TransactionCode = transactionCode
+            sope.PaymentCode = CInt(rs.Fields("PaymentCode").Value)
+            sope.Amount.Value = CDbl(rs.Fields("Amount").Value)
+            Return True
         End Function
     End Class
 
@@ -164,8 +177,17 @@ Namespace GSale
         Public Property ContractCustomerCode As New GBString
         Public Property Amount As New GBDouble
 
+        Friend Property PaymentCode As Integer
+
+        ''' <summary>Adds the payment's more-infos of that code (such as "ICARD", the card that paid) to list.</summary>
         Public Sub FindAllSPaymentMoreInfos(ByVal list As List(Of GSPaymentMoreInfo), ByVal code As GBString)
-            Throw New NotImplementedException()
+            Dim rs As DAO.Recordset = New GSLGlobal().GSL.Shift.Read("SELECT Info FROM SPaymentMoreInfo WHERE TransactionCode=@p0 AND PaymentCode=@p1 AND Code=@p2", TransactionCode, PaymentCode, code.Value)
+            Do While rs IsNot Nothing AndAlso Not rs.EOF
+                Dim info As New GSPaymentMoreInfo
+                info.Info.SQLToVB(rs.Fields("Info").Value)
+                list.Add(info)
+                rs.MoveNext()
+            Loop
         End Sub
     End Class
 

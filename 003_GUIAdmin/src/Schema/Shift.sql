@@ -1,3 +1,5 @@
 -- A shift (cash state) database, written by the cash desk's sale program: its SCashState row and its operations.
 CREATE TABLE SCashState (CompanyCode VARCHAR(10) NOT NULL, InternalRef VARCHAR(40) NOT NULL PRIMARY KEY, UserCode VARCHAR(10), CashDeskCode VARCHAR(10), CashDeskModelCode VARCHAR(10), PositionNumber INTEGER NOT NULL DEFAULT 0, NumFirstTicket INTEGER NOT NULL DEFAULT 0, NumLastTicket INTEGER NOT NULL DEFAULT 0, AccountingDate DATETIME, CreationDate DATETIME, ClosingDate DATETIME, Status INTEGER NOT NULL DEFAULT 1, Signature VARCHAR(40));
 CREATE TABLE SOperation (TransactionCode INTEGER NOT NULL, CompanyCode VARCHAR(10), CurrencyCode VARCHAR(3), Amount DOUBLE NOT NULL DEFAULT 0, ContractCustomerCode VARCHAR(10));
+CREATE TABLE SPayment (TransactionCode INTEGER NOT NULL, PaymentCode INTEGER NOT NULL, Amount DOUBLE NOT NULL DEFAULT 0, PRIMARY KEY (TransactionCode, PaymentCode));
+CREATE TABLE SPaymentMoreInfo (TransactionCode INTEGER NOT NULL, PaymentCode INTEGER NOT NULL, Code VARCHAR(10) NOT NULL, Info VARCHAR(100));

@@ -20,6 +20,10 @@ Public Class AutomatTests
             Assert.Equal(GDTAConfigurator.CheckImportNeededEnum.ImportNeeded, GDTAConfigurator.CheckImportNeeded())
             Assert.True(GDTAConfigurator.SetCatalogsEnabledForSale({"C200"}))
             Assert.Equal({False, True}, GDTAConfigurator.GetCatalogs().Select(Function(c) c.SaleEnabled))
+            Assert.True(GDTAConfigurator.ChangeDeviceConfig(New DeviceConfig With {.PrinterType = GAutomat.GDeclaration.EAutPrinterType.EPTKeyDuo, .SerialPortKeyDetector = 3}, True))
+            Dim device As String = IO.File.ReadAllText(t.Root & "/Kiosk/Local/LocalIni/S2026/GDevice.ini")
+            Assert.Contains("Param=COM3,19200,N,8,1", device)
+            Assert.Contains("Support1=1,KC,1,8", device)
         End Using
     End Sub
 

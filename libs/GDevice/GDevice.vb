@@ -17,8 +17,52 @@ Namespace GDevice
     Public Class GGDevice
         ''' <summary>The device settings live under GLocalPath; usable when that folder is there.</summary>
         Public Function Init() As Boolean
-            Return New GBGlobal().GB.DirIsAccessible(New GBGlobal().GB.GLocalPath, True)
+            If Not New GBGlobal().GB.DirIsAccessible(New GBGlobal().GB.GLocalPath, True) Then Return False
+            Load()
+            Return True
         End Function
+
+        Private Shared ReadOnly Property SettingsFile As String
+            Get
+                Dim gb As GGBasic = New GBGlobal().GB
+                Return gb.GLocalPath & "\LocalIni\" & gb.ActiveSeasonCode & "\GDevice.ini"
+            End Get
+        End Property
+
+        ''' <summary>Reads back the printers, readers and supports that Save wrote.</summary>
+        Private Sub Load()
+            ResetPrintersAndReaders()
+            If Not IO.File.Exists(SettingsFile) Then Exit Sub
+            Dim ini As New GConfig
+            ini.Init(SettingsFile)
+            Dim count, number As Integer
+            ini.ReadLong("Device", "PrinterCount", 0, count)
+            For i As Integer = 1 To count
+                Dim p As New GPrinter
+                ini.ReadLong("Printer" & i, "Type", 0, number)
+                p.PrinterType = GPrinterType.GetKnownPrinterType(number)
+                ini.ReadString("Printer" & i, "Name", "", p.PrinterName, False)
+                ini.ReadString("Printer" & i, "Connection", "", p.Connection, False)
+                ini.ReadString("Printer" & i, "Param", "", p.Param, False)
+                ini.ReadBoolean("Printer" & i, "IsLocal", False, p.IsLocal)
+                Printers.Add(p)
+            Next
+            ini.ReadLong("Device", "ReaderCount", 0, count)
+            For i As Integer = 1 To count
+                ini.ReadLong("Reader" & i, "Printer", 0, number)
+                Readers.Add(New GReader With {.Printer = If(number > 0, Printers(number - 1), Nothing)})
+            Next
+            For Each kind As GDeclaration.SupportTypeEnum In [Enum].GetValues(GetType(GDeclaration.SupportTypeEnum))
+                If Not ini.ReadLong(kind.ToString(), "Count", 0, count) Then Continue For
+                Dim entries As New List(Of String())
+                For i As Integer = 1 To count
+                    Dim entry As String = ""
+                    ini.ReadString(kind.ToString(), "Support" & i, "", entry, False)
+                    entries.Add(entry.Split(","c))
+                Next
+                Supports(kind) = entries
+            Next
+        End Sub
 
         Public Function ConnectDB() As Boolean
             Return Init()
@@ -41,9 +85,8 @@ Namespace GDevice
 
         ''' <summary>Writes the printers, readers and supports into the season's GDevice.ini (GLocalPath\LocalIni\season).</summary>
         Public Function Save() As Boolean
-            Dim gb As GGBasic = New GBGlobal().GB
             Dim ini As New GConfig
-            ini.Init(gb.GLocalPath & "\LocalIni\" & gb.ActiveSeasonCode & "\GDevice.ini")
+            ini.Init(SettingsFile)
             Dim ok As Boolean = ini.WriteLong("Device", "PrinterCount", Printers.Count) AndAlso ini.WriteLong("Device", "ReaderCount", Readers.Count)
             For i As Integer = 0 To Printers.Count - 1
                 Dim p As GPrinter = Printers(i)

@@ -61,6 +61,7 @@ Public Class AutomatTests
             t.UseKiosk()
             Assert.True(GDTAConfigurator.Import(True, New DeviceConfig With {.PrinterType = GAutomat.GDeclaration.EAutPrinterType.EPTVirtualPrinter}, Channel(t), False))
             Assert.True(New GData.GDGlobal().GD.Init())
+            Assert.True(New GDevice.GDevGlobal().GDev.Init())
             GAutomat.GGlobal.bUseTPE = True
             Dim pg As GData.GPriceGroup = GData.GPriceGroup.Find("1", "PUB")
             Dim price = Function() As Decimal()

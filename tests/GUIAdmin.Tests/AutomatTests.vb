@@ -9,11 +9,16 @@ Public Class AutomatTests
         Return New SaleChannelConfig With {.ShortName = "KIOSK", .UserName = "kiosk", .Password = password, .InventoryServiceURL = dta, .PermissionServiceURL = dta, .SalesServiceURL = dta, .ConfigurationServiceURL = dta}
     End Function
 
+    ''' <summary>Lays out the machine's folders and imports the catalogues with a virtual printer.</summary>
+    Private Shared Sub Import(ByVal t As TryOut)
+        t.UseKiosk()
+        Assert.True(GDTAConfigurator.Import(True, New DeviceConfig With {.PrinterType = GAutomat.GDeclaration.EAutPrinterType.EPTVirtualPrinter}, Channel(t), False), GDTAConfigurator.GetLastError())
+    End Sub
+
     <Fact>
     Public Sub ImportBringsTheCatalogsThatCheckImportNeededThenCompares()
         Using t As New TryOut
-            t.UseKiosk()
-            Assert.True(GDTAConfigurator.Import(True, New DeviceConfig With {.PrinterType = GAutomat.GDeclaration.EAutPrinterType.EPTVirtualPrinter}, Channel(t), True), GDTAConfigurator.GetLastError())
+            Import(t)
             Assert.Equal({"C100 Mountain Lifts True", "C200 Glacier Resort True"}, GDTAConfigurator.GetCatalogs().Select(Function(c) c.CatalogId & " " & c.Name & " " & c.SaleEnabled))
             Assert.Equal(GDTAConfigurator.CheckImportNeededEnum.UpToDate, GDTAConfigurator.CheckImportNeeded())
             IO.File.WriteAllText(t.Root & "/DTA/catalogs.txt", "C100;Mountain Lifts;4")
@@ -30,9 +35,8 @@ Public Class AutomatTests
     <Fact>
     Public Sub RefusedLoginGivesAConnectionErrorAndItsText()
         Using t As New TryOut
-            t.UseKiosk()
+            Import(t)
             Dim catalogs As Catalog() = Nothing
-            Assert.True(GDTAConfigurator.Import(True, New DeviceConfig With {.PrinterType = GAutomat.GDeclaration.EAutPrinterType.EPTVirtualPrinter}, Channel(t), False))
             Assert.Equal(GDTAConfigurator.GetCatalogInfosStatusEnum.ErrorConnectionConcentrator, GDTAConfigurator.GetCatalogInfos(Channel(t, "wrong"), catalogs))
             Assert.Null(catalogs)
             Assert.Contains("ConnectInventory", GDTAConfigurator.GetLastError())
@@ -44,8 +48,7 @@ Public Class AutomatTests
     <Fact>
     Public Sub CardCheckMapsTheServiceAnswers()
         Using t As New TryOut
-            t.UseKiosk()
-            Assert.True(GDTAConfigurator.Import(True, New DeviceConfig With {.PrinterType = GAutomat.GDeclaration.EAutPrinterType.EPTVirtualPrinter}, Channel(t), False))
+            Import(t)
             Assert.True(GAutomat.GDTA.Init())
             Dim check = Function(id As String) GAutomat.GDTA.ValidateDataCarrier(New GKDLibCS.RFDataCarrier With {.Descriptor = id})
             Assert.Equal(GAutomat.GDeclaration.DTAValidateDataCarrierStatus.OK, check("04A1B2C3"))
@@ -58,8 +61,7 @@ Public Class AutomatTests
     <Fact>
     Public Sub TicketPriceAddsCautionAndMandatoryLinkAndDropsOptionalLinkWithoutPrice()
         Using t As New TryOut
-            t.UseKiosk()
-            Assert.True(GDTAConfigurator.Import(True, New DeviceConfig With {.PrinterType = GAutomat.GDeclaration.EAutPrinterType.EPTVirtualPrinter}, Channel(t), False))
+            Import(t)
             Assert.True(New GData.GDGlobal().GD.Init())
             Assert.True(New GDevice.GDevGlobal().GDev.Init())
             GAutomat.GGlobal.bUseTPE = True
@@ -86,8 +88,7 @@ Public Class AutomatTests
     <Fact>
     Public Sub ReservationListsItsPrintableLinkedItemsApart()
         Using t As New TryOut
-            t.UseKiosk()
-            Assert.True(GDTAConfigurator.Import(True, New DeviceConfig With {.PrinterType = GAutomat.GDeclaration.EAutPrinterType.EPTVirtualPrinter}, Channel(t), False))
+            Import(t)
             Assert.True(New GData.GDGlobal().GD.Init())
             Assert.True(GAutomat.GDTA.Init())
             GAutomat.GGlobal.MyCompany.Code.Value = "1"

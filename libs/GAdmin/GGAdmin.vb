@@ -274,6 +274,13 @@ Namespace GAdmin
             End Using
         End Sub
 
+        ''' <summary>Adds the button that closes the dialog, also on Escape.</summary>
+        Private Shared Sub AddCloseButton(ByVal f As Form, ByVal buttons As FlowLayoutPanel)
+            Dim close As New Button With {.Text = "Close", .AutoSize = True, .DialogResult = DialogResult.Cancel}
+            buttons.Controls.Add(close)
+            f.CancelButton = close
+        End Sub
+
         ''' <summary>Shows the rows of rs in a list, with a last row of the total of the column totalField.</summary>
         Private Sub ShowRows(ByVal title As String, ByVal rs As DAO.Recordset, ByVal totalField As String)
             If rs Is Nothing Then
@@ -326,9 +333,7 @@ Namespace GAdmin
                           End Sub
                 Add("Encrypt", AddressOf Encrypt)
                 Add("Decrypt", AddressOf Decrypt)
-                Dim close As New Button With {.Text = "Close", .AutoSize = True, .DialogResult = DialogResult.Cancel}
-                buttons.Controls.Add(close)
-                f.CancelButton = close
+                AddCloseButton(f, buttons)
                 f.ShowDialog()
             End Using
         End Sub
@@ -404,9 +409,7 @@ Namespace GAdmin
                 Add("Change location...", exists AndAlso allowChangeAccessLocation, Function() MoveDatabase(companyCode, configurator, name))
                 Add("Back up...", exists, Function() CopyDatabase(configurator.GetDSN(companyCode.Value).AccessDBQ, backupLocation, True))
                 Add("Restore...", exists, Function() CopyDatabase(configurator.GetDSN(companyCode.Value).AccessDBQ, backupLocation, False))
-                Dim close As New Button With {.Text = "Close", .AutoSize = True, .DialogResult = DialogResult.Cancel}
-                buttons.Controls.Add(close)
-                f.CancelButton = close
+                AddCloseButton(f, buttons)
                 Show()
                 f.ShowDialog()
             End Using

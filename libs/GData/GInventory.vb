@@ -29,11 +29,15 @@ Namespace GData
 
         ''' <summary>The ticket of that company and code; Nothing when there is none.</summary>
         Public Shared Function Find(ByVal companyCode As String, ByVal code As String) As GTicket
-            Dim rs As DAO.Recordset = New GDGlobal().GD.Database.Read("SELECT * FROM Ticket WHERE CompanyCode=@p0 AND Code=@p1", companyCode, code)
-            If rs Is Nothing OrElse rs.EOF Then Return Nothing
+            Dim rs As DAO.Recordset = TicketRow(companyCode, code)
+            If rs Is Nothing Then Return Nothing
             Dim t As New GTicket
             t.Load(rs)
             Return t
+        End Function
+
+        Private Shared Function TicketRow(ByVal companyCode As String, ByVal code As String) As DAO.Recordset
+            Return GDataProxy.Row("SELECT * FROM Ticket WHERE CompanyCode=@p0 AND Code=@p1", companyCode, code)
         End Function
 
         Private Sub Load(ByVal rs As DAO.Recordset)
@@ -109,8 +113,8 @@ Namespace GData
             Do While _links IsNot Nothing AndAlso _linkIndex < _links.Count
                 Dim row As Dictionary(Of String, Object) = _links(_linkIndex)
                 _linkIndex += 1
-                Dim rs As DAO.Recordset = New GDGlobal().GD.Database.Read("SELECT * FROM Ticket WHERE CompanyCode=@p0 AND Code=@p1", CompanyCode.Value, row("Link_Code"))
-                If rs Is Nothing OrElse rs.EOF Then Continue Do
+                Dim rs As DAO.Recordset = TicketRow(CompanyCode.Value, CStr(row("Link_Code")))
+                If rs Is Nothing Then Continue Do
                 link.Load(rs)
                 type = CType(CInt(row("LinkType")), GDeclaration.ELinkTicketType)
                 printedOnMain.Value = CBool(row("PrintedOnMainTicket"))
@@ -146,8 +150,8 @@ Namespace GData
         Public Property ExternalRef As New GBString
 
         Public Shared Function Find(ByVal companyCode As String, ByVal code As String) As GPriceGroup
-            Dim rs As DAO.Recordset = New GDGlobal().GD.Database.Read("SELECT * FROM PriceGroup WHERE CompanyCode=@p0 AND Code=@p1", companyCode, code)
-            If rs Is Nothing OrElse rs.EOF Then Return Nothing
+            Dim rs As DAO.Recordset = GDataProxy.Row("SELECT * FROM PriceGroup WHERE CompanyCode=@p0 AND Code=@p1", companyCode, code)
+            If rs Is Nothing Then Return Nothing
             Dim pg As New GPriceGroup
             pg.Code.SQLToVB(rs.Fields("Code").Value)
             pg.CompanyCode.SQLToVB(rs.Fields("CompanyCode").Value)
@@ -304,8 +308,8 @@ Namespace GData
         End Function
 
         Public Shared Function GetSupport(ByVal key As GCodeAndCompany) As GSupport
-            Dim rs As DAO.Recordset = New GDGlobal().GD.Database.Read("SELECT * FROM Support WHERE CompanyCode=@p0 AND Code=@p1", key.CompanyCode, key.Code)
-            If rs Is Nothing OrElse rs.EOF Then Return Nothing
+            Dim rs As DAO.Recordset = Row("SELECT * FROM Support WHERE CompanyCode=@p0 AND Code=@p1", key.CompanyCode, key.Code)
+            If rs Is Nothing Then Return Nothing
             Dim support As New GSupport With {.MediaKind = CType(CInt(rs.Fields("MediaKind").Value), GDevice.GDeclaration.MediaKindEnum)}
             support.Code.SQLToVB(rs.Fields("Code").Value)
             support.CompanyCode.SQLToVB(rs.Fields("CompanyCode").Value)

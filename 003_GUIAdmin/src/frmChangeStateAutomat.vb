@@ -127,6 +127,7 @@ Friend Class frmChangeStateAutomat
 	
 	Function ShowIt() As String
 		
+		bOK = False
 		ShowDialog()
 		' Cancel, Esc and the close box all leave bOK False, so they return an empty text.
 		If bOK = True Then

@@ -243,11 +243,12 @@ Namespace GData
 
         Private _isAdmin As Boolean
         Private _storedPassword As String = ""
+        Private _loadedCode As String = ""
 
-        ''' <summary>The cashier has the administrator profile.</summary>
+        ''' <summary>The loaded cashier has the administrator profile and the typed code and password are its own.</summary>
         Public ReadOnly Property IsAdmin As Boolean
             Get
-                Return _isAdmin
+                Return _isAdmin AndAlso Code.Value = _loadedCode AndAlso Password.Value = _storedPassword
             End Get
         End Property
 
@@ -258,6 +259,7 @@ Namespace GData
             Surname.SQLToVB(rs.Fields("Surname").Value)
             _storedPassword = GBString.ConvertFromSQL(rs.Fields("Password").Value)
             _isAdmin = CBool(rs.Fields("IsAdmin").Value)
+            _loadedCode = Code.Value
         End Sub
 
         Public Function ValidatePassword(ByVal pwd As GBString) As Boolean

@@ -27,6 +27,9 @@ Public Class LoginTests
             Assert.False(GGlobal.Connect("1", "CASH", "wrong"))
             GGlobal.UI = New GGUIAdmin
             Assert.False(GGlobal.Connect("1", "ADMIN", "wrong"))
+            GGlobal.UI = New GGUIAdmin
+            Assert.False(GGlobal.Connect("1", "ADM", "nope"))
+            Assert.True(GGlobal.Connect("1", "ADM", "adm123"))
         End Using
     End Sub
 

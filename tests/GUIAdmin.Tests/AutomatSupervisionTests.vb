@@ -62,4 +62,17 @@ Public Class AutomatSupervisionTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ClosedReasonDialogGivesNoReasonAfterAValidatedOne()
+        Using t As New TryOut
+            Assert.True(GGlobal.Config.WriteSection("MsgAutomat", 1, {"Msg0"}, {"Snow storm"}))
+            Using closer As New DialogCloser("Validate")
+                Assert.Equal("Snow storm", frmChangeStateAutomat.DefInstance.ShowIt())
+            End Using
+            Using closer As New DialogCloser
+                Assert.Equal("", frmChangeStateAutomat.DefInstance.ShowIt())
+            End Using
+        End Using
+    End Sub
+
 End Class

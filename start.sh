@@ -32,9 +32,10 @@ if [ ! -d "$tryout" ]; then
   for sql in $(cd "$seed/shifts" && find . -name '*.sql'); do
     mkdb "Seasons/S2026/DB/${sql%.sql}.mdb" "$schema/Shift.sql" "$seed/shifts/$sql"
   done
+  rm -f "$bin/GBasic.ini"
 fi
-# The settings file beside the program gives GBasic its folders.
-cp "$tryout/GBasic.ini" "$bin/GBasic.ini"
+# The settings file beside the program gives GBasic its folders; a season's activation rewrites it there.
+[ -f "$bin/GBasic.ini" ] || cp "$tryout/GBasic.ini" "$bin/GBasic.ini"
 export MONO_IOMAP=all LANG=en_GB.UTF-8
 # Mono names another process after its executable, so the program runs under a copy of mono named
 # GUIAdmin: that way the check for a second copy running sees the first one.

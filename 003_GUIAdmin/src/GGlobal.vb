@@ -148,10 +148,13 @@ Module GGlobal
         GUIAdmin.frmAdmin.DefInstance.Hide()
         MsgBox(msg, MsgBoxStyle.Information, Title)
         GUIAdmin.frmAdmin.DefInstance.Close()
+        ' Mono: closing the main window from inside a modal dialog does not end Application.Run; the program ends here.
+        End
     End Sub
     Public Sub ExitWitouthMessage()
         GUIAdmin.frmAdmin.DefInstance.ExitWithoutMsg = True
         GUIAdmin.frmAdmin.DefInstance.Hide()
         GUIAdmin.frmAdmin.DefInstance.Close()
+        End
     End Sub
 End Module

@@ -223,6 +223,11 @@ LError:
         RefreshList()
     End Sub
 
+    ''' <summary>A closed modal form is only hidden: closing the supervision ends its refresh and beep.</summary>
+    Private Sub frmSuperAutomat_Closed(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Closed
+        tmrRefresh.Enabled = False
+    End Sub
+
     Private Sub RefreshList()
 		Dim LAutomatPath As String
 		Dim objConfig As New GBasic.GConfig

@@ -121,7 +121,7 @@ Partial Class frmSupervision
         '
         'tmrRefresh
         '
-        Me.tmrRefresh.Enabled = True
+        Me.tmrRefresh.Enabled = False
         Me.tmrRefresh.Interval = 1000
         '
         'tmrDateTime

@@ -140,10 +140,6 @@ TimerSet:
         End If
 
 
-        'Start the counter
-        tmrRefresh.Interval = 1000
-        tmrRefresh.Enabled = True
-
         mnuON.Checked = True
         mnuON.Enabled = True
         mnuOFF.Checked = False
@@ -162,7 +158,17 @@ TimerSet:
         updatePositionsLabels()
         updateTDBGrid1AndLblCashDesk(CStr(TreeView1.SelectedNode.Tag))
 
+        'Start the counter once the tree is built
+        tmrRefresh.Interval = 1000
+        tmrRefresh.Enabled = True
+
         Cursor = System.Windows.Forms.Cursors.Default
+    End Sub
+
+    ''' <summary>A closed modal form is only hidden: closing the supervision ends its refresh.</summary>
+    Private Sub frmSupervision_Closed(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Closed
+        tmrRefresh.Enabled = False
+        tmrDateTime.Enabled = False
     End Sub
 
     Private Sub loadMessage()

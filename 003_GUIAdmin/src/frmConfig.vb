@@ -294,6 +294,8 @@ Partial Friend Class frmConfig
 
 	Private Sub frmConfig_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Dim sTimer As String
+        ' Mono closes the form for Cancel's DialogResult before cmdCancel_Click sets Cal, which Closing asks on.
+        cmdCancel.DialogResult = System.Windows.Forms.DialogResult.None
 
 		Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 		MyForm.Frm = Me

@@ -901,9 +901,10 @@ Partial Friend Class frmControlSale
         tSelect(3) = IIf(chkSelAll.Checked, 4, 0)
         X.Redim(0, -1, 0, 13)
         If MDB.Init(GAdminGAdminGlobal_definst.GADM.ControlSale.strPathControlSale, False) Then
-            If MDB.ExecuteQueryWithResult("SELECT * FROM CCashState WHERE CompanyCode" & GGlobal.UI.Company.Code.VBtoSQLEgal _
-                    & " AND ControlState IN (" & tSelect(0) & "," & tSelect(1) & "," & tSelect(2) & "," & tSelect(3) & ")" _
-                    & " ORDER BY CashDeskCode, AccountingDate, PositionNumber", rs, count) Then
+            rs = MDB.Read("SELECT * FROM CCashState WHERE CompanyCode=@p0 AND ControlState IN (@p1,@p2,@p3,@p4) ORDER BY CashDeskCode, AccountingDate, PositionNumber", _
+                    GGlobal.UI.Company.Code.Value, tSelect(0), tSelect(1), tSelect(2), tSelect(3))
+            If rs IsNot Nothing Then
+                count = rs.RecordCount
                 X.Redim(0, count - 1, 0, 13)
                 For row = 0 To count - 1
                     CCashState = New GAdmin.GCCashState

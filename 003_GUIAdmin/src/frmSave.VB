@@ -49,7 +49,7 @@ Friend Class frmSave
 		
 		Content.checkedContent = Content.visibleContent
 		
-		If Content.ShowDialog() <> System.Windows.Forms.DialogResult.OK Or Content.checkedContent = GAdmin.GDeclaration.EBackupContent.TNone Then Exit Sub
+		If Content.ShowDialog() <> System.Windows.Forms.DialogResult.OK Or Content.checkedContent = GAdmin.GDeclaration.EBackupContent.ENothing Then Exit Sub
 		
 		If MsgBox(MMessage.FindMessage(11, ELabel.EmsgRestore), MsgBoxStyle.Question + MsgBoxStyle.YesNoCancel + MsgBoxStyle.DefaultButton3, MMessage.FindMessage(11, ELabel.EmsgRestoreTitle)) <> MsgBoxResult.Yes Then Exit Sub
 		

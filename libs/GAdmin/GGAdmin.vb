@@ -24,7 +24,6 @@ Namespace GAdmin
 
         <Flags>
         Public Enum EBackupContent
-            TNone = 0
             ENothing = 0
             GDTA_DB = &H1
             GSTOCK_DB = &H2
@@ -644,12 +643,21 @@ Namespace GAdmin
         End Function
 
         Public Function ResetAllClients() As Boolean
-            Return ResetSalesClients() AndAlso GMDBDAO.ExecuteIn("GGClient", "DELETE FROM Client")
+            Return ResetSalesClients() AndAlso ExecuteInClients("DELETE FROM Client")
         End Function
 
         ''' <summary>Deletes the clients' sales and keeps the clients.</summary>
         Public Function ResetSalesClients() As Boolean
-            Return GMDBDAO.ExecuteIn("GGClient", "DELETE FROM ClientSale")
+            Return ExecuteInClients("DELETE FROM ClientSale")
+        End Function
+
+        ''' <summary>Runs a statement on the client database in use: the one that the company's data source names.</summary>
+        Private Shared Function ExecuteInClients(ByVal sql As String) As Boolean
+            Dim dsn As GDsn = New GGCLient.GGCGlobal().GGC.GetDSN(New GAdminGlobal().GADM.CashDesk.CompanyCode.Value)
+            If dsn Is Nothing Then Return GMDBDAO.ExecuteIn("GGClient", sql)
+            Using db As New GMDBDAO
+                Return db.Init(dsn.AccessDBQ, False) AndAlso db.Execute(sql)
+            End Using
         End Function
 
         ''' <summary>Deletes the sales of the desk, then all its sale data as InitSale does.</summary>

@@ -15,6 +15,9 @@ Namespace GAdmin
         Public Property EndDate As New GBDate
         Public Property Status As New GBInteger
 
+        ''' <summary>The folder the season's data was in when it was read.</summary>
+        Private _loadedPath As String = ""
+
         Private Shared ReadOnly Property Database As GMDBDAO
             Get
                 Return New GAdminGlobal().GADM.Database
@@ -41,6 +44,7 @@ Namespace GAdmin
             EndDate.SQLToVB(rs.Fields("EndDate").Value)
             path.SQLToVB(rs.Fields("Path").Value)
             Status.SQLToVB(rs.Fields("Status").Value)
+            _loadedPath = path.Value
             Return True
         End Function
 
@@ -166,6 +170,18 @@ Namespace GAdmin
         ''' <summary>Closes the current season; without keepCashStates its shift files (DB\&lt;company&gt;\) are deleted.</summary>
         Public Function CloseCurrent(ByVal keepCashStates As Boolean) As Boolean
             If Status.Value <> GDeclaration.GSeasonStatus.SS_CURRENT Then Return Fail("The season is not the current one.", "CloseCurrent")
+            ' A new folder chosen for the season: its data moves there, and the settings follow when it is the active one.
+            If _loadedPath <> "" AndAlso UCase(path.Value) <> UCase(_loadedPath) Then
+                Dim newPath As String = path.Value
+                path.Value = _loadedPath
+                If Not MoveTo(newPath) Then
+                    Update()
+                    Return False
+                End If
+                path.Value = newPath
+                _loadedPath = newPath
+                If isActive() AndAlso Not Activate() Then Return False
+            End If
             If Not keepCashStates AndAlso IO.Directory.Exists(GetDataPath() & "\DB") Then
                 For Each companyFolder As String In IO.Directory.GetDirectories(GetDataPath() & "\DB")
                     IO.Directory.Delete(companyFolder, True)
@@ -212,6 +228,7 @@ Namespace GAdmin
                         result("Shared/" & f.Substring(sharedFolder.Length + 1).Replace("\", "/")) = f
                     Next
                 End If
+                result("DB/" & DatabaseFiles(GDeclaration.EBackupContent.GDTA_DB)) = seasonPath & "\DB\" & DatabaseFiles(GDeclaration.EBackupContent.GDTA_DB)
             ElseIf DatabaseFiles.ContainsKey(content) Then
                 result("DB/" & DatabaseFiles(content)) = seasonPath & "\DB\" & DatabaseFiles(content)
                 If content = GDeclaration.EBackupContent.EDBDataOnly AndAlso IO.Directory.Exists(seasonPath & "\INI") Then
@@ -248,7 +265,7 @@ Namespace GAdmin
         ''' <summary>What this installation can back up: the active season's databases that exist, and the shared files.</summary>
         Public Shared Function GetAllowedContent(ByVal company As GCompany) As GDeclaration.EBackupContent
             Dim gb As GGBasic = New GBGlobal().GB
-            Dim allowed As GDeclaration.EBackupContent = GDeclaration.EBackupContent.TNone
+            Dim allowed As GDeclaration.EBackupContent = GDeclaration.EBackupContent.ENothing
             For Each c As GDeclaration.EBackupContent In DatabaseFiles.Keys
                 If IO.File.Exists(gb.GPath & "\DB\" & DatabaseFiles(c)) Then allowed = allowed Or c
             Next
@@ -261,7 +278,7 @@ Namespace GAdmin
             Try
                 Using zip As IO.Compression.ZipArchive = IO.Compression.ZipFile.OpenRead(FileName)
                     Dim entry As IO.Compression.ZipArchiveEntry = zip.GetEntry(ContentEntry)
-                    If entry Is Nothing Then Return GDeclaration.EBackupContent.TNone
+                    If entry Is Nothing Then Return GDeclaration.EBackupContent.ENothing
                     Using r As New IO.StreamReader(entry.Open())
                         Dim line As String = r.ReadToEnd().Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).FirstOrDefault(Function(l) l.StartsWith("Content="))
                         Return CType(If(line Is Nothing, 0, CInt(line.Substring(8))), GDeclaration.EBackupContent)
@@ -269,15 +286,15 @@ Namespace GAdmin
                 End Using
             Catch ex As IO.InvalidDataException
                 Fail(ex.Message, "GetBackupContent")
-                Return GDeclaration.EBackupContent.TNone
+                Return GDeclaration.EBackupContent.ENothing
             End Try
         End Function
 
         Public Shared Function GetContentLabel(ByVal content As GDeclaration.EBackupContent) As String
             Select Case content
-                Case GDeclaration.EBackupContent.TNone : Return "Nothing"
+                Case GDeclaration.EBackupContent.ENothing : Return "Nothing"
                 Case GDeclaration.EBackupContent.EDBDataOnly : Return "Company data and season settings"
-                Case GDeclaration.EBackupContent.Dta : Return "Shared files (all seasons)"
+                Case GDeclaration.EBackupContent.Dta : Return "DTA database and shared files (all seasons)"
                 Case Else : Return DatabaseFiles(content) & " database"
             End Select
         End Function
@@ -321,7 +338,7 @@ Namespace GAdmin
                     For Each c As GDeclaration.EBackupContent In Contents(content And GetBackupContent(Nothing))
                         For Each entry As IO.Compression.ZipArchiveEntry In zip.Entries
                             If Not BelongsTo(entry.FullName, c) Then Continue For
-                            Dim target As String = If(c = GDeclaration.EBackupContent.Dta, New GBGlobal().GB.GSharedPath & "\" & entry.FullName.Substring(7), season.GetDataPath() & "\" & entry.FullName)
+                            Dim target As String = If(entry.FullName.StartsWith("Shared/"), New GBGlobal().GB.GSharedPath & "\" & entry.FullName.Substring(7), season.GetDataPath() & "\" & entry.FullName)
                             IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(target))
                             IO.Compression.ZipFileExtensions.ExtractToFile(entry, target, True)
                         Next
@@ -337,7 +354,7 @@ Namespace GAdmin
         End Function
 
         Private Shared Function BelongsTo(ByVal entryName As String, ByVal content As GDeclaration.EBackupContent) As Boolean
-            If content = GDeclaration.EBackupContent.Dta Then Return entryName.StartsWith("Shared/")
+            If content = GDeclaration.EBackupContent.Dta Then Return entryName.StartsWith("Shared/") OrElse entryName = "DB/" & DatabaseFiles(GDeclaration.EBackupContent.GDTA_DB)
             Return entryName = "DB/" & DatabaseFiles(content) OrElse (content = GDeclaration.EBackupContent.EDBDataOnly AndAlso entryName.StartsWith("INI/"))
         End Function
 

@@ -238,8 +238,10 @@ Namespace GUI
 
         Private ReadOnly _bar As StatusBar
 
+        ''' <summary>Takes the bar and puts it in its normal state, with no text.</summary>
         Public Sub New(ByVal bar As StatusBar)
             _bar = bar
+            State(EIcon.Normal, "")
         End Sub
 
         Public Sub State(ByVal mode As Integer, ByVal text As String)

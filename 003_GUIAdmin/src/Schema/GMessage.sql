@@ -40,7 +40,7 @@ INSERT INTO Message VALUES (7,1,'Open'),(7,2,'Current'),(7,3,'Closed'),(7,4,'Cop
 -- 8: close season
 INSERT INTO Message VALUES (8,0,'Close the season'),(8,1,'Close'),(8,2,'Cancel'),(8,3,'Keep the shifts'),
 (8,4,'Once closed, the season can no longer be sold.'),(8,5,'Close the current season?'),(8,6,'The season is closed.'),
-(8,7,'Close the current season and keep its shifts?'),(8,8,'Closing the season'),(8,9,'Done'),(8,10,'Folder'),(8,11,'...'),
+(8,7,'Close the current season and keep its shifts?'),(8,8,'Closing the season'),(8,9,'Done'),(8,10,'Folder'),(8,11,'Browse'),
 (8,12,'Choose the folder of the season'),(8,13,'The season is on a remote folder.');
 -- 4: configuration
 INSERT INTO Message VALUES (4,0,'Configuration'),(4,3,'Folders'),(4,4,'Background picture'),(4,6,''),(4,7,'Interface'),(4,8,'Administrator'),

@@ -27,6 +27,21 @@ Public Class BackupTests
     End Sub
 
     <Fact>
+    Public Sub DtaBackupHoldsTheDtaDatabaseThatTheResetEmpties()
+        Using t As New TryOut
+            Dim season As New GSeason
+            Assert.True(season.FindActive())
+            Dim backup As New GBackup(t.Root & "/Backup/" & GBackup.GetNewFileName())
+            Assert.True(backup.Archive("1", season, GAdmin.GDeclaration.EBackupContent.Dta))
+            Dim sales As Integer = DatabaseToolTests.Count("GDta", "SELECT COUNT(*) FROM DTASale")
+            Assert.True(GDta.GGDta.ResetSales(New GBString("1"), True))
+            Assert.True(backup.Restore("1", season, GAdmin.GDeclaration.EBackupContent.Dta))
+            Assert.NotEqual(0, sales)
+            Assert.Equal(sales, DatabaseToolTests.Count("GDta", "SELECT COUNT(*) FROM DTASale"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub BackupsAreListedBySeasonAndDeleted()
         Using t As New TryOut
             Dim folder As String = t.Root & "/Backup"

@@ -63,6 +63,22 @@ Public Class SeasonTests
     End Sub
 
     <Fact>
+    Public Sub ClosingOntoAnotherFolderMovesTheActiveSeasonThere()
+        Using t As New TryOut
+            Dim current As New GSeason
+            Assert.True(current.FindCurrent())
+            current.path.Value = t.Root & "/Archive"
+            Assert.True(current.Update())
+            Call New GAdminGlobal().GADM.DisconnectAll()
+            Assert.True(current.CloseCurrent(True))
+            Assert.True(IO.File.Exists(t.Root & "/Archive/S2026/DB/GData.mdb"))
+            Assert.Equal(current.GetDataPath(), New GBGlobal().GB.GPath)
+            Assert.True(current.Find(New GBString("S2026")))
+            Assert.Equal(t.Root & "/Archive", current.path.Value)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ActivateSwitchesTheDataTheProgramUses()
         Using t As New TryOut
             Dim s As GSeason = NewSeason(t, "S2027")

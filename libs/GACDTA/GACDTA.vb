@@ -28,36 +28,35 @@ Namespace GACDTA
         Public Property Message As String = ""
     End Class
 
-    ''' <summary>DTA access control: the permission, reservation and configuration services of the back end.</summary>
+    ''' <summary>DTA access control: the permission, reservation and configuration services of the back end, which answer the calls handed on to them.</summary>
     Public Class GAccessControlDTA
         Inherits GSDControl.GAccessControl
 
-        ''' <summary>The identification service of the back end named by the DTA config, logged in; Nothing when it can't be reached.</summary>
-        Friend Shared Function Service(ByVal url As Func(Of GCConfig, String)) As DTABackEnd.DTAService
+        ''' <summary>The back end at the permission (or sales) address of the DTA config, logged in; Nothing when it can't be reached or refuses the login.</summary>
+        Friend Shared Function Service(ByVal permission As Boolean) As DTABackEnd.DTAService
             Dim config As GCConfig = GCConfig.Find()
-            If config Is Nothing Then Return Nothing
-            Return DTABackEnd.DTAService.Connect(url(config), config.UserName, config.Password)
+            If config Is Nothing Then
+                DTABackEnd.DTAService.LastError = "DTA is not configured."
+                Return Nothing
+            End If
+            Return DTABackEnd.DTAService.Connect(If(permission, config.PermissionServiceURL, config.SalesServiceURL), config.UserName, config.Password)
         End Function
 
-        ''' <summary>Asks the permission service whether the key card that was read may take a new permission.</summary>
+        ''' <summary>Asks the permission service whether the key card that was read may take a new permission of the company (for the ticket, when one is given).</summary>
         Public Function ValidateDataCarrier(ByVal companyCode As String, ByVal dc As GKDLibCS.RFDataCarrier, ByVal t As GData.GTicket, ByVal pg As GData.GPriceGroup, ByVal flag As Boolean, ByRef iv As IdentificationValidationEnum) As Result
-            Dim backEnd As DTABackEnd.DTAService = Service(Function(c) c.PermissionServiceURL)
-            If backEnd Is Nothing Then Return New Result With {.ErrorMessage = "The permission service can't be reached."}
-            Dim id As String = dc.Descriptor.ToString()
-            backEnd.Record("ValidateDataCarrier " & companyCode & " " & id)
-            Dim card As String() = backEnd.Rows("cards").Find(Function(r) r(0) = id)
-            iv = If(card Is Nothing, IdentificationValidationEnum.UnknownIdentification, CType(CInt(card(1)), IdentificationValidationEnum))
+            Dim backEnd As DTABackEnd.DTAService = Service(True)
+            If backEnd Is Nothing Then Return New Result With {.ErrorMessage = DTABackEnd.DTAService.LastError}
+            iv = CType(backEnd.ValidateDataCarrier(companyCode, dc.Descriptor.ToString(), If(t Is Nothing, "", GGBasic.FormatId(t.CompanyCode, t.Code))), IdentificationValidationEnum)
             Return New Result With {.Value = True}
         End Function
 
-        ''' <summary>The reservation of that number from the sales service, its items linked under their main items.</summary>
+        ''' <summary>The open reservation of that number from the sales service, its items linked under their main items.</summary>
         Public Function GetReservation(ByVal companyCode As String, ByVal number As String, ByVal isWebShop As Boolean) As GOrder
-            Dim backEnd As DTABackEnd.DTAService = Service(Function(c) c.SalesServiceURL)
+            Dim backEnd As DTABackEnd.DTAService = Service(False)
             If backEnd Is Nothing Then Return New GOrder With {.ErrorCode = GetOrderError.ErrCRMNotConnected}
-            backEnd.Record("GetReservation " & number & If(isWebShop, " web shop", ""))
-            Dim rows As List(Of String()) = backEnd.Rows("reservations").FindAll(Function(r) r(0) = number AndAlso r(1) = If(isWebShop, "1", "0"))
+            Dim rows As List(Of String()) = backEnd.GetReservation(number, isWebShop)
             If rows.Count = 0 Then Return New GOrder With {.ErrorCode = GetOrderError.ErrNoExist}
-            Dim order As New GOrder
+            Dim order As New GOrder With {.Number = number}
             Dim items As New Dictionary(Of String, GOrderItem)
             For Each r As String() In rows
                 Dim item As New GOrderItem With {.Ticket = GData.GTicket.Find(companyCode, r(4)), .PriceGroup = GData.GPriceGroup.Find(companyCode, r(5)), .TicketUsage = CShort(r(6))}
@@ -77,39 +76,49 @@ Namespace GACDTA
             Return order
         End Function
 
-        ''' <summary>Tells the sales service that the reserved order was sold.</summary>
+        ''' <summary>Tells the sales service that the reserved order was sold; it is then no longer open.</summary>
         Public Function CommitReservedOrder(ByVal order As GOrder) As Result
-            Return Send("CommitReservedOrder " & If(order Is Nothing, "", order.OrderItems.Count.ToString()))
-        End Function
-
-        Public Function UpdateBarcodeId(ByVal order As GOrder) As Result
-            Return Send("UpdateBarcodeId " & If(order Is Nothing, "", order.OrderItems.Count.ToString()))
-        End Function
-
-        Public Sub RevokePermission(ByVal upid As String, ByVal reason As String)
-            Send("RevokePermission " & upid & " " & reason)
-        End Sub
-
-        Public Sub BlockDataCarrier(ByVal companyCode As String, ByVal id As SalesService.DataCarrierIdView, ByVal from As Date, ByVal [until] As Date, ByVal reason As String)
-            Send("BlockDataCarrier " & companyCode & " " & id.Id & " " & from.ToString("yyyy-MM-dd") & " " & [until].ToString("yyyy-MM-dd") & " " & reason)
-        End Sub
-
-        ''' <summary>Sends a call to the sales service, which records it.</summary>
-        Private Shared Function Send(ByVal text As String) As Result
-            Dim backEnd As DTABackEnd.DTAService = Service(Function(c) c.SalesServiceURL)
-            If backEnd Is Nothing Then Return New Result With {.ErrorMessage = "The DTA sales service can't be reached."}
-            backEnd.Record(text)
+            Dim backEnd As DTABackEnd.DTAService = Service(False)
+            If backEnd Is Nothing Then Return New Result With {.ErrorMessage = DTABackEnd.DTAService.LastError}
+            If order Is Nothing OrElse Not backEnd.CommitReservedOrder(order.Number) Then Return New Result With {.ErrorMessage = "No open reservation to commit."}
             Return New Result With {.Value = True}
         End Function
 
-        ''' <summary>The configuration service's notifications since the date (notifications.txt: id;time;language=text|…); Nothing when it can't be reached.</summary>
+        ''' <summary>Sends the ids of the order's items to the sales service.</summary>
+        Public Function UpdateBarcodeId(ByVal order As GOrder) As Result
+            Dim backEnd As DTABackEnd.DTAService = Service(False)
+            If backEnd Is Nothing Then Return New Result With {.ErrorMessage = DTABackEnd.DTAService.LastError}
+            If order Is Nothing Then Return New Result With {.ErrorMessage = "No reservation."}
+            For Each item As GOrderItem In order.OrderItems
+                backEnd.UpdateBarcodeId(order.Number, GGBasic.FormatId(item.Ticket.CompanyCode, item.Ticket.Code))
+            Next
+            Return New Result With {.Value = True}
+        End Function
+
+        Public Sub RevokePermission(ByVal upid As String, ByVal reason As String)
+            Dim backEnd As DTABackEnd.DTAService = Service(True)
+            If backEnd IsNot Nothing Then backEnd.RevokePermission(upid, reason)
+        End Sub
+
+        Public Sub BlockDataCarrier(ByVal companyCode As String, ByVal id As SalesService.DataCarrierIdView, ByVal from As Date, ByVal [until] As Date, ByVal reason As String)
+            Dim backEnd As DTABackEnd.DTAService = Service(True)
+            If backEnd IsNot Nothing Then backEnd.BlockDataCarrier(companyCode, id.Id, from, [until], reason)
+        End Sub
+
+        ''' <summary>The configuration service's notifications since the date; Nothing when it can't be reached.</summary>
         Public Function GetNotification(ByVal since As Date) As ConfigurationService.Notification()
             Dim config As GNotificationConfig = GNotificationConfig.Find()
             Dim backEnd As DTABackEnd.DTAService = If(config Is Nothing, Nothing, DTABackEnd.DTAService.Connect(config.ConfigurationServiceURL, config.UserName, config.Password))
             If backEnd Is Nothing Then Return Nothing
-            backEnd.Record("GetNotification " & since.ToString("yyyy-MM-dd HH:mm:ss"))
-            Return backEnd.Rows("notifications").Select(Function(r) New ConfigurationService.Notification With {.Id = r(0), .Time = Date.Parse(r(1), Globalization.CultureInfo.InvariantCulture),
-                .Texts = r(2).Split("|"c).ToDictionary(Function(t) t.Split("="c)(0), Function(t) t.Substring(t.IndexOf("="c) + 1))}).Where(Function(n) n.Time > since).ToArray()
+            Dim result As New List(Of ConfigurationService.Notification)
+            For Each r As String() In backEnd.GetNotifications(since)
+                Dim n As New ConfigurationService.Notification With {.Id = r(0), .Time = Date.Parse(r(1), Globalization.CultureInfo.InvariantCulture)}
+                For Each text As String In r(2).Split("|"c)
+                    n.Texts(text.Split("="c)(0)) = text.Substring(text.IndexOf("="c) + 1)
+                Next
+                result.Add(n)
+            Next
+            Return result.ToArray()
         End Function
 
         ''' <summary>Every product sold through DTA is access controlled.</summary>
@@ -150,12 +159,15 @@ Namespace GACDTA
                 If Not db.Init(GMDBDAO.SeasonFile("GACDTA"), False) Then Return Nothing
                 Dim rs As DAO.Recordset = db.Read("SELECT * FROM DTAConfig")
                 If rs Is Nothing OrElse rs.EOF Then Return Nothing
-                Dim text As Func(Of String, String) = Function(name) GBString.ConvertFromSQL(rs.Fields(name).Value)
-                Return New GCConfig With {.ShortName = text("ShortName"), .UserName = text("UserName"), .Password = text("Password"),
-                    .InventoryServiceURL = text("InventoryServiceURL"), .PermissionServiceURL = text("PermissionServiceURL"), .SalesServiceURL = text("SalesServiceURL"),
-                    .ContactServiceURL = text("ContactServiceURL"), .PointOfSaleName = text("PointOfSaleName"),
+                Return New GCConfig With {.ShortName = Text(rs, "ShortName"), .UserName = Text(rs, "UserName"), .Password = Text(rs, "Password"),
+                    .InventoryServiceURL = Text(rs, "InventoryServiceURL"), .PermissionServiceURL = Text(rs, "PermissionServiceURL"), .SalesServiceURL = Text(rs, "SalesServiceURL"),
+                    .ContactServiceURL = Text(rs, "ContactServiceURL"), .PointOfSaleName = Text(rs, "PointOfSaleName"),
                     .EncodingMode = CType(CInt(rs.Fields("EncodingMode").Value), GSDControl.GAccessControl.EncodingModeEnum), .WorkingClient = CType(CInt(rs.Fields("WorkingClient").Value), WorkingClientEnum)}
             End Using
+        End Function
+
+        Private Shared Function Text(ByVal rs As DAO.Recordset, ByVal name As String) As String
+            Return GBString.ConvertFromSQL(rs.Fields(name).Value)
         End Function
 
         ''' <summary>Stores this configuration in place of the one before.</summary>
@@ -207,6 +219,7 @@ Namespace GACDTA
     End Class
 
     Public Class GOrder
+        Public Property Number As String = ""
         Public Property ErrorCode As GetOrderError
         Public Property OrderItems As New List(Of GOrderItem)
     End Class
@@ -243,7 +256,8 @@ Namespace GACDTA
 
         Public Shared Function GetContractor(ByVal companyCode As GBString, ByVal childCompanyCode As GBString) As GContractorCatalogue
             Dim list As List(Of GContractorCatalogue) = Read("CompanyCode=@p0 AND ChildCompanyCode=@p1", companyCode.Value, childCompanyCode.Value)
-            Return If(list Is Nothing, Nothing, list.FirstOrDefault())
+            If list Is Nothing OrElse list.Count = 0 Then Return Nothing
+            Return list(0)
         End Function
 
         Public Shared Function GetAllContractors(ByVal companyCode As GBString) As List(Of GContractorCatalogue)

@@ -31,7 +31,7 @@ Namespace GDTAImport
         Public Function ConnectInventory() As Boolean
             Importer.Service = DTABackEnd.DTAService.Connect(_config.InventoryServiceURL, _config.UserName, _config.Password)
             If Importer.Service IsNot Nothing Then Return True
-            Call New GBGlobal().GB.Error.InitWithString("The inventory service " & _config.InventoryServiceURL & " can't be reached.", GBasic.GDeclaration.EErrorLevel.ELError, "GDTAImp", "ConnectInventory", "", "", 0, "")
+            Call New GBGlobal().GB.Error.InitWithString(DTABackEnd.DTAService.LastError, GBasic.GDeclaration.EErrorLevel.ELError, "GDTAImp", "ConnectInventory", "", "", 0, "")
             Return False
         End Function
     End Class

@@ -63,14 +63,54 @@ Public Module GGlobal
         End Select
     End Function
 
-    ''' <summary>ORs in the feeders that the support's printer source uses.</summary>
+    ''' <summary>
+    ''' Starts the machine's session from its own settings and databases: the company of the active
+    ''' season's data, this machine's cash desk ([Local] CashDesk) and its model, the machine's
+    ''' cashier ([Local] Cashier), the access control, the device settings, and the key-card support
+    ''' that reloads on the external antenna use.
+    ''' </summary>
+    Public Function InitSession() As Boolean
+        Dim settings As New GBasic.GConfig
+        Dim cashierCode As String = ""
+        If Not (GB.Init(True) AndAlso GD.Init() AndAlso GD.FindCompany(GD.CompanyCode, MyCompany) AndAlso GD.FindMyLocalCashDesk(MyCompany.Code, UI.CashDesk)) Then
+            LogGError("InitSession")
+            Return False
+        End If
+        UI.CompanyCode.Value = MyCompany.Code.Value
+        UI.CashDeskModel.CompanyCode.Value = MyCompany.Code.Value
+        UI.CashDeskModel.Code.Value = UI.CashDesk.AutomatCaskDeskModelCode.Value
+        settings.Init(GBasic.GGBasic.SettingsFile)
+        settings.ReadString("Local", "Cashier", "", cashierCode, False)
+        UI.Cashier.CompanyCode.Value = MyCompany.Code.Value
+        UI.Cashier.Code.Value = cashierCode
+        GGSDC = New GSDControl.GSDGlobal().GGSDC
+        If Not (GGSDC.Init() AndAlso New GDevice.GDevGlobal().GDev.Init()) Then
+            LogGError("InitSession")
+            Return False
+        End If
+        PrintSupportForExternal = Nothing
+        For Each item As GBasic.GItem In GData.GSupport.MakeItemList(MyCompany, True)
+            Dim support As GData.GSupport = GData.GDataProxy.GetSupport(New GBasic.GCodeAndCompany(item.Code, item.Suffix))
+            If PrintSupportForExternal Is Nothing AndAlso (support.MediaKind = GDevice.GDeclaration.MediaKindEnum.ComChip OrElse support.MediaKind = GDevice.GDeclaration.MediaKindEnum.Both) Then
+                PrintSupportForExternal = New GData.GPrintSupport(support, Nothing, GDevice.PrinterSource.OnitContactLess)
+            End If
+        Next
+        Trace(GBasicCS.TraceLevel.Information, "Session of cash desk {0} of company {1}", UI.CashDesk.Code.Value, MyCompany.Code.Value)
+        Return True
+    End Function
+
+    ''' <summary>ORs in the feeders that the support's printer stack uses: stack 1, stack 2 or both.</summary>
     Public Sub SetFeederUsed(ByVal sup As GData.GPrintSupport, ByRef feeder1 As Boolean, ByRef feeder2 As Boolean, ByRef both As Boolean)
         If sup Is Nothing OrElse sup.PrinterSource Is Nothing Then Exit Sub
-        If sup.PrinterSource Is GDevice.PrinterSource.KeyCardStack1 OrElse sup.PrinterSource Is GDevice.PrinterSource.PaperStack1 Then
-            feeder2 = True
-        Else
-            feeder1 = True
-        End If
+        Select Case CType(sup.PrinterSource.Value, GDeclaration.EAutPaperSource)
+            Case GDeclaration.EAutPaperSource.EPSKeyCardStack2, GDeclaration.EAutPaperSource.EPSPaperStack2
+                feeder2 = True
+            Case GDeclaration.EAutPaperSource.EPSKeyCardStack1_2, GDeclaration.EAutPaperSource.EPSPaperStack1_2
+                feeder1 = True
+                feeder2 = True
+            Case Else
+                feeder1 = True
+        End Select
         both = feeder1 And feeder2
     End Sub
 
@@ -102,9 +142,9 @@ Public Class GMTicket
         Return True
     End Function
 
-    ''' <summary>The ticket's label; the inventory holds one label for all languages.</summary>
+    ''' <summary>The ticket's label in the machine's language.</summary>
     Public Function FindILabel(ByVal language As GDeclaration.ELanguageAutomat, ByVal ticket As GData.GTicket) As String
-        Return ticket.Label.Value
+        Return ticket.FindLabel(ConvertLanguageToGData(language))
     End Function
 
     ''' <summary>The caution (deposit) ticket of the support; Nothing when it has none.</summary>

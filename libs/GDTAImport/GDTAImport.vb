@@ -58,15 +58,23 @@ Namespace GDTAImport
         End Function
 
         ''' <summary>The inventory tables that a catalogue fills, in the order their rows refer to each other.</summary>
-        Private Shared ReadOnly InventoryTables As String() = {"CustomerType", "ProductType", "Unit", "Validity", "Support", "Ticket", "PriceGroup", "Price", "LinkTicket", "TaxRate", "PrintingFormat"}
+        Private Shared ReadOnly InventoryTables As String() = {"CustomerType", "ProductType", "Unit", "Validity", "Support", "Ticket", "PriceGroup", "Price", "LinkTicket", "TaxRate", "PrintingFormat", "MoreInfo", "Label"}
 
         ''' <summary>Copies the catalogue's inventory rows into the company's tables of GData.</summary>
         Private Function ImportInventory(ByVal catalogId As String) As Boolean
             Dim db As GMDBDAO = New GData.GDGlobal().GD.Database
             For Each table As String In InventoryTables
-                For Each row As String() In Service.Rows(table).Where(Function(r) r(0) = catalogId)
-                    Dim values As Object() = {CObj(CompanyCode.Value)}.Concat(row.Skip(1)).ToArray()
-                    If Not db.Execute("INSERT OR REPLACE INTO " & table & " VALUES (" & String.Join(",", values.Select(Function(v, i) "@p" & i)) & ")", values) Then Return False
+                For Each row As String() In Service.Rows(table)
+                    If row(0) <> catalogId Then Continue For
+                    ' The row's columns with the company in place of the catalogue, as parameters @p0, @p1, ...
+                    Dim values(row.Length - 1) As Object
+                    Dim names(row.Length - 1) As String
+                    values(0) = CompanyCode.Value
+                    For i As Integer = 0 To row.Length - 1
+                        If i > 0 Then values(i) = row(i)
+                        names(i) = "@p" & i
+                    Next
+                    If Not db.Execute("INSERT OR REPLACE INTO " & table & " VALUES (" & String.Join(",", names) & ")", values) Then Return False
                 Next
             Next
             Return True

@@ -26,6 +26,8 @@ Namespace GData
         Public Property SortOrder As Long
         Public Property PriceMode As GDeclaration.ETicketPriceMode
         Public Property SaleValidityRule As GDeclaration.ESaleValidityRule
+        Public Property SaleStartDate As New GBDate
+        Public Property SaleEndDate As New GBDate
 
         ''' <summary>The ticket of that company and code; Nothing when there is none.</summary>
         Public Shared Function Find(ByVal companyCode As String, ByVal code As String) As GTicket
@@ -64,6 +66,8 @@ Namespace GData
             SortOrder = CLng(rs.Fields("SortOrder").Value)
             PriceMode = CType(CInt(rs.Fields("PriceMode").Value), GDeclaration.ETicketPriceMode)
             SaleValidityRule = CType(CInt(rs.Fields("SaleValidityRule").Value), GDeclaration.ESaleValidityRule)
+            SaleStartDate.SQLToVB(rs.Fields("SaleStartDate").Value)
+            SaleEndDate.SQLToVB(rs.Fields("SaleEndDate").Value)
         End Sub
 
         ''' <summary>A validity in days: it ends at the last second of the usage's last day.</summary>
@@ -81,7 +85,11 @@ Namespace GData
         End Function
 
         Public Function FindAllLinkTicketsInPG(ByVal pg As GPriceGroup) As GLinkTicket()
-            Return LinkRows(pg).Select(Function(r) New GLinkTicket With {.Ticket = Find(CompanyCode.Value, CStr(r("Link_Code"))), .PrintedOnMainTicket = CBool(r("PrintedOnMainTicket"))}).ToArray()
+            Dim links As New List(Of GLinkTicket)
+            For Each r As Dictionary(Of String, Object) In LinkRows(pg)
+                links.Add(New GLinkTicket With {.Ticket = Find(CompanyCode.Value, CStr(r("Link_Code"))), .PrintedOnMainTicket = CBool(r("PrintedOnMainTicket"))})
+            Next
+            Return links.ToArray()
         End Function
 
         Private _links As List(Of Dictionary(Of String, Object))
@@ -128,18 +136,50 @@ Namespace GData
             Return False
         End Function
 
-        ''' <summary>More-infos (such as a photo) are not part of this inventory: there is none to find.</summary>
+        Private _moreInfos As List(Of Dictionary(Of String, Object))
+        Private _moreInfoIndex As Integer
+
+        ''' <summary>Fills mi and its flags with the ticket's first more-info in the price group (such as a photo); False when it has none.</summary>
         Public Function FindFirstLinkMoreInfoInPG(ByVal pg As GPriceGroup, ByVal mi As GMoreInfo, ByVal visible As GBBoolean, ByVal mandatory As GBBoolean, ByVal lastAct As GBDate, ByVal lastTerm As GBDate, Optional ByVal p7 As Object = Nothing, Optional ByVal p8 As Object = Nothing, Optional ByVal active As GBBoolean = Nothing) As Boolean
-            Return False
+            _moreInfos = New List(Of Dictionary(Of String, Object))
+            _moreInfoIndex = 0
+            Dim rs As DAO.Recordset = New GDGlobal().GD.Database.Read("SELECT * FROM MoreInfo WHERE CompanyCode=@p0 AND PriceGroup_Code=@p1 AND Ticket_Code=@p2 ORDER BY SortOrder", CompanyCode.Value, pg.Code.Value, Code.Value)
+            Do While rs IsNot Nothing AndAlso Not rs.EOF
+                Dim row As New Dictionary(Of String, Object)
+                For Each name As String In {"Code", "MIType", "Visible", "Mandatory"}
+                    row(name) = rs.Fields(name).Value
+                Next
+                _moreInfos.Add(row)
+                rs.MoveNext()
+            Loop
+            Return FindNextLinkMoreInfoInPG(mi, visible, mandatory, lastAct, lastTerm, , , active)
         End Function
 
+        ''' <summary>Fills mi and its flags with the next more-info; False after the last one. Imported more-infos are active.</summary>
         Public Function FindNextLinkMoreInfoInPG(ByVal mi As GMoreInfo, ByVal visible As GBBoolean, ByVal mandatory As GBBoolean, ByVal lastAct As GBDate, ByVal lastTerm As GBDate, Optional ByVal p6 As Object = Nothing, Optional ByVal p7 As Object = Nothing, Optional ByVal active As GBBoolean = Nothing) As Boolean
-            Return False
+            If _moreInfos Is Nothing OrElse _moreInfoIndex >= _moreInfos.Count Then Return False
+            Dim row As Dictionary(Of String, Object) = _moreInfos(_moreInfoIndex)
+            _moreInfoIndex += 1
+            mi.Code.SQLToVB(row("Code"))
+            mi.MIType = CType(CInt(row("MIType")), GDeclaration.EMoreInfoType)
+            visible.Value = CBool(row("Visible"))
+            mandatory.Value = CBool(row("Mandatory"))
+            If active IsNot Nothing Then active.Value = True
+            Return True
         End Function
 
-        ''' <summary>The sale authorization: the ticket is valid for sale.</summary>
+        ''' <summary>The sale authorization on that date: the ticket is valid and the date lies in its sale period (open at an end with no date).</summary>
         Public Function ValidateSale(ByVal d As GBDate) As Boolean
-            Return Valid.Value
+            If Not Valid.Value Then Return False
+            If Not SaleStartDate.DateIsNull() AndAlso d.Value.Date < SaleStartDate.Value.Date Then Return False
+            Return SaleEndDate.DateIsNull() OrElse d.Value.Date <= SaleEndDate.Value.Date
+        End Function
+
+        ''' <summary>The ticket's label in that language as the import received it; its own label when there is none.</summary>
+        Public Function FindLabel(ByVal lang As GDeclaration.ELanguage) As String
+            Dim glv As New GLabelView
+            If GDataProxy.Label("Ticket", Code.Value, lang, "SELECT Label FROM Ticket WHERE CompanyCode=@p0 AND Code=@p1", glv, CompanyCode.Value, Code.Value) Then Return glv.Label
+            Return Label.Value
         End Function
     End Class
 
@@ -179,7 +219,7 @@ Namespace GData
         Public Property SortOrder As Long
 
         Public Shared Function FindBestLabel(ByVal companyCode As GBString, ByVal code As GBString, ByVal lang As GDeclaration.ELanguage, ByVal glv As GLabelView) As Boolean
-            Return GDataProxy.Label("SELECT Label FROM CustomerType WHERE CompanyCode=@p0 AND Code=@p1", glv, companyCode.Value, code.Value)
+            Return GDataProxy.Label("CustomerType", code.Value, lang, "SELECT Label FROM CustomerType WHERE CompanyCode=@p0 AND Code=@p1", glv, companyCode.Value, code.Value)
         End Function
     End Class
 
@@ -187,7 +227,7 @@ Namespace GData
         Public Property SortOrder As Long
 
         Public Shared Function FindBestLabel(ByVal companyCode As GBString, ByVal code As GBString, ByVal lang As GDeclaration.ELanguage, ByVal glv As GLabelView) As Boolean
-            Return GDataProxy.Label("SELECT Label FROM ProductType WHERE CompanyCode=@p0 AND Code=@p1", glv, companyCode.Value, code.Value)
+            Return GDataProxy.Label("ProductType", code.Value, lang, "SELECT Label FROM ProductType WHERE CompanyCode=@p0 AND Code=@p1", glv, companyCode.Value, code.Value)
         End Function
     End Class
 
@@ -195,13 +235,13 @@ Namespace GData
         Public Property SortOrder As Long
 
         Public Shared Function FindBestLabel(ByVal companyCode As GBString, ByVal code As GBString, ByVal usage As Short, ByVal lang As GDeclaration.ELanguage, ByVal glv As GLabelView) As Boolean
-            Return GDataProxy.Label("SELECT Label FROM Validity WHERE CompanyCode=@p0 AND Unit_Code=@p1 AND Usage=@p2", glv, companyCode.Value, code.Value, usage)
+            Return GDataProxy.Label("Validity", code.Value & "|" & usage, lang, "SELECT Label FROM Validity WHERE CompanyCode=@p0 AND Unit_Code=@p1 AND Usage=@p2", glv, companyCode.Value, code.Value, usage)
         End Function
     End Class
 
     Public Class GUnit
         Public Shared Function FindBestLabel(ByVal companyCode As GBString, ByVal code As GBString, ByVal lang As GDeclaration.ELanguage, ByVal glv As GLabelView) As Boolean
-            Return GDataProxy.Label("SELECT Label FROM Unit WHERE CompanyCode=@p0 AND Code=@p1", glv, companyCode.Value, code.Value)
+            Return GDataProxy.Label("Unit", code.Value, lang, "SELECT Label FROM Unit WHERE CompanyCode=@p0 AND Code=@p1", glv, companyCode.Value, code.Value)
         End Function
     End Class
 
@@ -274,12 +314,27 @@ Namespace GData
 
     ''' <summary>Cached reads of inventory rows; Nothing when not found.</summary>
     Public Class GDataProxy
-        ''' <summary>Fills glv with the row's label; the inventory holds one label for all languages.</summary>
-        Friend Shared Function Label(ByVal sql As String, ByVal glv As GLabelView, ByVal ParamArray values() As Object) As Boolean
-            Dim rs As DAO.Recordset = Row(sql, values)
+        ''' <summary>Fills glv with the label of that kind and code in the language as the import received it, else with the row's own label; values(0) is the company.</summary>
+        Friend Shared Function Label(ByVal kind As String, ByVal code As String, ByVal lang As GDeclaration.ELanguage, ByVal sql As String, ByVal glv As GLabelView, ByVal ParamArray values() As Object) As Boolean
+            Dim rs As DAO.Recordset = Row("SELECT Label FROM Label WHERE CompanyCode=@p0 AND Kind=@p1 AND Code=@p2 AND Language=@p3", values(0), kind, code, LanguageCode(lang))
+            If rs Is Nothing OrElse GBString.ConvertFromSQL(rs.Fields("Label").Value) = "" Then rs = Row(sql, values)
             If rs Is Nothing OrElse GBString.ConvertFromSQL(rs.Fields("Label").Value) = "" Then Return False
             glv.Label = GBString.ConvertFromSQL(rs.Fields("Label").Value)
             Return True
+        End Function
+
+        ''' <summary>The language's code in the imported labels.</summary>
+        Private Shared Function LanguageCode(ByVal lang As GDeclaration.ELanguage) As String
+            Select Case lang
+                Case GDeclaration.ELanguage.French
+                    Return "fr"
+                Case GDeclaration.ELanguage.German
+                    Return "de"
+                Case GDeclaration.ELanguage.Italian
+                    Return "it"
+                Case Else
+                    Return "en"
+            End Select
         End Function
 
         Friend Shared Function Row(ByVal sql As String, ByVal ParamArray values() As Object) As DAO.Recordset

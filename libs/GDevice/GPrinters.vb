@@ -87,7 +87,7 @@ Namespace GDevice
         End Sub
     End Class
 
-    ''' <summary>A paper or key-card source of a printer; Value is the EAutPaperSource code.</summary>
+    ''' <summary>A paper or key-card source of a printer; Value is the EAutPaperSource code of its stack.</summary>
     Public Class PrinterSource
         Public ReadOnly Property Value As Integer
         Public ReadOnly Property IsContactless As Boolean
@@ -99,22 +99,39 @@ Namespace GDevice
 
         Public Shared ReadOnly Paper As New PrinterSource(&H1, False)
         Public Shared ReadOnly OnitContactLess As New PrinterSource(&H8, True)
-        Public Shared ReadOnly KeyCardStack As New PrinterSource(&H2, True)
-        Public Shared ReadOnly KeyCardStack1 As New PrinterSource(&H9, True)
-        Public Shared ReadOnly PaperBack As New PrinterSource(&H4, False)
+        ''' <summary>Key cards on stack 1.</summary>
+        Public Shared ReadOnly KeyCardStack As New PrinterSource(&H9, True)
+        ''' <summary>Key cards on stack 2.</summary>
+        Public Shared ReadOnly KeyCardStack1 As New PrinterSource(&HA, True)
+        Public Shared ReadOnly KeyCardStack1_2 As New PrinterSource(&H14, True)
+        Public Shared ReadOnly PaperBack As New PrinterSource(&H1, False)
         Public Shared ReadOnly PaperStack1 As New PrinterSource(&HC, False)
+        Public Shared ReadOnly PaperStack2 As New PrinterSource(&HD, False)
+        Public Shared ReadOnly PaperStack1_2 As New PrinterSource(&HF, False)
 
-        ''' <summary>The source of an Evolis paper-source setting: a key-card stack for the contactless ones, paper for the others.</summary>
+        ''' <summary>The source of a stored value; Nothing for an unknown one.</summary>
         Public Shared Function FromValue(ByVal value As Integer) As PrinterSource
-            Return {Paper, OnitContactLess, KeyCardStack, KeyCardStack1, PaperBack, PaperStack1}.FirstOrDefault(Function(s) s.Value = value)
+            For Each s As PrinterSource In {Paper, OnitContactLess, KeyCardStack, KeyCardStack1, KeyCardStack1_2, PaperStack1, PaperStack2, PaperStack1_2}
+                If s.Value = value Then Return s
+            Next
+            Return Nothing
         End Function
 
+        ''' <summary>The source of an Evolis paper-source setting: its key-card or paper stack, or both.</summary>
         Public Shared Function GetKnownPrinterSource(ByVal source As EPaperSource) As PrinterSource
             Select Case source
-                Case EPaperSource.Pap_LEFT, EPaperSource.Pap_DOUBLE_LEFT
+                Case EPaperSource.Pap_LEFT
                     Return KeyCardStack
                 Case EPaperSource.Pap_RIGHT
                     Return KeyCardStack1
+                Case EPaperSource.Pap_DOUBLE_LEFT
+                    Return KeyCardStack1_2
+                Case EPaperSource.Pap_TopTransaction
+                    Return PaperStack1
+                Case EPaperSource.Pap_BottomTransaction
+                    Return PaperStack2
+                Case EPaperSource.Pap_DOUBLE
+                    Return PaperStack1_2
                 Case EPaperSource.Pap_INVALID
                     Return Nothing
                 Case Else

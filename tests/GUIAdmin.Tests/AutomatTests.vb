@@ -46,15 +46,21 @@ Public Class AutomatTests
     End Sub
 
     <Fact>
-    Public Sub CardCheckMapsTheServiceAnswers()
+    Public Sub CardCheckMapsTheServiceAnswersAndABlockedCardIsRefused()
         Using t As New TryOut
             Import(t)
+            Assert.True(GAutomat.GGlobal.InitSession())
             Assert.True(GAutomat.GDTA.Init())
             Dim check = Function(id As String) GAutomat.GDTA.ValidateDataCarrier(New GKDLibCS.RFDataCarrier With {.Descriptor = id})
             Assert.Equal(GAutomat.GDeclaration.DTAValidateDataCarrierStatus.OK, check("04A1B2C3"))
             Assert.Equal(GAutomat.GDeclaration.DTAValidateDataCarrierStatus.Valid_Permission_on_same_Pool, check("04D4E5F6"))
             Assert.Equal(GAutomat.GDeclaration.DTAValidateDataCarrierStatus.ChipID_not_supported_by_Contractor, check("FFFF0000"))
             Assert.Equal(GAutomat.GDeclaration.DTAValidateDataCarrierStatus.ExceptionHasOccured, check(Nothing))
+            Dim card As New GKDLibCS.RFDataCarrier With {.Descriptor = "04E7F8A9"}
+            Assert.Equal(GAutomat.GDeclaration.DTAValidateDataCarrierStatus.OK, GAutomat.GDTA.ValidateDataCarrierWithTicketAndPriceGroup(card, GData.GTicket.Find("1", "SKI1D"), Nothing))
+            Assert.Equal(GAutomat.GDeclaration.DTAValidateDataCarrierStatus.ChipId_not_supported_by_Product, GAutomat.GDTA.ValidateDataCarrierWithTicketAndPriceGroup(card, GData.GTicket.Find("1", "PARK"), Nothing))
+            GAutomat.GDTA.RevokePermissionAndBlockKeycard(New GSaleOpe With {._UTIDs = {"04A1B2C3"}})
+            Assert.Equal(GAutomat.GDeclaration.DTAValidateDataCarrierStatus.ChipID_not_supported_by_Contractor, check("04A1B2C3"))
         End Using
     End Sub
 
@@ -99,6 +105,66 @@ Public Class AutomatTests
             Dim order As GACDTA.GOrder = CType(GetType(GAutomat.GDTA).GetField("_order", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), GACDTA.GOrder)
             Assert.Equal({"INSUR"}, order.OrderItems(0).LinkedOperations.Select(Function(i) i.Ticket.Code.Value))
             Assert.True(GAutomat.GDTA.CommitReservedOrder())
+            Assert.Equal(GAutomat.GDeclaration.GetReservationsStatus.ErrNoExist, GAutomat.GDTA.GetReservations(GAutomat.GDeclaration.EReservationNumberType.DTAReservationNumber, "R100"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SessionIsFilledFromTheMachinesSettingsAndDatabases()
+        Using t As New TryOut
+            Import(t)
+            Assert.True(GAutomat.GGlobal.InitSession(), GDTAConfigurator.GetLastError())
+            Assert.Equal("1", GAutomat.GGlobal.UI.CompanyCode.Value)
+            Assert.Equal("00000", GAutomat.GGlobal.UI.CashDeskModel.Code.Value)
+            Assert.Equal("AUTOMAT", GAutomat.GGlobal.UI.Cashier.Code.Value)
+            Assert.Equal("KC", GAutomat.GGlobal.PrintSupportForExternal.Support.Code.Value)
+            Dim pg As GData.GPriceGroup = GData.GPriceGroup.Find("1", "PUB")
+            Dim reload As New GTicketInfo(New GPriceCategory(GAutomat.GDeclaration.EContext.EContextReload, Nothing, pg, Nothing), pg, GData.GTicket.Find("1", "SKI1D"), 1)
+            Assert.True(reload.Init(), GDTAConfigurator.GetLastError())
+            Assert.True(GAutomat.GDTA.IsPriceGroupSaleEnabled(pg))
+            Assert.True(GDTAConfigurator.SetCatalogsEnabledForSale({"C200"}))
+            Assert.False(GAutomat.GDTA.IsPriceGroupSaleEnabled(pg))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TicketAsksItsPhotoGivesItsLabelsByLanguageAndIsSoldInItsDatesOnly()
+        Using t As New TryOut
+            Import(t)
+            Assert.True(GAutomat.GGlobal.InitSession())
+            Dim pg As GData.GPriceGroup = GData.GPriceGroup.Find("1", "PUB")
+            Dim info As New GTicketInfo(New GPriceCategory(GAutomat.GDeclaration.EContext.EContextCB, Nothing, pg, Nothing), pg, GData.GTicket.Find("1", "SKI1D"), 1)
+            Assert.True(info.Init())
+            Assert.True(info.IsWithPhoto())
+            Assert.False(info.IsPhotoMandatory)
+            Assert.Equal("Forfait ski 1 jour", info.GetProductLabel(GAutomat.GDeclaration.ELanguageAutomat.fr))
+            Assert.Equal("1 day ski pass", info.GetProductLabel(GAutomat.GDeclaration.ELanguageAutomat.en))
+            Assert.Equal("1 jour", info.GetValidityLabel(GAutomat.GDeclaration.ELanguageAutomat.fr))
+            Assert.Equal("Adulte", info.GetConsumerCategoryLabel(GAutomat.GDeclaration.ELanguageAutomat.fr))
+            Assert.Equal("Adult", info.GetConsumerCategoryLabel(GAutomat.GDeclaration.ELanguageAutomat.de))
+            Assert.True(info.IsTicketOKForSale(#12/20/2026#, #12/20/2026#))
+            Assert.False(info.IsTicketOKForSale(#1/1/1990#, #1/1/1990#))
+            Assert.False(info.IsTicketOKForSale(#1/1/2031#, #1/1/2031#))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FeedersAndPaperSourceFollowThePrinterStack()
+        Using t As New TryOut
+            Import(t)
+            Assert.True(GAutomat.GGlobal.InitSession())
+            Dim pg As GData.GPriceGroup = GData.GPriceGroup.Find("1", "PUB")
+            Dim info As New GTicketInfo(New GPriceCategory(GAutomat.GDeclaration.EContext.EContextCB, Nothing, pg, Nothing), pg, GData.GTicket.Find("1", "SKI1D"), 1)
+            Assert.True(info.Init())
+            Assert.Equal(GAutomat.GDeclaration.EAutPaperSource.EPSKeyCardStack1, info.PaperSource)
+            Assert.True(GDTAConfigurator.ChangeDeviceConfig(New DeviceConfig With {.PrinterType = GAutomat.GDeclaration.EAutPrinterType.EPTEvolisSB, .MediaStack1 = MediaType.Paper, .MediaStack2 = MediaType.Contactless}, False))
+            Assert.True(GAutomat.GGlobal.InitSession())
+            info = New GTicketInfo(New GPriceCategory(GAutomat.GDeclaration.EContext.EContextCB, Nothing, pg, Nothing), pg, GData.GTicket.Find("1", "SKI1D"), 1)
+            Assert.True(info.Init())
+            Assert.Equal(GAutomat.GDeclaration.EAutPaperSource.EPSKeyCardStack2, info.PaperSource)
+            Dim feeder1, feeder2, both As Boolean
+            info.GetFeederUsed(feeder1, feeder2, both)
+            Assert.Equal({False, True, False}, {feeder1, feeder2, both})
         End Using
     End Sub
 

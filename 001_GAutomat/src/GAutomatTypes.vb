@@ -118,7 +118,11 @@ Public Class GNotification
     ''' <summary>The notification's text in the language, else its first text.</summary>
     Public Sub New(ByVal notification As GACDTA.ConfigurationService.Notification, ByVal language As GDeclaration.ELanguageAutomat)
         Time = notification.Time
-        If Not notification.Texts.TryGetValue(language.ToString(), Text) Then Text = notification.Texts.Values.FirstOrDefault()
+        If notification.Texts.TryGetValue(language.ToString(), Text) Then Exit Sub
+        For Each first As String In notification.Texts.Values
+            Text = first
+            Exit For
+        Next
     End Sub
 
     Public Function CompareTo(ByVal other As Object) As Integer Implements IComparable.CompareTo

@@ -162,7 +162,7 @@ Public Class GMagCard
         Dim cashTickets As String = ""
         settings.Init(GBasic.GGBasic.SettingsFile)
         settings.ReadString("MagCard", "CashTickets", "", cashTickets, False)
-        Return cashTickets.Split(","c).Contains(ticketCode & minUnit)
+        Return Array.IndexOf(cashTickets.Split(","c), ticketCode & minUnit) >= 0
     End Function
 End Class
 

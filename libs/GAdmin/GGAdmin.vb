@@ -312,29 +312,43 @@ Namespace GAdmin
             End Using
         End Sub
 
+        Private _cryptInput As TextBox
+        Private _cryptOutput As TextBox
+
         ''' <summary>Encrypts and decrypts a text with the database password as the key.</summary>
         Public Sub ShowToolsEncryption()
             Using f As New Form With {.Text = "Encryption", .StartPosition = FormStartPosition.CenterScreen, .FormBorderStyle = FormBorderStyle.FixedDialog, .ClientSize = New Size(480, 150)}
-                Dim input As New TextBox With {.Location = New Point(12, 12), .Width = 456}
-                Dim output As New TextBox With {.Location = New Point(12, 44), .Width = 456, .ReadOnly = True}
+                _cryptInput = New TextBox With {.Location = New Point(12, 12), .Width = 456}
+                _cryptOutput = New TextBox With {.Location = New Point(12, 44), .Width = 456, .ReadOnly = True}
                 Dim buttons As New FlowLayoutPanel With {.Location = New Point(12, 84), .Size = New Size(456, 40)}
-                f.Controls.AddRange({input, output, buttons})
-                Dim Add = Sub(text As String, action As Func(Of String, String))
-                              Dim b As New Button With {.Text = text, .AutoSize = True}
-                              AddHandler b.Click, Sub(s, e)
-                                                      Try
-                                                          output.Text = action(input.Text)
-                                                      Catch ex As Exception
-                                                          output.Text = ex.Message
-                                                      End Try
-                                                  End Sub
-                              buttons.Controls.Add(b)
-                          End Sub
-                Add("Encrypt", AddressOf Encrypt)
-                Add("Decrypt", AddressOf Decrypt)
+                f.Controls.AddRange({_cryptInput, _cryptOutput, buttons})
+                AddButton(buttons, "Encrypt", True, AddressOf EncryptClick)
+                AddButton(buttons, "Decrypt", True, AddressOf DecryptClick)
                 AddCloseButton(f, buttons)
                 f.ShowDialog()
             End Using
+        End Sub
+
+        Private Shared Sub AddButton(ByVal buttons As FlowLayoutPanel, ByVal text As String, ByVal enabled As Boolean, ByVal click As EventHandler)
+            Dim b As New Button With {.Text = text, .AutoSize = True, .Enabled = enabled}
+            AddHandler b.Click, click
+            buttons.Controls.Add(b)
+        End Sub
+
+        Private Sub EncryptClick(ByVal sender As Object, ByVal e As EventArgs)
+            Try
+                _cryptOutput.Text = Encrypt(_cryptInput.Text)
+            Catch ex As Exception
+                _cryptOutput.Text = ex.Message
+            End Try
+        End Sub
+
+        Private Sub DecryptClick(ByVal sender As Object, ByVal e As EventArgs)
+            Try
+                _cryptOutput.Text = Decrypt(_cryptInput.Text)
+            Catch ex As Exception
+                _cryptOutput.Text = ex.Message
+            End Try
         End Sub
 
         Private Shared Function Cipher() As Security.Cryptography.Aes
@@ -385,33 +399,55 @@ Namespace GAdmin
         ''' The configuration dialog of one database: where it is; create it when missing; move it (when
         ''' allowed) and point its data source there; back it up to a folder and restore it from there.
         ''' </summary>
+        Private _dbLocation As Label
+        Private _dbName As String
+        Private _dbCompanyCode As GBString
+        Private _dbConfigurator As IDatabaseConfigurator
+        Private _dbCreateMode As GBasic.GDeclaration.EDBCreateMode
+        Private _dbBackupLocation As GBString
+
         Public Sub ShowDBConfig(ByVal id As GBasic.GDeclaration.EDatabaseDescriptor, ByVal companyCode As GBString, ByVal configurator As IDatabaseConfigurator, ByVal createMode As GBasic.GDeclaration.EDBCreateMode, ByVal allowChangeAccessLocation As Boolean, ByVal label As String, ByVal backupLocation As GBString)
-            Dim name As String = DatabaseFiles(id)
+            _dbName = DatabaseFiles(id)
+            _dbCompanyCode = companyCode
+            _dbConfigurator = configurator
+            _dbCreateMode = createMode
+            _dbBackupLocation = backupLocation
             Using f As New Form With {.Text = label, .FormBorderStyle = FormBorderStyle.FixedDialog, .StartPosition = FormStartPosition.CenterScreen, .ClientSize = New Size(520, 130), .MinimizeBox = False, .MaximizeBox = False}
-                Dim location As New Label With {.Location = New Point(12, 12), .Size = New Size(496, 40)}
+                _dbLocation = New Label With {.Location = New Point(12, 12), .Size = New Size(496, 40)}
                 Dim buttons As New FlowLayoutPanel With {.Location = New Point(12, 70), .Size = New Size(496, 40)}
-                f.Controls.AddRange({location, buttons})
-                Dim Show = Sub()
-                               Dim dsn As GDsn = configurator.GetDSN(companyCode.Value)
-                               location.Text = If(dsn Is Nothing, "The database does not exist.", dsn.AccessDBQ)
-                           End Sub
-                Dim Add = Sub(text As String, enabled As Boolean, action As Func(Of Boolean))
-                              Dim b As New Button With {.Text = text, .AutoSize = True, .Enabled = enabled}
-                              AddHandler b.Click, Sub(s, e)
-                                                      If Not action() Then GUI.GErrorMessage.Display([Error], True)
-                                                      Show()
-                                                  End Sub
-                              buttons.Controls.Add(b)
-                          End Sub
+                f.Controls.AddRange({_dbLocation, buttons})
                 Dim exists As Boolean = configurator.GetDSN(companyCode.Value) IsNot Nothing
-                Add(If(createMode = GBasic.GDeclaration.EDBCreateMode.DEMO_DB, "Create (demo)", "Create"), Not exists, Function() CreateDatabase(name, createMode))
-                Add("Change location...", exists AndAlso allowChangeAccessLocation, Function() MoveDatabase(companyCode, configurator, name))
-                Add("Back up...", exists, Function() CopyDatabase(configurator.GetDSN(companyCode.Value).AccessDBQ, backupLocation, True))
-                Add("Restore...", exists, Function() CopyDatabase(configurator.GetDSN(companyCode.Value).AccessDBQ, backupLocation, False))
+                AddButton(buttons, If(createMode = GBasic.GDeclaration.EDBCreateMode.DEMO_DB, "Create (demo)", "Create"), Not exists, AddressOf CreateClick)
+                AddButton(buttons, "Change location...", exists AndAlso allowChangeAccessLocation, AddressOf MoveClick)
+                AddButton(buttons, "Back up...", exists, AddressOf BackupClick)
+                AddButton(buttons, "Restore...", exists, AddressOf RestoreClick)
                 AddCloseButton(f, buttons)
-                Show()
+                ShowDBLocation(True)
                 f.ShowDialog()
             End Using
+        End Sub
+
+        ''' <summary>Shows the error of a failed action, then where the database is.</summary>
+        Private Sub ShowDBLocation(ByVal done As Boolean)
+            If Not done Then GUI.GErrorMessage.Display([Error], True)
+            Dim dsn As GDsn = _dbConfigurator.GetDSN(_dbCompanyCode.Value)
+            _dbLocation.Text = If(dsn Is Nothing, "The database does not exist.", dsn.AccessDBQ)
+        End Sub
+
+        Private Sub CreateClick(ByVal sender As Object, ByVal e As EventArgs)
+            ShowDBLocation(CreateDatabase(_dbName, _dbCreateMode))
+        End Sub
+
+        Private Sub MoveClick(ByVal sender As Object, ByVal e As EventArgs)
+            ShowDBLocation(MoveDatabase(_dbCompanyCode, _dbConfigurator, _dbName))
+        End Sub
+
+        Private Sub BackupClick(ByVal sender As Object, ByVal e As EventArgs)
+            ShowDBLocation(CopyDatabase(_dbConfigurator.GetDSN(_dbCompanyCode.Value).AccessDBQ, _dbBackupLocation, True))
+        End Sub
+
+        Private Sub RestoreClick(ByVal sender As Object, ByVal e As EventArgs)
+            ShowDBLocation(CopyDatabase(_dbConfigurator.GetDSN(_dbCompanyCode.Value).AccessDBQ, _dbBackupLocation, False))
         End Sub
 
         ''' <summary>Moves the database to a chosen folder and registers its data source there.</summary>

@@ -255,7 +255,10 @@ Namespace GAdmin
         Public Shared Function GetBackups(ByVal folder As String, ByVal seasonCode As String) As List(Of GBackup)
             Dim result As New List(Of GBackup)
             If IO.Directory.Exists(folder) Then
-                For Each f As String In IO.Directory.GetFiles(folder, seasonCode & "_*.zip").OrderByDescending(Function(n) n)
+                Dim files As String() = IO.Directory.GetFiles(folder, seasonCode & "_*.zip")
+                Array.Sort(files, StringComparer.Ordinal)
+                Array.Reverse(files)
+                For Each f As String In files
                     result.Add(New GBackup(f))
                 Next
             End If
@@ -280,8 +283,10 @@ Namespace GAdmin
                     Dim entry As IO.Compression.ZipArchiveEntry = zip.GetEntry(ContentEntry)
                     If entry Is Nothing Then Return GDeclaration.EBackupContent.ENothing
                     Using r As New IO.StreamReader(entry.Open())
-                        Dim line As String = r.ReadToEnd().Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).FirstOrDefault(Function(l) l.StartsWith("Content="))
-                        Return CType(If(line Is Nothing, 0, CInt(line.Substring(8))), GDeclaration.EBackupContent)
+                        For Each line As String In r.ReadToEnd().Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                            If line.StartsWith("Content=") Then Return CType(CInt(line.Substring(8)), GDeclaration.EBackupContent)
+                        Next
+                        Return GDeclaration.EBackupContent.ENothing
                     End Using
                 End Using
             Catch ex As IO.InvalidDataException

@@ -48,7 +48,10 @@ Namespace GBasic
 
         ''' <summary>Index of the section header, and the end (exclusive) of its lines.</summary>
         Private Shared Function FindSection(ByVal lines As List(Of String), ByVal section As String, ByRef last As Integer) As Integer
-            Dim start As Integer = lines.FindIndex(Function(l) IsSection(l, section))
+            Dim start As Integer = -1
+            For i As Integer = lines.Count - 1 To 0 Step -1
+                If IsSection(lines(i), section) Then start = i
+            Next
             If start < 0 Then Return -1
             last = start + 1
             While last < lines.Count AndAlso Not lines(last).Trim().StartsWith("[")
@@ -102,19 +105,19 @@ Namespace GBasic
         End Function
 
         Public Function ReadLong(ByVal section As String, ByVal key As String, ByVal [default] As Integer, ByRef value As Integer) As Boolean
-            Return ReadValue(section, key, [default], value, Function(s) Integer.Parse(s, CultureInfo.InvariantCulture))
+            Return ReadValue(section, key, [default], value, AddressOf ParseLong)
         End Function
 
         Public Function ReadInteger(ByVal section As String, ByVal key As String, ByVal [default] As Short, ByRef value As Short) As Boolean
-            Return ReadValue(section, key, [default], value, Function(s) Short.Parse(s, CultureInfo.InvariantCulture))
+            Return ReadValue(section, key, [default], value, AddressOf ParseInteger)
         End Function
 
         Public Function ReadBoolean(ByVal section As String, ByVal key As String, ByVal [default] As Boolean, ByRef value As Boolean) As Boolean
-            Return ReadValue(section, key, [default], value, Function(s) CBool(If(IsNumeric(s), CInt(s) <> 0, Boolean.Parse(s))))
+            Return ReadValue(section, key, [default], value, AddressOf ParseBoolean)
         End Function
 
         Public Function ReadDouble(ByVal section As String, ByVal key As String, ByVal [default] As Double, ByRef value As Double) As Boolean
-            Return ReadValue(section, key, [default], value, Function(s) Double.Parse(s, CultureInfo.InvariantCulture))
+            Return ReadValue(section, key, [default], value, AddressOf ParseDouble)
         End Function
 
         Public Function ReadDate(ByVal section As String, ByVal key As String, ByRef value As Date) As Boolean
@@ -122,7 +125,27 @@ Namespace GBasic
         End Function
 
         Public Function ReadDate(ByVal section As String, ByVal key As String, ByVal [default] As Date, ByRef value As Date) As Boolean
-            Return ReadValue(section, key, [default], value, Function(s) Date.ParseExact(s, {"yyyy-MM-dd HH:mm:ss", "yyyy-MM-dd"}, CultureInfo.InvariantCulture, DateTimeStyles.None))
+            Return ReadValue(section, key, [default], value, AddressOf ParseDate)
+        End Function
+
+        Private Shared Function ParseLong(ByVal s As String) As Integer
+            Return Integer.Parse(s, CultureInfo.InvariantCulture)
+        End Function
+
+        Private Shared Function ParseInteger(ByVal s As String) As Short
+            Return Short.Parse(s, CultureInfo.InvariantCulture)
+        End Function
+
+        Private Shared Function ParseBoolean(ByVal s As String) As Boolean
+            Return CBool(If(IsNumeric(s), CInt(s) <> 0, Boolean.Parse(s)))
+        End Function
+
+        Private Shared Function ParseDouble(ByVal s As String) As Double
+            Return Double.Parse(s, CultureInfo.InvariantCulture)
+        End Function
+
+        Private Shared Function ParseDate(ByVal s As String) As Date
+            Return Date.ParseExact(s, {"yyyy-MM-dd HH:mm:ss", "yyyy-MM-dd"}, CultureInfo.InvariantCulture, DateTimeStyles.None)
         End Function
 
         Public Function WriteString(ByVal section As String, ByVal key As String, ByVal value As String) As Boolean

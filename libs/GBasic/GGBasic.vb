@@ -218,10 +218,13 @@ Namespace GBasic
             End Try
         End Function
 
-        ''' <summary>Builds an external id from its parts: "code|part|part".</summary>
         ''' <summary>A back-end id: the parts' values joined by "|", such as "1|SKI1D|1".</summary>
         Public Shared Function FormatId(ByVal ParamArray parts() As Object) As String
-            Return String.Join("|", parts.Select(Function(p) If(TypeOf p Is GBString, DirectCast(p, GBString).Value, CStr(p))))
+            Dim texts(parts.Length - 1) As String
+            For i As Integer = 0 To parts.Length - 1
+                texts(i) = If(TypeOf parts(i) Is GBString, DirectCast(parts(i), GBString).Value, CStr(parts(i)))
+            Next
+            Return String.Join("|", texts)
         End Function
 
         ''' <summary>The company part (the first) of an id made by FormatId.</summary>

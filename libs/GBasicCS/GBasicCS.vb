@@ -38,8 +38,16 @@ Namespace GBasicCS
     ''' <summary>Shows and logs the exceptions that nothing else catches.</summary>
     Public Class HandleException
         Public Shared Sub ActivateExceptionHandler()
-            AddHandler Application.ThreadException, Sub(s, e) Report(e.Exception)
-            AddHandler AppDomain.CurrentDomain.UnhandledException, Sub(s, e) Report(TryCast(e.ExceptionObject, Exception))
+            AddHandler Application.ThreadException, AddressOf OnThreadException
+            AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf OnUnhandledException
+        End Sub
+
+        Private Shared Sub OnThreadException(ByVal sender As Object, ByVal e As Threading.ThreadExceptionEventArgs)
+            Report(e.Exception)
+        End Sub
+
+        Private Shared Sub OnUnhandledException(ByVal sender As Object, ByVal e As UnhandledExceptionEventArgs)
+            Report(TryCast(e.ExceptionObject, Exception))
         End Sub
 
         Private Shared Sub Report(ByVal ex As Exception)

@@ -53,8 +53,20 @@ Namespace GDTAImport
             Dim local As List(Of GACDTA.GContractorCatalogue) = GACDTA.GContractorCatalogue.GetAllContractors(CompanyCode)
             If local Is Nothing Then Return False
             Dim offered As List(Of String()) = Service.Rows("catalogs")
-            infoUpToDate = local.Count = offered.Count AndAlso offered.All(Function(c) local.Exists(Function(l) l.CatalogId.Value = c(0) AndAlso l.Name.Value = c(1) AndAlso l.Version.Value = c(2)))
+            infoUpToDate = local.Count = offered.Count
+            For Each c As String() In offered
+                Dim known As GACDTA.GContractorCatalogue = FindContractor(local, c(0))
+                If known Is Nothing OrElse known.Name.Value <> c(1) OrElse known.Version.Value <> c(2) Then infoUpToDate = False
+            Next
             Return Not infoUpToDate
+        End Function
+
+        ''' <summary>The contractor of that catalogue in the list; Nothing when it is not there.</summary>
+        Private Shared Function FindContractor(ByVal contractors As List(Of GACDTA.GContractorCatalogue), ByVal catalogId As String) As GACDTA.GContractorCatalogue
+            For Each contractor As GACDTA.GContractorCatalogue In contractors
+                If contractor.CatalogId.Value = catalogId Then Return contractor
+            Next
+            Return Nothing
         End Function
 
         ''' <summary>The inventory tables that a catalogue fills, in the order their rows refer to each other.</summary>
@@ -82,7 +94,11 @@ Namespace GDTAImport
 
         Public Function GetCatalogInfos() As List(Of GACDTA.InventoryService.CatalogInfo)
             Service.Record("GetCatalogInfos")
-            Return Service.Rows("catalogs").Select(Function(c) New GACDTA.InventoryService.CatalogInfo With {.CatalogId = c(0), .Name = c(1)}).ToList()
+            Dim infos As New List(Of GACDTA.InventoryService.CatalogInfo)
+            For Each c As String() In Service.Rows("catalogs")
+                infos.Add(New GACDTA.InventoryService.CatalogInfo With {.CatalogId = c(0), .Name = c(1)})
+            Next
+            Return infos
         End Function
 
         ''' <summary>Makes the contractors those the service offers: new ones enabled for sale, known ones keeping their flag.</summary>
@@ -93,7 +109,7 @@ Namespace GDTAImport
             Dim offered As List(Of String()) = Service.Rows("catalogs")
             For Each c As String() In offered
                 RaiseEvent MessageEvent("Importing catalog " & c(1) & "...")
-                Dim contractor As GACDTA.GContractorCatalogue = local.Find(Function(l) l.CatalogId.Value = c(0))
+                Dim contractor As GACDTA.GContractorCatalogue = FindContractor(local, c(0))
                 If contractor Is Nothing Then
                     contractor = New GACDTA.GContractorCatalogue
                     contractor.CompanyCode.Value = CompanyCode.Value
@@ -105,8 +121,12 @@ Namespace GDTAImport
                 contractor.Version.Value = c(2)
                 If Not contractor.Update(True) OrElse Not ImportInventory(c(0)) Then Return False
             Next
-            For Each gone As GACDTA.GContractorCatalogue In local.Where(Function(l) Not offered.Exists(Function(c) c(0) = l.CatalogId.Value))
-                If Not GMDBDAO.ExecuteIn("GACDTA", "DELETE FROM ContractorCatalogue WHERE CompanyCode=@p0 AND ChildCompanyCode=@p1", gone.CompanyCode.Value, gone.ChildCompanyCode.Value) Then Return False
+            Dim offeredIds As New List(Of String)
+            For Each c As String() In offered
+                offeredIds.Add(c(0))
+            Next
+            For Each gone As GACDTA.GContractorCatalogue In local
+                If Not offeredIds.Contains(gone.CatalogId.Value) AndAlso Not GMDBDAO.ExecuteIn("GACDTA", "DELETE FROM ContractorCatalogue WHERE CompanyCode=@p0 AND ChildCompanyCode=@p1", gone.CompanyCode.Value, gone.ChildCompanyCode.Value) Then Return False
             Next
             Return True
         End Function

@@ -279,7 +279,10 @@ Namespace GData
             Dim dev As GDevice.GGDevice = New GDevice.GDevGlobal().GDev
             Dim entries As List(Of String()) = Nothing
             If Not dev.Supports.TryGetValue(GDevice.GDeclaration.SupportTypeEnum.PrintSupport, entries) Then Return Nothing
-            Dim entry As String() = entries.Find(Function(e) e(0) = companyCode AndAlso e(1) = supportCode)
+            Dim entry As String() = Nothing
+            For Each e As String() In entries
+                If entry Is Nothing AndAlso e(0) = companyCode AndAlso e(1) = supportCode Then entry = e
+            Next
             Dim support As GSupport = GDataProxy.GetSupport(New GCodeAndCompany(supportCode, companyCode))
             If entry Is Nothing OrElse support Is Nothing Then Return Nothing
             Return New GPrintSupport(support, dev.Printers(CInt(entry(2)) - 1), GDevice.PrinterSource.FromValue(CInt(entry(3))))

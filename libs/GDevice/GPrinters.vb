@@ -150,7 +150,11 @@ Namespace GDevice
 
         Public Shared Sub SaveAll(ByVal items As GDSupport(), ByVal type As SupportTypeEnum)
             Dim dev As GGDevice = New GDevGlobal().GDev
-            dev.Supports(type) = items.Select(Function(i) i._fields).ToList()
+            Dim entries As New List(Of String())
+            For Each item As GDSupport In items
+                entries.Add(item._fields)
+            Next
+            dev.Supports(type) = entries
         End Sub
     End Class
 
@@ -164,7 +168,11 @@ Namespace GDevice
 
         Public Shared Sub SaveAll(ByVal items As GDSupportView())
             Dim dev As GGDevice = New GDevGlobal().GDev
-            dev.Supports(SupportTypeEnum.ViewSupport) = items.Select(Function(i) i._fields).ToList()
+            Dim entries As New List(Of String())
+            For Each item As GDSupportView In items
+                entries.Add(item._fields)
+            Next
+            dev.Supports(SupportTypeEnum.ViewSupport) = entries
         End Sub
     End Class
 

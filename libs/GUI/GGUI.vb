@@ -266,48 +266,62 @@ Namespace GUI
             Show(True, allowChange, title)
         End Sub
 
+        Private _form As Form
+        Private _y As Integer
+        Private _chkChange As CheckBox
+        Private _txtNew As TextBox
+        Private _txtConfirm As TextBox
+
         ''' <summary>The dialog: login (optional), password, and when allowed a new password typed twice.</summary>
         Private Sub Show(ByVal withLogin As Boolean, ByVal allowChange As Boolean, ByVal title As String)
             Using f As New Form With {.Text = If(title = "", "Password", title), .FormBorderStyle = FormBorderStyle.FixedDialog, .StartPosition = FormStartPosition.CenterScreen, .MinimizeBox = False, .MaximizeBox = False, .ClientSize = New Size(320, 190)}
-                Dim y As Integer = 12
-                Dim AddField = Function(caption As String, secret As Boolean) As TextBox
-                                   f.Controls.Add(New Label With {.Text = caption, .Location = New Point(12, y + 3), .AutoSize = True})
-                                   Dim box As New TextBox With {.Location = New Point(150, y), .Width = 155, .UseSystemPasswordChar = secret}
-                                   f.Controls.Add(box)
-                                   y += 30
-                                   Return box
-                               End Function
+                _form = f
+                _y = 12
                 Dim txtLogin As TextBox = If(withLogin, AddField("Login", False), Nothing)
                 If txtLogin IsNot Nothing Then txtLogin.Text = Login
                 Dim txtPassword As TextBox = AddField("Password", True)
-                Dim chkChange As New CheckBox With {.Text = "Change the password", .Location = New Point(12, y), .AutoSize = True, .Visible = allowChange}
-                f.Controls.Add(chkChange)
-                y += 28
-                Dim txtNew As TextBox = AddField("New password", True)
-                Dim txtConfirm As TextBox = AddField("Confirm", True)
-                txtNew.Enabled = False
-                txtConfirm.Enabled = False
-                AddHandler chkChange.CheckedChanged, Sub(s, e)
-                                                         txtNew.Enabled = chkChange.Checked
-                                                         txtConfirm.Enabled = chkChange.Checked
-                                                     End Sub
+                _chkChange = New CheckBox With {.Text = "Change the password", .Location = New Point(12, _y), .AutoSize = True, .Visible = allowChange}
+                f.Controls.Add(_chkChange)
+                _y += 28
+                _txtNew = AddField("New password", True)
+                _txtConfirm = AddField("Confirm", True)
+                _txtNew.Enabled = False
+                _txtConfirm.Enabled = False
+                AddHandler _chkChange.CheckedChanged, AddressOf ChangeChecked
                 Dim cmdOK As New Button With {.Text = "OK", .Location = New Point(150, f.ClientSize.Height - 32), .DialogResult = DialogResult.OK}
                 Dim cmdCancel As New Button With {.Text = "Cancel", .Location = New Point(232, f.ClientSize.Height - 32), .DialogResult = DialogResult.Cancel}
                 f.Controls.AddRange({cmdOK, cmdCancel})
                 f.AcceptButton = cmdOK
                 f.CancelButton = cmdCancel
-                AddHandler f.FormClosing, Sub(s, e)
-                                              If f.DialogResult = DialogResult.OK AndAlso chkChange.Checked AndAlso txtNew.Text <> txtConfirm.Text Then
-                                                  MsgBox("The new password and its confirmation differ.", MsgBoxStyle.Exclamation, f.Text)
-                                                  e.Cancel = True
-                                              End If
-                                          End Sub
+                AddHandler f.FormClosing, AddressOf DialogClosing
                 canceled = f.ShowDialog() <> DialogResult.OK
                 If txtLogin IsNot Nothing Then Login = txtLogin.Text
                 Password = txtPassword.Text
-                Changed = Not canceled AndAlso chkChange.Checked
-                Newpassword = If(Changed, txtNew.Text, "")
+                Changed = Not canceled AndAlso _chkChange.Checked
+                Newpassword = If(Changed, _txtNew.Text, "")
             End Using
+        End Sub
+
+        ''' <summary>A caption and its text box, one under the other.</summary>
+        Private Function AddField(ByVal caption As String, ByVal secret As Boolean) As TextBox
+            _form.Controls.Add(New Label With {.Text = caption, .Location = New Point(12, _y + 3), .AutoSize = True})
+            Dim box As New TextBox With {.Location = New Point(150, _y), .Width = 155, .UseSystemPasswordChar = secret}
+            _form.Controls.Add(box)
+            _y += 30
+            Return box
+        End Function
+
+        Private Sub ChangeChecked(ByVal sender As Object, ByVal e As EventArgs)
+            _txtNew.Enabled = _chkChange.Checked
+            _txtConfirm.Enabled = _chkChange.Checked
+        End Sub
+
+        ''' <summary>A new password must be typed the same twice.</summary>
+        Private Sub DialogClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs)
+            If _form.DialogResult = DialogResult.OK AndAlso _chkChange.Checked AndAlso _txtNew.Text <> _txtConfirm.Text Then
+                MsgBox("The new password and its confirmation differ.", MsgBoxStyle.Exclamation, _form.Text)
+                e.Cancel = True
+            End If
         End Sub
     End Class
 
@@ -416,8 +430,8 @@ Namespace GUI
         Public Property WindowTitle As String = ""
         Public Property ReportTitle As String = ""
         Public Property Connect As String = ""
-        Private ReadOnly _formulas As New Dictionary(Of Integer, String)
-        Private ReadOnly _parameters As New Dictionary(Of Integer, String)
+        Private ReadOnly _formulas As New SortedDictionary(Of Integer, String)
+        Private ReadOnly _parameters As New SortedDictionary(Of Integer, String)
 
         Public Property Formulas(ByVal index As Integer) As String
             Get
@@ -452,10 +466,10 @@ Namespace GUI
                 End If
                 Dim parameters As New Dictionary(Of String, String)
                 Dim texts As New List(Of String) From {ReportTitle}
-                For Each formula As String In _formulas.OrderBy(Function(p) p.Key).Select(Function(p) p.Value)
+                For Each formula As String In _formulas.Values
                     texts.Add(formula)
                 Next
-                For Each field As String In _parameters.OrderBy(Function(p) p.Key).Select(Function(p) p.Value)
+                For Each field As String In _parameters.Values
                     Dim parts As String() = field.Split(";"c)
                     parameters(parts(0)) = parts(1)
                     texts.Add(parts(0) & " = " & parts(1))

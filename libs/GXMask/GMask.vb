@@ -13,8 +13,16 @@ Namespace GXMask
 
         Public Sub New()
             Controls.Add(_box)
-            AddHandler _box.TextChanged, Sub(s, e) RaiseEvent Change(Me, e)
-            AddHandler _box.KeyPress, Sub(s, e) If Not UpperLower Then e.KeyChar = Char.ToUpper(e.KeyChar)
+            AddHandler _box.TextChanged, AddressOf BoxTextChanged
+            AddHandler _box.KeyPress, AddressOf BoxKeyPress
+        End Sub
+
+        Private Sub BoxTextChanged(ByVal sender As Object, ByVal e As EventArgs)
+            RaiseEvent Change(Me, e)
+        End Sub
+
+        Private Sub BoxKeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
+            If Not UpperLower Then e.KeyChar = Char.ToUpper(e.KeyChar)
         End Sub
 
         Public Property Mask As String

@@ -87,8 +87,8 @@ Namespace AxCalObjXLib
             header.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 40))
             Dim previous As New Button With {.Text = "<", .Dock = DockStyle.Fill}
             Dim [next] As New Button With {.Text = ">", .Dock = DockStyle.Fill}
-            AddHandler previous.Click, Sub(s, e) Selected = _selected.AddMonths(-1)
-            AddHandler [next].Click, Sub(s, e) Selected = _selected.AddMonths(1)
+            AddHandler previous.Click, AddressOf PreviousClick
+            AddHandler [next].Click, AddressOf NextClick
             header.Controls.Add(previous, 0, 0)
             header.Controls.Add(_title, 1, 0)
             header.Controls.Add([next], 2, 0)
@@ -103,7 +103,7 @@ Namespace AxCalObjXLib
             For i As Integer = 0 To 41
                 Dim cell As New Label With {.Dock = DockStyle.Fill, .TextAlign = ContentAlignment.TopLeft, .Margin = New Padding(0)}
                 AddHandler cell.Click, AddressOf CellClick
-                AddHandler cell.DoubleClick, Sub(s, e) RaiseEvent DblClick(Me, New _DfpCalendarEvents_DblClickEvent)
+                AddHandler cell.DoubleClick, AddressOf CellDoubleClick
                 _cells(i) = cell
                 _grid.Controls.Add(cell, i Mod 7, 1 + i \ 7)
             Next
@@ -114,6 +114,18 @@ Namespace AxCalObjXLib
 
         Private Sub CellClick(ByVal sender As Object, ByVal e As EventArgs)
             If TypeOf CType(sender, Label).Tag Is Date Then Selected = CDate(CType(sender, Label).Tag)
+        End Sub
+
+        Private Sub CellDoubleClick(ByVal sender As Object, ByVal e As EventArgs)
+            RaiseEvent DblClick(Me, New _DfpCalendarEvents_DblClickEvent)
+        End Sub
+
+        Private Sub PreviousClick(ByVal sender As Object, ByVal e As EventArgs)
+            Selected = _selected.AddMonths(-1)
+        End Sub
+
+        Private Sub NextClick(ByVal sender As Object, ByVal e As EventArgs)
+            Selected = _selected.AddMonths(1)
         End Sub
 
         ''' <summary>The chosen day, kept between the first and the last day that can be chosen.</summary>

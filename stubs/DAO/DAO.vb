@@ -158,9 +158,10 @@ Namespace DAO
         Default Public ReadOnly Property Item(ByVal key As Object) As Field
             Get
                 If TypeOf key Is String Then
-                    Dim f As Field = _items.Find(Function(x) String.Equals(x.Name, CStr(key), StringComparison.OrdinalIgnoreCase))
-                    If f Is Nothing Then Throw New ArgumentException("Item not found in this collection: " & CStr(key))
-                    Return f
+                    For Each f As Field In _items
+                        If String.Equals(f.Name, CStr(key), StringComparison.OrdinalIgnoreCase) Then Return f
+                    Next
+                    Throw New ArgumentException("Item not found in this collection: " & CStr(key))
                 End If
                 Return _items(CInt(key))
             End Get

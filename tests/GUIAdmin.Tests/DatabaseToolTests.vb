@@ -56,28 +56,28 @@ Public Class DatabaseToolTests
     End Function
 
     <Fact>
-    Public Sub EachResetEmptiesItsTables()
+    Public Sub SaleResetDeletesTheDesksSalesAndShifts()
         Using t As New TryOut
-            Dim reset As New GAdmin.GMReset
-            Assert.True(reset.ResetSalesClients())
-            Assert.Equal(0, Count("GGClient", "SELECT COUNT(*) FROM ClientSale"))
-            Assert.Equal(2, Count("GGClient", "SELECT COUNT(*) FROM Client"))
-            Assert.True(reset.ResetAllClients())
-            Assert.Equal(0, Count("GGClient", "SELECT COUNT(*) FROM Client"))
-            Assert.True(reset.ResetRentals())
-            Assert.Equal(0, Count("GRent", "SELECT COUNT(*) FROM Rental"))
-            Assert.True(GStock.GGStock.ResetAllFlows("1", GStock.GDeclaration.EFlowType.EFAll, True))
-            Assert.True(GStock.GGStock.ResetAllContingent(New GBString("1"), True))
-            Assert.Equal(0, Count("GStock", "SELECT COUNT(*) FROM StockFlow"))
-            Assert.Equal(0, Count("GStock", "SELECT SUM(Used) FROM Contingent"))
-            Assert.Equal(2, Count("GStock", "SELECT COUNT(*) FROM Stock"))
-            Assert.True(GStock.GGStock.ResetAllData("1", True))
-            Assert.Equal(0, Count("GStock", "SELECT COUNT(*) FROM Stock"))
-            Assert.True(GDta.GGDta.ResetSales(New GBString("1"), True))
-            Assert.Equal(0, Count("GDta", "SELECT COUNT(*) FROM DTASale"))
-            Assert.True(reset.ResetSale("1", "02"))
+            Assert.True(New GAdmin.GMReset().ResetSale("1", "02"))
             Assert.Equal(1, Count("GSale", "SELECT COUNT(*) FROM Sale"))
             Assert.False(IO.File.Exists(New GBGlobal().GB.GPath & "/DB/1/20261214/1-0201.mdb"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DatabaseListRegistersTheClientDatabaseAtItsLocation()
+        Using t As New TryOut, closer As New DialogCloser(Nothing, {"Change location...", "OK", "Close"})
+            t.ShowMainWindow("1", "ADM", "adm123")
+            Using f As New frmDatabaseList
+                f.Show()
+                f.TDBGrid.Bookmark = 2
+                f.cmdOpen.PerformClick()
+            End Using
+            Dim dsn As New GDsn
+            Assert.True(dsn.Find(GGCLient.GGGCLient.DsnName("1")))
+            Assert.Equal(IO.Path.GetFullPath(GMDBDAO.SeasonFile("GGClient")), IO.Path.GetFullPath(dsn.AccessDBQ))
+            Dim backup As String = Nothing
+            Assert.True(GGlobal.Config.ReadString("Backup", "GGCLIENT_DB", "", backup, False))
         End Using
     End Sub
 

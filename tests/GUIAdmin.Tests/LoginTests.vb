@@ -4,6 +4,17 @@ Imports Xunit
 Public Class LoginTests
 
     <Fact>
+    Public Sub StartInitialisesTheLibrariesAndOpensTheLoginDialog()
+        Using t As New TryOut, closer As New DialogCloser()
+            GGlobal.UI = Nothing
+            GGlobal.main()
+            Assert.NotNull(GGlobal.MMessage)
+            Assert.Equal("The user code or the password is wrong.", GGlobal.MMessage.FindMessage(EMessagingErrors.eResearch, 7))
+            Assert.Contains(New GPLApplication.GGPLApplication().GetApplicationTitle(GPLApplication.ApplicationEnum.ApplicationASALEE), closer.Texts)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ConfiguredAdministratorLogsInOnTheCentralDesk()
         Using t As New TryOut
             Assert.True(GGlobal.Connect("1", "ADMIN", "admin"))
@@ -68,13 +79,16 @@ Public Class LoginTests
                 Assert.False(f.mnuDBCreate.Visible)
                 Assert.True(f.mnuToolsSupervisionAutomat.Enabled)
                 Assert.Equal("&Season", f.mnuSeason.Text)
+                Assert.EndsWith("user.html", GGlobal.MHelp.FileName)
                 f.ExitWithoutMsg = True
             End Using
             GGlobal.UI = New GGUIAdmin
+            Assert.True(GGlobal.UI.Init(False))
             Assert.True(GGlobal.Connect("1", "ADM", "adm123"))
             Using f As New frmAdmin
                 f.Show()
                 Assert.True(f.mnuDBCreate.Visible)
+                Assert.EndsWith("admin.html", GGlobal.MHelp.FileName)
                 f.ExitWithoutMsg = True
             End Using
         End Using

@@ -72,7 +72,6 @@ Public Class MenuJobTests
             t.ShowMainWindow("1", "ADM", "adm123")
             IO.File.Delete(Season("GInvoicing"))
             Call New GAdmin.GAdminGlobal().GADM.ShowDBCreate()
-            Assert.Contains(closer.Texts, Function(text) True)
             Assert.True(IO.File.Exists(Season("GInvoicing")))
             Dim source As String = t.Root & "/GStock.mdb"
             IO.File.Copy(Season("GStock"), source)
@@ -86,11 +85,60 @@ Public Class MenuJobTests
     End Sub
 
     <Fact>
-    Public Sub EncryptedTextDecryptsBack()
+    Public Sub EncryptionIsKeyedByTheDatabasePassword()
         Using t As New TryOut
             Dim secret As String = GAdmin.GGAdmin.Encrypt("cash123")
             Assert.NotEqual("cash123", secret)
             Assert.Equal("cash123", GAdmin.GGAdmin.Decrypt(secret))
+            Dim gb As GGBasic = New GBGlobal().GB
+            gb.Password = "other"
+            Assert.NotEqual(secret, GAdmin.GGAdmin.Encrypt("cash123"))
+            Dim decrypted As String
+            Try
+                decrypted = GAdmin.GGAdmin.Decrypt(secret)
+            Catch ex As Security.Cryptography.CryptographicException
+                decrypted = ""
+            End Try
+            Assert.NotEqual("cash123", decrypted)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnalysersListTheShiftsWithTheirTotal()
+        Using t As New TryOut, closer As New DialogCloser()
+            t.ShowMainWindow("1", "ADM", "adm123")
+            frmAdmin.DefInstance.mnuDoctorAccountAnalyser.PerformClick()
+            Assert.Equal({"14/12/2026;02;CASH-00000-02-1;100", "14/12/2026;02;CASH-00000-02-2;50", "Total;;;150.00"}, closer.Rows.ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClientDatabaseSwitchMakesTheResetsWorkOnTheChosenDatabase()
+        Dim copy As String = IO.Path.Combine(IO.Path.GetTempPath(), "gclients_" & Guid.NewGuid().ToString("N") & ".mdb")
+        Using t As New TryOut, closer As New DialogCloser(Nothing, {"=" & copy, "Open"})
+            t.ShowMainWindow("1", "ADM", "adm123")
+            IO.File.Copy(Season("GGClient"), copy)
+            frmAdmin.DefInstance.mnuCommuteDBClient.PerformClick()
+            Assert.Equal(copy, New GGCLient.GGCGlobal().GGC.GetDSN("1").AccessDBQ)
+            Assert.True(New GAdmin.GMReset().ResetAllClients())
+            Assert.Equal(2, DatabaseToolTests.Count("GGClient", "SELECT COUNT(*) FROM Client"))
+            Using db As New GMDBDAO
+                Assert.True(db.Init(copy, False))
+                Assert.Equal(0, CInt(db.Read("SELECT COUNT(*) FROM Client").Fields(0).Value))
+            End Using
+        End Using
+        IO.File.Delete(copy)
+    End Sub
+
+    <Fact>
+    Public Sub InitSaleIsRefusedWhileShiftsArePending()
+        Using t As New TryOut, closer As New DialogCloser()
+            t.ShowMainWindow("1", "ADM", "adm123")
+            Dim gd As GData.GGData = New GData.GDGlobal().GD
+            gd.GDConfig.FrenchFiscalRule = True
+            frmAdmin.DefInstance.mnuToolsInitSale.PerformClick()
+            Assert.Equal({"Init sale"}, closer.Texts.ToArray())
+            Assert.True(IO.File.Exists(New GBGlobal().GB.GPath & "/DB/1/20261215/1-0203.mdb"))
         End Using
     End Sub
 

@@ -151,6 +151,30 @@ Public Class ShiftControlTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ShiftStatusManagerSetsAndClearsTheBitInTheCheckedFilesOnly()
+        Using t As New TryOut
+            t.ShowMainWindow("1", "ADM", "adm123")
+            Using f As New frmCashStateStatus
+                f.Show()
+                Dim desk As TreeNode = f.TreeCashStates.Nodes(0).Nodes(0)
+                desk.Checked = True
+                Dim checkedFile As String = desk.Nodes(0).Text
+                f.cmdLoad.PerformClick()
+                Assert.Equal(8, Status(checkedFile) And 8)
+                f.cmdUnload.PerformClick()
+                Assert.Equal(0, Status(checkedFile) And 8)
+            End Using
+        End Using
+    End Sub
+
+    Private Shared Function Status(ByVal file As String) As Integer
+        Using db As New GMDBDAO
+            Assert.True(db.Init(file, False))
+            Return CInt(db.Read("SELECT Status FROM SCashState").Fields(0).Value)
+        End Using
+    End Function
+
 End Class
 
 Friend Module RecordsetValues

@@ -81,25 +81,81 @@ End Class
 
 ''' <summary>
 ''' Closes, on the UI thread, the dialogs that the code under test opens, and keeps their captions;
-''' with an answer, it clicks the dialog's button of that text (such as "Yes") instead.
+''' with an answer, it clicks the dialog's button of that text (such as "Yes") instead. Steps, when
+''' given, come first and in order: a button's text is clicked in the dialog that has it, and
+''' "=text" is typed in the first text field of the dialog.
 ''' </summary>
 Public Class DialogCloser
     Implements IDisposable
 
     Public ReadOnly Property Texts As New List(Of String)
+    ''' <summary>The rows of the lists the dialogs showed, their columns joined by ";".</summary>
+    Public ReadOnly Property Rows As New List(Of String)
     Private ReadOnly _timer As New Timer With {.Interval = 300}
+    Private ReadOnly _answer As String
+    Private ReadOnly _steps As New Queue(Of String)
 
-    Public Sub New(Optional ByVal answer As String = Nothing)
-        AddHandler _timer.Tick, Sub(s, e)
-                                    For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                        If f.Modal Then
-                                            Texts.Add(f.Text)
-                                            Dim button As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = answer)
-                                            If button IsNot Nothing Then button.PerformClick() Else f.Close()
-                                        End If
-                                    Next
-                                End Sub
+    Public Sub New(Optional ByVal answer As String = Nothing, Optional ByVal steps() As String = Nothing)
+        _answer = answer
+        If steps IsNot Nothing Then
+            For Each s As String In steps
+                _steps.Enqueue(s)
+            Next
+        End If
+        AddHandler _timer.Tick, AddressOf Tick
         _timer.Start()
+    End Sub
+
+    Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
+        Dim modal As New List(Of Form)
+        For Each f As Form In Application.OpenForms
+            If f.Modal Then modal.Add(f)
+        Next
+        For Each f As Form In modal
+            If _steps.Count > 0 Then
+                Dim field As Control = Find(f, _steps.Peek())
+                If field Is Nothing Then Continue For
+                _steps.Dequeue()
+                Texts.Add(f.Text)
+                ' The click runs after this tick returns: a timer does not tick again while its handler runs.
+                If TypeOf field Is Button Then f.BeginInvoke(New MethodInvoker(AddressOf CType(field, Button).PerformClick))
+                Exit Sub
+            End If
+            Texts.Add(f.Text)
+            Keep(f)
+            Dim button As Control = Find(f, _answer)
+            If TypeOf button Is Button Then f.BeginInvoke(New MethodInvoker(AddressOf CType(button, Button).PerformClick)) Else f.Close()
+        Next
+    End Sub
+
+    ''' <summary>The button of that text, or for "=text" the first text field, filled; Nothing when the dialog has none.</summary>
+    Private Shared Function Find(ByVal parent As Control, ByVal target As String) As Control
+        If target Is Nothing Then Return Nothing
+        For Each c As Control In parent.Controls
+            If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = target AndAlso c.Enabled Then Return c
+            If target.StartsWith("=") AndAlso (TypeOf c Is TextBox OrElse (TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle <> ComboBoxStyle.DropDownList)) AndAlso c.Visible Then
+                c.Text = target.Substring(1)
+                Return c
+            End If
+            Dim inner As Control = Find(c, target)
+            If inner IsNot Nothing Then Return inner
+        Next
+        Return Nothing
+    End Function
+
+    Private Sub Keep(ByVal parent As Control)
+        For Each c As Control In parent.Controls
+            If TypeOf c Is ListView Then
+                For Each item As ListViewItem In CType(c, ListView).Items
+                    Dim cells As New List(Of String)
+                    For Each cell As ListViewItem.ListViewSubItem In item.SubItems
+                        cells.Add(cell.Text)
+                    Next
+                    Rows.Add(String.Join(";", cells))
+                Next
+            End If
+            Keep(c)
+        Next
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -322,8 +322,8 @@ Namespace GAdmin
                 _cryptOutput = New TextBox With {.Location = New Point(12, 44), .Width = 456, .ReadOnly = True}
                 Dim buttons As New FlowLayoutPanel With {.Location = New Point(12, 84), .Size = New Size(456, 40)}
                 f.Controls.AddRange({_cryptInput, _cryptOutput, buttons})
-                AddButton(buttons, "Encrypt", True, AddressOf EncryptClick)
-                AddButton(buttons, "Decrypt", True, AddressOf DecryptClick)
+                AddButton(buttons, "Encrypt", True, AddressOf CryptClick)
+                AddButton(buttons, "Decrypt", True, AddressOf CryptClick)
                 AddCloseButton(f, buttons)
                 f.ShowDialog()
             End Using
@@ -335,17 +335,10 @@ Namespace GAdmin
             buttons.Controls.Add(b)
         End Sub
 
-        Private Sub EncryptClick(ByVal sender As Object, ByVal e As EventArgs)
+        ''' <summary>Encrypts or decrypts the text, as the button clicked says.</summary>
+        Private Sub CryptClick(ByVal sender As Object, ByVal e As EventArgs)
             Try
-                _cryptOutput.Text = Encrypt(_cryptInput.Text)
-            Catch ex As Exception
-                _cryptOutput.Text = ex.Message
-            End Try
-        End Sub
-
-        Private Sub DecryptClick(ByVal sender As Object, ByVal e As EventArgs)
-            Try
-                _cryptOutput.Text = Decrypt(_cryptInput.Text)
+                _cryptOutput.Text = If(CType(sender, Button).Text = "Encrypt", Encrypt(_cryptInput.Text), Decrypt(_cryptInput.Text))
             Catch ex As Exception
                 _cryptOutput.Text = ex.Message
             End Try

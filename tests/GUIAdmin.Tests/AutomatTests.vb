@@ -15,6 +15,14 @@ Public Class AutomatTests
         Assert.True(GDTAConfigurator.Import(True, New DeviceConfig With {.PrinterType = GAutomat.GDeclaration.EAutPrinterType.EPTVirtualPrinter}, Channel(t), False), GDTAConfigurator.GetLastError())
     End Sub
 
+    ''' <summary>The ski pass of the public price group in that sale context, set up.</summary>
+    Private Shared Function SkiPass(ByVal context As GAutomat.GDeclaration.EContext) As GTicketInfo
+        Dim pg As GData.GPriceGroup = GData.GPriceGroup.Find("1", "PUB")
+        Dim info As New GTicketInfo(New GPriceCategory(context, Nothing, pg, Nothing), pg, GData.GTicket.Find("1", "SKI1D"), 1)
+        Assert.True(info.Init(), GDTAConfigurator.GetLastError())
+        Return info
+    End Function
+
     <Fact>
     Public Sub ImportBringsTheCatalogsThatCheckImportNeededThenCompares()
         Using t As New TryOut
@@ -119,8 +127,7 @@ Public Class AutomatTests
             Assert.Equal("AUTOMAT", GAutomat.GGlobal.UI.Cashier.Code.Value)
             Assert.Equal("KC", GAutomat.GGlobal.PrintSupportForExternal.Support.Code.Value)
             Dim pg As GData.GPriceGroup = GData.GPriceGroup.Find("1", "PUB")
-            Dim reload As New GTicketInfo(New GPriceCategory(GAutomat.GDeclaration.EContext.EContextReload, Nothing, pg, Nothing), pg, GData.GTicket.Find("1", "SKI1D"), 1)
-            Assert.True(reload.Init(), GDTAConfigurator.GetLastError())
+            SkiPass(GAutomat.GDeclaration.EContext.EContextReload)
             Assert.True(GAutomat.GDTA.IsPriceGroupSaleEnabled(pg))
             Assert.True(GDTAConfigurator.SetCatalogsEnabledForSale({"C200"}))
             Assert.False(GAutomat.GDTA.IsPriceGroupSaleEnabled(pg))
@@ -132,9 +139,7 @@ Public Class AutomatTests
         Using t As New TryOut
             Import(t)
             Assert.True(GAutomat.GGlobal.InitSession())
-            Dim pg As GData.GPriceGroup = GData.GPriceGroup.Find("1", "PUB")
-            Dim info As New GTicketInfo(New GPriceCategory(GAutomat.GDeclaration.EContext.EContextCB, Nothing, pg, Nothing), pg, GData.GTicket.Find("1", "SKI1D"), 1)
-            Assert.True(info.Init())
+            Dim info As GTicketInfo = SkiPass(GAutomat.GDeclaration.EContext.EContextCB)
             Assert.True(info.IsWithPhoto())
             Assert.False(info.IsPhotoMandatory)
             Assert.Equal("Forfait ski 1 jour", info.GetProductLabel(GAutomat.GDeclaration.ELanguageAutomat.fr))
@@ -153,14 +158,11 @@ Public Class AutomatTests
         Using t As New TryOut
             Import(t)
             Assert.True(GAutomat.GGlobal.InitSession())
-            Dim pg As GData.GPriceGroup = GData.GPriceGroup.Find("1", "PUB")
-            Dim info As New GTicketInfo(New GPriceCategory(GAutomat.GDeclaration.EContext.EContextCB, Nothing, pg, Nothing), pg, GData.GTicket.Find("1", "SKI1D"), 1)
-            Assert.True(info.Init())
+            Dim info As GTicketInfo = SkiPass(GAutomat.GDeclaration.EContext.EContextCB)
             Assert.Equal(GAutomat.GDeclaration.EAutPaperSource.EPSKeyCardStack1, info.PaperSource)
             Assert.True(GDTAConfigurator.ChangeDeviceConfig(New DeviceConfig With {.PrinterType = GAutomat.GDeclaration.EAutPrinterType.EPTEvolisSB, .MediaStack1 = MediaType.Paper, .MediaStack2 = MediaType.Contactless}, False))
             Assert.True(GAutomat.GGlobal.InitSession())
-            info = New GTicketInfo(New GPriceCategory(GAutomat.GDeclaration.EContext.EContextCB, Nothing, pg, Nothing), pg, GData.GTicket.Find("1", "SKI1D"), 1)
-            Assert.True(info.Init())
+            info = SkiPass(GAutomat.GDeclaration.EContext.EContextCB)
             Assert.Equal(GAutomat.GDeclaration.EAutPaperSource.EPSKeyCardStack2, info.PaperSource)
             Dim feeder1, feeder2, both As Boolean
             info.GetFeederUsed(feeder1, feeder2, both)

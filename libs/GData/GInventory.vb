@@ -95,19 +95,24 @@ Namespace GData
         Private _links As List(Of Dictionary(Of String, Object))
         Private _linkIndex As Integer
 
-        ''' <summary>The ticket's link rows in the price group, in their order.</summary>
-        Private Function LinkRows(ByVal pg As GPriceGroup) As List(Of Dictionary(Of String, Object))
+        ''' <summary>The ticket's rows of a price-group table (LinkTicket, MoreInfo), those columns only, in their order.</summary>
+        Private Function PriceGroupRows(ByVal table As String, ByVal pg As GPriceGroup, ByVal names() As String) As List(Of Dictionary(Of String, Object))
             Dim rows As New List(Of Dictionary(Of String, Object))
-            Dim rs As DAO.Recordset = New GDGlobal().GD.Database.Read("SELECT * FROM LinkTicket WHERE CompanyCode=@p0 AND PriceGroup_Code=@p1 AND Ticket_Code=@p2 ORDER BY SortOrder", CompanyCode.Value, pg.Code.Value, Code.Value)
+            Dim rs As DAO.Recordset = New GDGlobal().GD.Database.Read("SELECT * FROM " & table & " WHERE CompanyCode=@p0 AND PriceGroup_Code=@p1 AND Ticket_Code=@p2 ORDER BY SortOrder", CompanyCode.Value, pg.Code.Value, Code.Value)
             Do While rs IsNot Nothing AndAlso Not rs.EOF
                 Dim row As New Dictionary(Of String, Object)
-                For Each name As String In {"Link_Code", "LinkType", "PrintedOnMainTicket", "FreeLink", "UseUsage", "LinkQuantity", "MoreInfo", "HasCaution"}
+                For Each name As String In names
                     row(name) = rs.Fields(name).Value
                 Next
                 rows.Add(row)
                 rs.MoveNext()
             Loop
             Return rows
+        End Function
+
+        ''' <summary>The ticket's link rows in the price group, in their order.</summary>
+        Private Function LinkRows(ByVal pg As GPriceGroup) As List(Of Dictionary(Of String, Object))
+            Return PriceGroupRows("LinkTicket", pg, {"Link_Code", "LinkType", "PrintedOnMainTicket", "FreeLink", "UseUsage", "LinkQuantity", "MoreInfo", "HasCaution"})
         End Function
 
         Public Function FindFirstLinkTicketInPG(ByVal pg As GPriceGroup, ByVal link As GTicket, ByRef type As GDeclaration.ELinkTicketType, ByVal printedOnMain As GBBoolean, ByVal freeLink As GBBoolean, ByVal useUsage As GBBoolean, ByRef linkQty As Short, ByVal cmi As GBBoolean, ByVal hasCaution As GBBoolean) As Boolean
@@ -141,17 +146,8 @@ Namespace GData
 
         ''' <summary>Fills mi and its flags with the ticket's first more-info in the price group (such as a photo); False when it has none.</summary>
         Public Function FindFirstLinkMoreInfoInPG(ByVal pg As GPriceGroup, ByVal mi As GMoreInfo, ByVal visible As GBBoolean, ByVal mandatory As GBBoolean, ByVal lastAct As GBDate, ByVal lastTerm As GBDate, Optional ByVal p7 As Object = Nothing, Optional ByVal p8 As Object = Nothing, Optional ByVal active As GBBoolean = Nothing) As Boolean
-            _moreInfos = New List(Of Dictionary(Of String, Object))
+            _moreInfos = PriceGroupRows("MoreInfo", pg, {"Code", "MIType", "Visible", "Mandatory"})
             _moreInfoIndex = 0
-            Dim rs As DAO.Recordset = New GDGlobal().GD.Database.Read("SELECT * FROM MoreInfo WHERE CompanyCode=@p0 AND PriceGroup_Code=@p1 AND Ticket_Code=@p2 ORDER BY SortOrder", CompanyCode.Value, pg.Code.Value, Code.Value)
-            Do While rs IsNot Nothing AndAlso Not rs.EOF
-                Dim row As New Dictionary(Of String, Object)
-                For Each name As String In {"Code", "MIType", "Visible", "Mandatory"}
-                    row(name) = rs.Fields(name).Value
-                Next
-                _moreInfos.Add(row)
-                rs.MoveNext()
-            Loop
             Return FindNextLinkMoreInfoInPG(mi, visible, mandatory, lastAct, lastTerm, , , active)
         End Function
 

@@ -97,7 +97,7 @@ Namespace DTABackEnd
         ''' <summary>The reservation is sold: it is no longer open; False when it is not open.</summary>
         Public Function CommitReservedOrder(ByVal number As String) As Boolean
             Record("CommitReservedOrder " & number)
-            If GetReservation(number, False).Count = 0 AndAlso GetReservation(number, True).Count = 0 Then Return False
+            If Holds("committed", number) OrElse Not Holds("reservations", number) Then Return False
             Keep("committed", number)
             Return True
         End Function

@@ -388,10 +388,6 @@ Namespace GAdmin
             Return GMDBDAO.CreateDatabase(target, IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Schema", "Season", name & ".sql")))
         End Function
 
-        ''' <summary>
-        ''' The configuration dialog of one database: where it is; create it when missing; move it (when
-        ''' allowed) and point its data source there; back it up to a folder and restore it from there.
-        ''' </summary>
         Private _dbLocation As Label
         Private _dbName As String
         Private _dbCompanyCode As GBString
@@ -399,6 +395,10 @@ Namespace GAdmin
         Private _dbCreateMode As GBasic.GDeclaration.EDBCreateMode
         Private _dbBackupLocation As GBString
 
+        ''' <summary>
+        ''' The configuration dialog of one database: where it is; create it when missing; move it (when
+        ''' allowed) and point its data source there; back it up to a folder and restore it from there.
+        ''' </summary>
         Public Sub ShowDBConfig(ByVal id As GBasic.GDeclaration.EDatabaseDescriptor, ByVal companyCode As GBString, ByVal configurator As IDatabaseConfigurator, ByVal createMode As GBasic.GDeclaration.EDBCreateMode, ByVal allowChangeAccessLocation As Boolean, ByVal label As String, ByVal backupLocation As GBString)
             _dbName = DatabaseFiles(id)
             _dbCompanyCode = companyCode

@@ -187,6 +187,7 @@ Namespace GBasic
                 Return True
             Catch ex As Exception
                 _error.InitWithString(ex.Message, GDeclaration.EErrorLevel.ELError, "GGBasic", "ZIPFiles", zipFile, ex.GetType().Name, 0, "")
+                If File.Exists(zipFile) Then File.Delete(zipFile)
                 Return False
             End Try
         End Function

@@ -4,10 +4,6 @@ Imports Xunit
 ''' <summary>The main window's other menu jobs, through their menu items or the library call behind them.</summary>
 Public Class MenuJobTests
 
-    Private Shared Function Season(ByVal name As String) As String
-        Return New GBGlobal().GB.GPath & "/DB/" & name & ".mdb"
-    End Function
-
     <Fact>
     Public Sub UnlockAccountAndRefreshInventoryClearTheirTables()
         Using t As New TryOut, closer As New DialogCloser()
@@ -26,9 +22,9 @@ Public Class MenuJobTests
             t.ShowMainWindow("1", "ADM", "adm123")
             Assert.True(GMDBDAO.ExecuteIn("GStock", "CREATE TABLE Filler AS SELECT randomblob(500000) AS Data"))
             Assert.True(GMDBDAO.ExecuteIn("GStock", "DROP TABLE Filler"))
-            Dim before As Long = New IO.FileInfo(Season("GStock")).Length
+            Dim before As Long = New IO.FileInfo(GMDBDAO.SeasonFile("GStock")).Length
             frmAdmin.DefInstance.mnuDBCompact.PerformClick()
-            Assert.True(New IO.FileInfo(Season("GStock")).Length < before - 400000)
+            Assert.True(New IO.FileInfo(GMDBDAO.SeasonFile("GStock")).Length < before - 400000)
         End Using
     End Sub
 
@@ -60,7 +56,7 @@ Public Class MenuJobTests
             End Using
             frmAdmin.DefInstance.mnuToolsChangeLockKeys.PerformClick()
             Using db As New GMDBDAO
-                Assert.True(db.Init(Season("GData"), False))
+                Assert.True(db.Init(GMDBDAO.SeasonFile("GData"), False))
                 Assert.Equal({"KEY-01", "OLD"}, db.Read("SELECT DISTINCT LockKey FROM CashDesk WHERE CompanyCode='1' AND Code IN ('01','02') ORDER BY LockKey").Rows())
             End Using
         End Using
@@ -70,11 +66,11 @@ Public Class MenuJobTests
     Public Sub CreateMakesTheMissingDatabasesAndTransferCopiesRows()
         Using t As New TryOut, closer As New DialogCloser()
             t.ShowMainWindow("1", "ADM", "adm123")
-            IO.File.Delete(Season("GInvoicing"))
+            IO.File.Delete(GMDBDAO.SeasonFile("GInvoicing"))
             Call New GAdmin.GAdminGlobal().GADM.ShowDBCreate()
-            Assert.True(IO.File.Exists(Season("GInvoicing")))
+            Assert.True(IO.File.Exists(GMDBDAO.SeasonFile("GInvoicing")))
             Dim source As String = t.Root & "/GStock.mdb"
-            IO.File.Copy(Season("GStock"), source)
+            IO.File.Copy(GMDBDAO.SeasonFile("GStock"), source)
             Using db As New GMDBDAO
                 Assert.True(db.Init(source, False))
                 Assert.True(db.Execute("DELETE FROM Stock WHERE rowid=(SELECT MIN(rowid) FROM Stock)"))
@@ -117,7 +113,7 @@ Public Class MenuJobTests
         Dim copy As String = IO.Path.Combine(IO.Path.GetTempPath(), "gclients_" & Guid.NewGuid().ToString("N") & ".mdb")
         Using t As New TryOut, closer As New DialogCloser(Nothing, {"=" & copy, "Open"})
             t.ShowMainWindow("1", "ADM", "adm123")
-            IO.File.Copy(Season("GGClient"), copy)
+            IO.File.Copy(GMDBDAO.SeasonFile("GGClient"), copy)
             frmAdmin.DefInstance.mnuCommuteDBClient.PerformClick()
             Assert.Equal(copy, New GGCLient.GGCGlobal().GGC.GetDSN("1").AccessDBQ)
             Assert.True(New GAdmin.GMReset().ResetAllClients())

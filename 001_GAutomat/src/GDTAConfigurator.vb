@@ -52,17 +52,22 @@ Public Class GDTAConfigurator
 
         If Not InitGData() Then
             GGlobal.LogGError("InitGData failed")
-            Return False
+            GoTo end_
         End If
 
         ' Initialises the company in the freshly copied model database; GetCatalogInfos relies on
         ' the same call for the SiteCode.
         If Not GD.InitSkibadgeDTA() Then
             GGlobal.LogGError("Error InitSkibadgeDTA")
-            Return False
+            GoTo end_
         End If
 
+        DisconnectDatabases()
         Return True
+
+end_:
+        DisconnectDatabases()
+        Return False
     End Function
 
     'Modify the device configuration
@@ -259,7 +264,7 @@ end_:
         If resetInventory Then
             If Not GD.InitSkibadgeDTA() Then
                 GGlobal.LogGError("Error InitSkibadgeDTA")
-                Return False
+                GoTo end_
             End If
         End If
 
@@ -445,7 +450,7 @@ end_:
 
         If contractors Is Nothing Then
             GGlobal.LogGError("GetAllContractors failed")
-            Return Nothing
+            GoTo end_
         End If
 
         For Each contractor As GContractorCatalogue In contractors
@@ -490,7 +495,7 @@ end_:
 
         If contractors Is Nothing Then
             GGlobal.LogGError("GetAllContractors failed")
-            Return False
+            GoTo end_
         End If
 
         ' Every contractor is first disabled and enabled again only if its CatalogId equals one of

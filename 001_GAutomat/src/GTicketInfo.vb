@@ -825,6 +825,8 @@ Public Class GTicketInfo
 
     Private Function CalculatePriceLinkTickets(ByVal quantity As Short) As Boolean
         For Each LTI As GLinkTicketInfo In _LinkTickets
+            ' Each check finds the price again, so an optional product priced again sells again.
+            LTI._bNoPrice = False
             'Check caution
             If LTI.bWithCaution Then
                 Dim Ticket_Caution As GData.GTicket = MTicket.GetCaution(LTI._SSupport.Support.Code.Value)

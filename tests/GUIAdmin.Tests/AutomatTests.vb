@@ -41,6 +41,17 @@ Public Class AutomatTests
     End Sub
 
     <Fact>
+    Public Sub CreateModelCopiesTheModelDatabasesAndClosesThem()
+        Using t As New TryOut
+            t.UseKiosk()
+            IO.Directory.CreateDirectory(t.Root & "/Kiosk/Local")
+            Assert.True(GDTAConfigurator.CreateModel(), GDTAConfigurator.GetLastError())
+            Assert.True(IO.File.Exists(New GBasic.GBGlobal().GB.GPath & "/DB/GACDTA.mdb"))
+            Assert.Null(New GData.GDGlobal().GD.Database)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RefusedLoginGivesAConnectionErrorAndItsText()
         Using t As New TryOut
             Import(t)
@@ -90,6 +101,18 @@ Public Class AutomatTests
                         End Function
             GSDControl.GAccessControl.CurrentAccessControlType = GSDControl.GAccessControl.AccessControlTypeEnum.None
             Assert.Equal({52D, 61D}, price())
+            ' An optional product that loses its price fails the recheck, and sells again once priced again.
+            Dim gd As GBasic.GMDBDAO = New GData.GDGlobal().GD.Database
+            Dim photoPrice As String = "INSERT INTO Price SELECT CompanyCode, PriceGroup_Code, 'PHOTO', Usage, Currency_Code, StartDate, 2 FROM Price WHERE Ticket_Code='INSUR'"
+            Assert.True(gd.Execute(photoPrice))
+            Dim pass As GTicketInfo = SkiPass(GAutomat.GDeclaration.EContext.EContextCB)
+            Dim passTotal, passUnit As Decimal
+            Assert.True(pass.GetPriceWithLinkTickets(#12/20/2026#, 1, passTotal, passUnit))
+            Assert.True(gd.Execute("DELETE FROM Price WHERE Ticket_Code='PHOTO'"))
+            Assert.False(pass.GetPriceWithLinkTickets(#12/20/2026#, 1, passTotal, passUnit))
+            Assert.True(gd.Execute(photoPrice))
+            Assert.True(pass.GetPriceWithLinkTickets(#12/20/2026#, 1, passTotal, passUnit), GDTAConfigurator.GetLastError())
+            Assert.True(gd.Execute("DELETE FROM Price WHERE Ticket_Code='PHOTO'"))
             GSDControl.GAccessControl.CurrentAccessControlType = GSDControl.GAccessControl.AccessControlTypeEnum.DTA
             Assert.True(GAutomat.GDTA.Init())
             GAutomat.GGlobal.SOpeTransaction = New GSale.GSOperation With {.TransactionCode = 1}

@@ -1009,6 +1009,7 @@ Friend Class frmAdmin
         ' The wait cursor is set before the season list dialog opens through the menu handler.
         Me.Cursor = Cursors.WaitCursor
         mnuSeasonList.PerformClick()
+        Me.Cursor = Cursors.Default
     End Sub
 
     Private Sub ToolStripButtonControlShift_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonControlShift.Click
@@ -1050,8 +1051,8 @@ Friend Class frmAdmin
         ' kept separately in cntOK.
         KO = GAdminGAdminGlobal_definst.GADM.ExecuteQueryWithResult(query, rs, cntKO)
         ' The loop stops at the first failed Init or UPDATE. Seasons after that one are left
-        ' unchanged.
-        While (Not rs.EOF) And KO
+        ' unchanged. A failed query leaves rs unset, so KO is tested first.
+        While KO AndAlso (Not rs.EOF)
             packageCode.SQLToVB(rs.rdoColumns("Code").Value)
             dbPath.SQLToVB(rs.rdoColumns("Path").Value)
 
@@ -1097,8 +1098,8 @@ Friend Class frmAdmin
 
     ''' <summary>
     ''' A non-admin must give the resetting password. If the user changes that password instead,
-    ''' only the change is saved and the reset form does not open. A failed check also ends without
-    ''' opening it, and without an error message.
+    ''' only the change is saved, or its failure shown, and the reset form does not open. A failed
+    ''' check also ends without opening it, and without an error message.
     ''' </summary>
     Private Sub mnuDBReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDBReset.Click
         If Not GGlobal.UI.Cashier.IsAdmin Then
@@ -1113,7 +1114,9 @@ Friend Class frmAdmin
             If f.Changed Then
                 password = New GBasic.GBString(f.Password)
                 newpassword = New GBasic.GBString(f.Newpassword)
-                GDataGDGlobal_definst.GD.UpdateResettingPassword(password, newpassword)
+                If Not GDataGDGlobal_definst.GD.UpdateResettingPassword(password, newpassword) Then
+                    GUI.GErrorMessage.Display(GDataGDGlobal_definst.GD.Error, True, "", "", Nothing)
+                End If
                 Exit Sub
             Else
                 password = New GBasic.GBString(f.Password)

@@ -92,8 +92,8 @@ Public Class frmBackupContent
         lstContent.Groups.Add(_globalGroup)
 
         For Each content As GAdmin.GDeclaration.EBackupContent In [Enum].GetValues(GetType(GAdmin.GDeclaration.EBackupContent))
-            ' A combined value is listed only if all of its bits are visible.
-            If (visibleContent And content) = content Then
+            ' A combined value is listed only if all of its bits are visible; ENothing has none.
+            If content <> GAdmin.GDeclaration.EBackupContent.ENothing And (visibleContent And content) = content Then
                 AddContent(content)
             End If
         Next

@@ -174,6 +174,8 @@ Public Class frmCashStateStatus
 
         Catch ex As Exception
             Trace(path & vbCrLf & ex.ToString)
+            ' The file is released even when reading or writing it failed.
+            If caisse IsNot Nothing Then caisse.Close()
         End Try
 
 

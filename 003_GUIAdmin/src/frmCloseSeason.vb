@@ -130,6 +130,8 @@ Friend Class frmCloseSeason
 					bGoOn = False
 					'Update the result
 					Result = False
+					' The close does not go ahead, so the databases disconnected above are connected again.
+					GAdminGAdminGlobal_definst.GADM.ConnectAll()
 				End If
 			End If
 

@@ -86,13 +86,14 @@ Partial Friend Class frmConfig
     Private Sub mskSupervTimer_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mskSupervTimer.Leave
 
         ' An empty or non-numeric value gets message 23, and a value of zero or less gets message
-        ' 24. Focus is sent back to the field in both cases.
+        ' 24. Focus is sent back to the field in both cases. A value longer than "32767" keeps its
+        ' sign, so a long negative one is still refused.
         If IsNumeric(mskSupervTimer.Text) Then
             Dim Temp1 As String
             Temp1 = CStr(32767)
 
             If mskSupervTimer.Text.Length > Temp1.Length Then
-                mskSupervTimer.Text = CStr(32767)
+                mskSupervTimer.Text = CStr(Math.Sign(CDbl(mskSupervTimer.Text)) * 32767)
             End If
 
             Dim myTime As Integer = CInt(mskSupervTimer.Text)
@@ -192,7 +193,7 @@ Partial Friend Class frmConfig
 						If UpgradeSupport.GBasicGBGlobal_definst.GB.DirIsAccessible((Me.txtGPath.Text), False) Then
 							' With a user logged on and an existing target folder, the default
 							' button is No.
-							MB = MsgBox(GGlobal.MMessage.FindMessage(MyDomain, 25) & vbCrLf & GGlobal.MMessage.FindMessage(Me.MyDomain, 15), CType(MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, MsgBoxStyle), GGlobal.MMessage.FindMessage(Me.MyDomain, 13))
+							MB = MsgBox(GGlobal.MMessage.FindMessage(MyDomain, 25) & vbCrLf & GGlobal.MMessage.FindMessage(Me.MyDomain, 15), CType(MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, MsgBoxStyle), GGlobal.MMessage.FindMessage(Me.MyDomain, 13))
 						Else
 							MB = MsgBox(GGlobal.MMessage.FindMessage(Me.MyDomain, 15), CType(MsgBoxStyle.YesNo + MsgBoxStyle.Question, MsgBoxStyle), GGlobal.MMessage.FindMessage(Me.MyDomain, 13))
 						End If
@@ -231,6 +232,8 @@ Partial Friend Class frmConfig
 				' not an administrator. A file that cannot be loaded clears the background instead
 				' of raising.
 				If Not GGlobal.UI.Cashier.IsAdmin Then
+					' The picture replaced is released, with its file.
+					If frmAdmin.DefInstance.BackgroundImage IsNot Nothing Then frmAdmin.DefInstance.BackgroundImage.Dispose()
 					If GGlobal.UI.PictureName <> "" Then
 						Try
 							frmAdmin.DefInstance.BackgroundImage = Image.FromFile(GGlobal.UI.PictureName)
@@ -245,8 +248,9 @@ Partial Friend Class frmConfig
 
 
             ' Each step runs only if every earlier step succeeded. On the first failure nothing
-            ' further is written and GADM.Error is shown while the dialog stays open.
-            If DR Then
+            ' further is written and GADM.Error is shown while the dialog stays open. An empty or
+            ' non-numeric refresh time, which the field's Leave refuses, is not written.
+            If DR And IsNumeric(Me.mskSupervTimer.Text) Then
                 'on garrantit une valeur de contrôle dans le cas ou
                 'l'utilisateur utilise la capacité due clavier 9 999 999
 
@@ -254,7 +258,7 @@ Partial Friend Class frmConfig
                 Temp1 = CStr(32767)
 
                 If Me.mskSupervTimer.Text.Length > Temp1.Length Then
-                    mskSupervTimer.Text = CStr(32767)
+                    mskSupervTimer.Text = CStr(Math.Sign(CDbl(mskSupervTimer.Text)) * 32767)
                 End If
 
                 Dim myTime As Integer = CInt(mskSupervTimer.Text)
@@ -264,8 +268,8 @@ Partial Friend Class frmConfig
                 End If
 
                 ' Both clamps keep CShort in range. For example, "9999999" is longer than the 5
-                ' characters of "32767" and becomes 32767, and "40000" passes the length test but
-                ' is then capped by the value test.
+                ' characters of "32767" and becomes 32767 ("-999999" becomes -32767), and "40000"
+                ' passes the length test but is then capped by the value test.
                 DR = GGlobal.Config.WriteString("Parameters", "SupervTimer", CShort(Trim(Me.mskSupervTimer.Text)))
             End If
 
@@ -321,6 +325,8 @@ Partial Friend Class frmConfig
 		' only when the current path equals GPath, ignoring case.
 		SetTabVisible(((GGlobal.UI.IsAdmin Or GGlobal.UI.Cashier.IsAdmin) And GGlobal.UI.IsCentral), _SSTab_Admin)
 		SetTabVisible((UCase(UpgradeSupport.GBasicGBGlobal_definst.GB.GCurrentPath) = UCase(UpgradeSupport.GBasicGBGlobal_definst.GB.GPath)), _SSTab_GPath)
+		' A blank login disabled OK while the admin tab was there; OK follows the tabs now shown.
+		UpdateContext()
 		SSTab1.SelectedTab = _SSTab_Interface
         ' The shared folder is editable only when the current cash desk has no site profile.
         txtGSharedPath.Enabled = GData.GSiteProfile.FindProfileOfCurrentCashDesk() Is Nothing

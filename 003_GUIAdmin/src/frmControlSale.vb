@@ -732,7 +732,7 @@ Partial Friend Class frmControlSale
 
     ''' <summary>
     ''' Reads the single InternalRef from the given shift file. Then it searches today's folder for
-    ''' a *-*.mdb file holding exactly one SCashState row with that ref. Returns False when the
+    ''' another *-*.mdb file holding exactly one SCashState row with that ref. Returns False when the
     ''' given file cannot be opened or today's folder does not exist.
     ''' </summary>
     Private Function IsShiftExistInClosedState(ByVal pathFileName As String) As Boolean
@@ -762,8 +762,8 @@ Partial Friend Class frmControlSale
                 internalRefClosed.SQLToVB(rs.Fields("InternalRef"))
             End If
             rs.Close()
-            MDB.Dispose()
         End If
+        MDB.Dispose()
 
         Dim sDate As New GBasic.GBDate
         sDate.Value = Date.Today
@@ -773,6 +773,9 @@ Partial Friend Class frmControlSale
             Dim filename As String = String.Empty
 
             For Each filename In System.IO.Directory.GetFiles(GBasicGBGlobal_definst.GB.GPath & "\DB\" & GGlobal.UI.Company.Code.Value & "\" & sDate.DateFormatStringRevDB(), "*-*.mdb")
+                ' The given file itself is not another copy. Mono gives the files with "/" before
+                ' their name, so both paths are compared with one separator.
+                If String.Compare(filename.Replace("/", "\"), pathFileName.Replace("/", "\"), True) = 0 Then Continue For
 
                 Using MDB2 As GBasic.GMDBDAO = New GBasic.GMDBDAO
                     Dim sts2 As Boolean

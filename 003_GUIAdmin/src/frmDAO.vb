@@ -49,8 +49,10 @@ Friend Class frmDAO
         If S Then
             GAdminGAdminGlobal_definst.GADM.DisconnectAll()
             ' DisconnectAll has already released this application's connections. A lock file still
-            ' beside the database means another user has it open, so compacting is refused.
+            ' beside the database means another user has it open, so compacting is refused and the
+            ' connections are opened again.
             If Dir(FileObject.GetDirPath & "\" & FileObject.GetPrefix & ".ldb") <> "" Then
+                GAdminGAdminGlobal_definst.GADM.ConnectAll()
                 Me.Cursor = System.Windows.Forms.Cursors.Default
                 MsgBox(MMessage.FindMessage(9, 0), MsgBoxStyle.Exclamation, MMessage.FindMessage(9, 2))
                 Exit Sub
@@ -113,8 +115,11 @@ Friend Class frmDAO
         Dim nCount As Integer
 
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
-        ' Clearing first keeps repeated Describe clicks from stacking duplicate trees.
+        ' Clearing first keeps repeated Describe clicks from stacking duplicate trees. The table
+        ' chosen goes with it, so Consult stays off until one is chosen again.
         Call TreeView.Nodes.Clear()
+        AllowConsult = False
+        Call UpdateContext()
         'fill the database object
         FileObject.Path = txtDBPath.Text
         S = MDB.Init(txtDBPath.Text, False)

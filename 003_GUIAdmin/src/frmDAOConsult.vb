@@ -61,6 +61,9 @@ Friend Class frmDAOConsult
 			MyDataTable.AcceptChanges()
 		Catch Err As System.InvalidOperationException
 			MsgBox("Cette table ne peut pas être mise à jour par ce programme" & vbNewLine & "car elle ne comporte pas de clé primaire", MsgBoxStyle.Exclamation, "Erreur")
+		Catch Excep As Exception
+			' A rule of the database (a duplicate key, a required field) or a concurrent change refuses the save.
+			MsgBox(Excep.Message, MsgBoxStyle.Exclamation, "Erreur")
 		End Try
 		
 		Me.Close()

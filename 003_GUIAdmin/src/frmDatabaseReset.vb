@@ -58,8 +58,9 @@ Public Class frmDatabaseReset
 		optResetStockAll.Checked = True
 		
 		chkBackupDta.Visible = Not String.IsNullOrWhiteSpace(backupPathRoot)
-		' When a backup path is configured, backup is on by default.
-		If chkBackupDta.Visible Then chkBackupDta.Checked = True
+		' When a backup path is configured, backup is on by default. Visible reads False until the
+		' form is shown, so the path itself is tested.
+		If Not String.IsNullOrWhiteSpace(backupPathRoot) Then chkBackupDta.Checked = True
 		
 		UpdateContext()
 	End Sub

@@ -131,6 +131,9 @@ Friend Class frmNewSeason
                     GAdminGAdminGlobal_definst.GADM.DisconnectAll()
                     If Not SModel.IsAllDisconnected() Then
                         GUI.GErrorMessage.DisplaySingleMessage(GGlobal.MMessage.FindMessage(9, 0))
+                        ' No copy: the connections are restored and the log section closed.
+                        GAdminGAdminGlobal_definst.GADM.ConnectAll()
+                        GAdmin.LogFile.LogSection("Season creation: End")
                         frmAdmin.DefInstance.MyStatusBar.State(ToolStrip.ETSNormal, "")
                         Me.Cursor = System.Windows.Forms.Cursors.Default
                         Exit Sub
@@ -300,7 +303,7 @@ Friend Class frmNewSeason
             ' path2. This catches two spellings of one folder, such as a mapped drive and a UNC
             ' path. Any exception, for example a missing or read-only path1, gives False, which
             ' the caller treats as a different folder.
-            Dim Filename As String = New IO.FileInfo(Path.GetTempFileName).Name
+            Dim Filename As String = Path.GetRandomFileName
             File.Create(Path.Combine(path1, Filename)).Close()
             Result = File.Exists(Path.Combine(path2, Filename))
             File.Delete(Path.Combine(path1, Filename))
@@ -476,11 +479,11 @@ Friend Class frmNewSeason
         With GBasicGBGlobal_definst.GB
             ' Directories must exists
             If GBasicGBGlobal_definst.GB.DirIsAccessible(txtPath.Text, True) Then
+                ' The probe file is written into the chosen folder and then searched for under
+                ' GCurrentPath. Finding it means the chosen folder is GCurrentPath itself or lies
+                ' somewhere below it. It is deleted even when the search fails.
+                Dim Filename As String = Path.GetRandomFileName
                 Try
-                    ' The probe file is written into the chosen folder and then searched for under
-                    ' GCurrentPath. Finding it means the chosen folder is GCurrentPath itself or
-                    ' lies somewhere below it.
-                    Dim Filename As String = New IO.FileInfo(Path.GetTempFileName).Name
                     File.Create(Path.Combine(txtPath.Text, Filename)).Close()
 
                     ' Do not create season in Root folder
@@ -488,10 +491,11 @@ Friend Class frmNewSeason
                         .Error.InitWithString(GGlobal.MMessage.FindMessage(MyDomain, ELabel.EerrGCurrentPath), GBasic.GDeclaration.EErrorLevel.ERROR_SEVERE, "", "", "", "", 0, "")
                         Valid = False
                     End If
-                    File.Delete(Path.Combine(txtPath.Text, Filename))
                 Catch ex As Exception
                     .Error.InitWithString(ex.ToString, GBasic.GDeclaration.EErrorLevel.ERROR_SEVERE, "", "", "", "", 0, "")
                     Valid = False
+                Finally
+                    File.Delete(Path.Combine(txtPath.Text, Filename))
                 End Try
 
             End If

@@ -145,6 +145,8 @@ Friend Class frmSeasonList
             GAdmin.LogFile.LogSection(String.Format("Activate season {0}: Start", Season.Code.Value))
             frmAdmin.DefInstance.MyStatusBar.State(1, GGlobal.MMessage.FindMessage(6, ELabel.EstbActivating) & " " & SeasonCode.Value & "...")
             ActivateOK = Season.Activate()
+            ' A failed activation keeps the season the program works on: its databases are connected again.
+            If Not ActivateOK Then GAdminGAdminGlobal_definst.GADM.ConnectAll()
             GAdmin.LogFile.LogSection(String.Format("Activate season {0}: End", Season.Code.Value))
         End If
 

@@ -126,10 +126,12 @@ Friend Class frmSupervision
         GGlobal.Config.ReadString("Parameters", "SupervTimer", "", sTimeValue, False)
         On Error GoTo 0
         ' A missing or non-numeric SupervTimer gives 10 seconds. A numeric value that CInt cannot
-        ' convert, such as "99999999999", jumps to InvalidTimer and gives 1 second.
+        ' convert, such as "99999999999", or one of zero or less, which the tick divides by, jumps
+        ' to InvalidTimer and gives 1 second.
         If IsNumeric(sTimeValue) Then
             On Error GoTo InvalidTimer
             ml_timer = CInt(sTimeValue)
+            If ml_timer <= 0 Then GoTo InvalidTimer
             GoTo TimerSet
 InvalidTimer:
             ml_timer = 1
@@ -654,10 +656,11 @@ TimerSet:
             If (theraw <> "") Then
                 If (IsNumeric(theraw)) Then
                     theMaxInt = CStr(32767)
-                    ' Any entry longer than five characters is taken as 32767, and anything above
-                    ' 32767 is capped to it. For example, "123456" becomes 32767.
+                    ' Any entry longer than five characters is taken as 32767 with its sign, and
+                    ' anything above 32767 is capped to it. For example, "123456" becomes 32767 and
+                    ' "-123456" becomes -32767, which is refused below.
                     If (Len(theraw) > Len(theMaxInt)) Then
-                        theraw = CStr(32767)
+                        theraw = CStr(Math.Sign(CDbl(theraw)) * 32767)
                     End If
 
                     If (CInt(theraw) > 32767) Then

@@ -34,8 +34,12 @@ Friend Class frmUnLockSale
         Dim Title As String
         Dim MyDate As GBasic.GBDate
         MyDate = New GBasic.GBDate
-        ' CDate parses with the current culture; a blank or invalid date throws here, before
-        ' anything is logged or unlocked.
+        ' CDate parses with the current culture; a blank or invalid date marks the date's label and
+        ' nothing is logged or unlocked.
+        If Not UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid(IsDate(mskDate.Text), lblDate) Then
+            mskDate.Focus()
+            Exit Sub
+        End If
         MyDate.Value = CDate(mskDate.Text)
         GAdmin.LogFile.LogSection(Me.Text & ": Start")
         MyReturn = UpgradeSupport.GAdminGAdminGlobal_definst.GADM.UnLockCashState(GGlobal.UI.Company.Code, MyDate)

@@ -270,11 +270,11 @@ Partial Friend Class mdiSupervCalendar
         month = fpCalendar1.Month
         year = fpCalendar1.Year
 
-        ' Days 1 to 31 are tried for every month. IsDate rejects day numbers past the month's end,
-        ' such as 30 or 31 in February, so those are skipped.
+        ' Days 1 to 31 are tried for every month. Day numbers past the month's end, such as 30 or
+        ' 31 in February, are skipped.
         For dayCounter = 1 To 31
-            If IsDate(CStr(dayCounter) & "/" & CStr(month) & "/" & CStr(year)) Then
-                date_Renamed.Value = CDate(CStr(dayCounter) & "/" & CStr(month) & "/" & CStr(year))
+            If dayCounter <= Date.DaysInMonth(year, month) Then
+                date_Renamed.Value = New Date(year, month, dayCounter)
                 fpCalendar1.Element = CalObjXLib.ElementConstants.ElementDate
                 ' ElementIndex is the day of the month. For example, "05" gives 5.
                 fpCalendar1.ElementIndex = CShort(Microsoft.VisualBasic.Compatibility.VB6.Format(date_Renamed.Value, "dd"))

@@ -45,4 +45,23 @@ Public Class ConfigTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CashierSavesWithABlankAdministratorAndNoRefreshTime()
+        Using t As New TryOut, closer As New DialogCloser
+            t.ShowMainWindow("1", "CASH", "cash123")
+            Dim admin As GAdmin.GGAdmin = New GAdmin.GAdminGlobal().GADM
+            admin.ADMConfig.Administrator.Value = ""
+            Assert.True(GGlobal.Config.WriteString("Parameters", "SupervTimer", ""))
+            Using f As New frmConfig
+                f.Show()
+                Assert.True(f.cmdOK.Enabled)
+                f.mskLogo.Text = t.Root & "/logo.bmp"
+                f.cmdOK.PerformClick()
+            End Using
+            Dim saved As String = ""
+            Assert.True(GGlobal.Config.ReadString("Parameters", "Picture", "", saved, False))
+            Assert.Equal(t.Root & "/logo.bmp", saved)
+        End Using
+    End Sub
+
 End Class

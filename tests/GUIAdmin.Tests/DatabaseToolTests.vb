@@ -20,13 +20,32 @@ Public Class DatabaseToolTests
                 Assert.Equal(5, code.ImageIndex)
                 Dim cashDesk As TreeNode = root.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text.StartsWith("CashDesk ("))
                 Assert.Contains(cashDesk.Nodes.Cast(Of TreeNode)(), Function(n) n.Text.EndsWith("Foreign key (CompanyCode)"))
+                f.TreeView.SelectedNode = company
+                Assert.True(f.cmdConsult.Enabled)
+                f.cmdDescribe.PerformClick()
+                Assert.False(f.cmdConsult.Enabled)
             End Using
         End Using
     End Sub
 
     <Fact>
+    Public Sub CompactRefusedForAnotherUsersLockConnectsTheDatabasesAgain()
+        Using t As New TryOut, closer As New DialogCloser
+            t.ShowMainWindow("1", "ADM", "adm123")
+            IO.File.WriteAllText(New GBGlobal().GB.GPath & "/DB/GData.ldb", "")
+            Using f As New frmDAO
+                f.Show()
+                f.txtDBPath.Text = New GBGlobal().GB.GPath & "/DB/GData.mdb"
+                f.cmdCompact.PerformClick()
+            End Using
+            Assert.Single(closer.Texts)
+            Assert.NotNull(New GData.GDGlobal().GD.Database)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ConsultedTableIsEditedAfterUnlockAndSaved()
-        Using t As New TryOut
+        Using t As New TryOut, closer As New DialogCloser
             t.ShowMainWindow("1", "ADM", "adm123")
             Dim mdb As New GMDBDAO
             Assert.True(mdb.Init(New GBGlobal().GB.GPath & "/DB/GData.mdb", False))
@@ -41,6 +60,17 @@ Public Class DatabaseToolTests
                 f.BindingContext(f.TDBGrid.DataSource).EndCurrentEdit()
                 f.cmdOK.PerformClick()
             End Using
+            ' A duplicate code, which the table refuses, is reported.
+            mdb = New GMDBDAO
+            Assert.True(mdb.Init(New GBGlobal().GB.GPath & "/DB/GData.mdb", False))
+            Using f As New frmDAOConsult With {.MDB = mdb, .TableName = "Company"}
+                f.Show()
+                f.TDBGrid.Rows(0).Cells("Code").Value = "2"
+                f.TDBGrid.EndEdit()
+                f.BindingContext(f.TDBGrid.DataSource).EndCurrentEdit()
+                f.cmdOK.PerformClick()
+            End Using
+            Assert.Equal({"Erreur"}, closer.Texts.ToArray())
             Using check As New GMDBDAO
                 Assert.True(check.Init(New GBGlobal().GB.GPath & "/DB/GData.mdb", False))
                 Assert.Equal("Renamed lifts", check.Read("SELECT Name FROM Company WHERE Code='1'").Fields("Name").Value)

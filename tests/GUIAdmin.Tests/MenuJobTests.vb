@@ -59,6 +59,14 @@ Public Class MenuJobTests
                 Assert.True(db.Init(GMDBDAO.SeasonFile("GData"), False))
                 Assert.Equal({"KEY-01", "OLD"}, db.Read("SELECT DISTINCT LockKey FROM CashDesk WHERE CompanyCode='1' AND Code IN ('01','02') ORDER BY LockKey").Rows())
             End Using
+            ' A season query that fails is reported.
+            Using admin As New GMDBDAO
+                Assert.True(admin.Init(New GBGlobal().GB.GLocalPath & "/Admin/GAdmin.mdb", False))
+                Assert.True(admin.Execute("ALTER TABLE Season RENAME TO SeasonGone"))
+            End Using
+            closer.Texts.Clear()
+            frmAdmin.DefInstance.mnuToolsChangeLockKeys.PerformClick()
+            Assert.Equal(2, closer.Texts.Count)
         End Using
     End Sub
 

@@ -94,6 +94,46 @@ Public Class SeasonTests
     End Sub
 
     <Fact>
+    Public Sub SeasonDialogsThatStopConnectTheDatabasesAgain()
+        Using t As New TryOut, closer As New DialogCloser("Yes")
+            t.ShowMainWindow("1", "ADMIN", "admin")
+            Dim gd As GData.GGData = New GData.GDGlobal().GD
+            Dim lockFile As String = New GBGlobal().GB.GPath & "/DB/GData.ldb"
+            IO.File.WriteAllText(lockFile, "")
+            Dim current As New GSeason
+            Assert.True(current.FindCurrent())
+            Using f As New frmCloseSeason With {.season = current}
+                f.Show()
+                f.cmdClose.PerformClick()
+            End Using
+            Assert.NotNull(gd.Database)
+            Using f As New frmNewSeason
+                f.Init(True, True, False, "S2026")
+                f.Show()
+                f.mskCode.Text = "S27"
+                f.txtLabel.Text = "Copy"
+                f.txtPath.Text = t.Root & "/Seasons"
+                f.cmdCreate.PerformClick()
+            End Using
+            Assert.False(New GSeason().Find(New GBString("S27")))
+            Assert.NotNull(gd.Database)
+            IO.File.Delete(lockFile)
+            Dim noData As GSeason = NewSeason(t, "S2027")
+            Assert.True(noData.Create(True))
+            IO.File.Delete(noData.GetDataPath() & "/DB/GData.mdb")
+            Using f As New frmSeasonList
+                f.Show()
+                For row As Integer = 0 To f.TDBGrid.RowCount - 1
+                    If CStr(f.TDBGrid.Rows(row).Cells(0).Value) = "S2027" Then f.TDBGrid.Bookmark = row
+                Next
+                f.cmdActivate.PerformClick()
+            End Using
+            Assert.Equal("S2026", New GBGlobal().GB.ActiveSeasonCode)
+            Assert.NotNull(gd.Database)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub NewSeasonDialogRefusesBadCodesAndAFolderInsideTheCurrentData()
         Using t As New TryOut, closer As New DialogCloser
             t.ShowMainWindow("1", "ADMIN", "admin")

@@ -148,6 +148,37 @@ Public Class ShiftControlTests
             Assert.Equal(GSale.GDeclaration.ECashStateStatus.SCSClosed Or GSale.GDeclaration.ECashStateStatus.OnAccount, Record("CASH-00000-02-4").Status)
             Assert.Equal(GSale.GDeclaration.ECashStateStatus.SCSClosed, Record("CASH-00000-02-1").Status)
             UpgradeSupport.MyGGUISale.Disconnect()
+            ' The screen marks a date it cannot read.
+            Using f As New frmUnLockSale
+                f.Show()
+                f.mskDate.Text = ""
+                f.cmdOK.PerformClick()
+                Assert.Equal(Drawing.Color.Red, f.lblDate.ForeColor)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UnlockingTodaysNotConformableShiftKeepsItsOnlyFile()
+        Using t As New TryOut, closer As New DialogCloser("Yes")
+            t.ShowMainWindow("1", "ADM", "adm123")
+            Dim today As String = ShiftFile(t, Date.Today.ToString("yyyyMMdd") & "/1-0201")
+            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(today))
+            IO.File.Move(ShiftFile(t, "20261214/1-0201"), today)
+            Using db As New GMDBDAO
+                Assert.True(db.Init(New GBGlobal().GB.GPath & "/DB/GGUISale.mdb", False))
+                Assert.True(db.Execute("UPDATE SCashStateControl SET AccountingDate=@p0 WHERE InternalRef='CASH-00000-02-1'", Date.Today.ToString("yyyy-MM-dd")))
+            End Using
+            Using f As New frmControlSale
+                f.Show()
+                f.chkSelAll.Checked = True
+                f.cmdList.PerformClick()
+                For row As Integer = 0 To f.List.RowCount - 1
+                    If CStr(f.List.Rows(row).Cells(8).Value) = "CASH-00000-02-1" Then f.List.Bookmark = row
+                Next
+                f.cmdUnlock.PerformClick()
+            End Using
+            Assert.True(IO.File.Exists(today))
         End Using
     End Sub
 

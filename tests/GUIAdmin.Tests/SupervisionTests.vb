@@ -8,6 +8,7 @@ Public Class SupervisionTests
     Public Sub FilesOfTheDateAreGroupedByReceivingDeskAndCounted()
         Using t As New TryOut
             t.ShowMainWindow("1", "ADMIN", "admin")
+            Assert.True(GGlobal.Config.WriteString("Parameters", "SupervTimer", "0"))
             Using f As New frmSupervision
                 f.setAccountingDate(New GBDate(#2026-12-14#))
                 f.Show()
@@ -17,6 +18,9 @@ Public Class SupervisionTests
                 Assert.Equal("170.00 EUR", f.lblT.Text)
                 Assert.Equal(2, f.TDBGrid1.RowCount)
                 Assert.Equal("02", f.TDBGrid1.Rows(0).Cells(1).Value)
+                ' A stored refresh time of zero refreshes every second.
+                GetType(frmSupervision).GetMethod("tmrRefresh_Tick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {f, EventArgs.Empty})
+                Assert.Equal(2, f.TDBGrid1.RowCount)
             End Using
         End Using
     End Sub

@@ -68,8 +68,6 @@ Friend Class frmAdmin
         EmnuDBTransfert = 68
         ''' <summary>
         ''' With this member at 71, the three members after it are 72, 73 and 74.
-        ''' mnuDBResetLastTicketProduced_Click uses those numbers directly, so they must stay in
-        ''' step with this enum.
         ''' </summary>
         EmnuDBResetLastTicketProduced = 71
         EmsgDBResetLastTicketProducedPrompt
@@ -328,7 +326,7 @@ Friend Class frmAdmin
         Dim Control As Boolean
         Dim OldValue As Integer
         Dim msg As String
-        Dim msgTile As String
+        Dim msgTitle As String
 
         KO = True
         If Not GGlobal.UI.Cashier.IsAdmin() Then
@@ -369,12 +367,12 @@ Friend Class frmAdmin
                 KO = False
             End If
             'UPGRADE_WARNING: Couldn't resolve default property of object GMMessage.FindMessage(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-            msg = GGlobal.MMessage.FindMessage(MyDomain, 72) & IIf(KO, " (" & VB.Format(OldValue) & ")", "")
+            msg = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmsgDBResetLastTicketProducedPrompt) & IIf(KO, " (" & VB.Format(OldValue) & ")", "")
             'UPGRADE_WARNING: Couldn't resolve default property of object GMMessage.FindMessage(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-            msgTile = GGlobal.MMessage.FindMessage(MyDomain, 73)
+            msgTitle = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmsgDBResetLastTicketProducedTitle)
             ' DefaultButton2 makes No the default answer. Answering No exits before the error
             ' display at the end, so no error is shown.
-            If GUI.GMessageBox.Question(msg, msgTile, MsgBoxStyle.DefaultButton2) = MsgBoxResult.Yes Then
+            If GUI.GMessageBox.Question(msg, msgTitle, MsgBoxStyle.DefaultButton2) = MsgBoxResult.Yes Then
 
                 GAdmin.LogFile.LogSection("Unlock (" & mnuDBResetLastTicketProduced.Text & "): Start")
                 'Reset LastTicketProduced.txt file
@@ -388,10 +386,10 @@ Friend Class frmAdmin
 
                 If KO Then
                     'UPGRADE_WARNING: Couldn't resolve default property of object msg. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                    msg = GGlobal.MMessage.FindMessage(MyDomain, 74)
-                    'UPGRADE_WARNING: Couldn't resolve default property of object msgTile. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                    msgTile = GGlobal.MMessage.FindMessage(MyDomain, 73)
-                    GUI.GMessageBox.Information(msg, msgTile)
+                    msg = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmsgDBResetLastTicketProducedSucces)
+                    'UPGRADE_WARNING: Couldn't resolve default property of object msgTitle. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
+                    msgTitle = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmsgDBResetLastTicketProducedTitle)
+                    GUI.GMessageBox.Information(msg, msgTitle)
                 End If
             Else
                 Exit Sub
@@ -731,20 +729,20 @@ Friend Class frmAdmin
             Return (listOfShift.Count = 0)
         End If
 
-        Dim TurnOn As Double
+        Dim turnOver As Double
 
         ' A shift that ConnectSCashState cannot open is skipped and does not block the reset. Each
         ' shift that does open is disconnected before the next one is tried.
         For Each shift As GSale.GSCashState In listOfShift
             If GSaleGSLGlobal_definst.GSL.ConnectSCashState(shift, shift.AccountingDate) Then
                 'UPGRADE_WARNING: Couldn't resolve default property of object GSL. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                GSaleGSLGlobal_definst.GSL.CalculateTurnOver(GDataGDGlobal_definst.GD.MainCurrency, Nothing, TurnOn, TurnOn, False)
+                GSaleGSLGlobal_definst.GSL.CalculateTurnOver(GDataGDGlobal_definst.GD.MainCurrency, Nothing, turnOver, turnOver, False)
                 GSaleGSLGlobal_definst.GSL.DisconnectSCashState()
                 ' IsDoubleEQ allows for rounding, so a turnover that differs from zero only by
                 ' floating-point noise still counts as empty. The first shift with a real turnover
                 ' ends the loop with False.
-                If Not GBasicGBGlobal_definst.GB.IsDoubleEQ(TurnOn, 0) Then
-                    LogFile.Log(GBasicCS.TraceLevel.Verbose, "Cannot init cash desk because pending shift (not empty) was found - InternalRef:{0}  turnover:{1}", shift.InternalRef, TurnOn)
+                If Not GBasicGBGlobal_definst.GB.IsDoubleEQ(turnOver, 0) Then
+                    LogFile.Log(GBasicCS.TraceLevel.Verbose, "Cannot init cash desk because pending shift (not empty) was found - InternalRef:{0}  turnover:{1}", shift.InternalRef, turnOver)
                     Return False
                 End If
             End If
@@ -986,12 +984,8 @@ Friend Class frmAdmin
         End If
     End Sub
 
-    ''' <summary>
-    ''' The literal domain 1 equals MyDomain, so these texts come from the same message table as the
-    ''' rest of the form.
-    ''' </summary>
     Private Function GetMessage(ByVal code As ELabel) As String
-        Return GGlobal.MMessage.FindMessage(1, CShort(code))
+        Return GGlobal.MMessage.FindMessage(MyDomain, code)
     End Function
 
 
@@ -1034,7 +1028,7 @@ Friend Class frmAdmin
         Dim rs As GBasic.GMDBResultSet = Nothing
         Dim packageCode As New GBasic.GBString
         Dim dbPath As New GBasic.GBString
-        Dim cntKO As Integer = 0
+        Dim seasonCount As Integer = 0
         Dim cntOK As Integer = 0
 
         If MsgBox(Me.GetMessage(ELabel.EConfirmChangeLockKeys), MsgBoxStyle.YesNo + MsgBoxStyle.Question, Me.GetMessage(ELabel.EmnuToolsChangeLockKeys)) = MsgBoxResult.No Then
@@ -1047,9 +1041,9 @@ Friend Class frmAdmin
         query &= " FROM Season"
         query &= " WHERE Status=" & CInt(GData.GData.EConfigStatus.AdminError)
 
-        ' cntKO is passed by reference to the query helper. The count of successful updates is
-        ' kept separately in cntOK.
-        KO = GAdminGAdminGlobal_definst.GADM.ExecuteQueryWithResult(query, rs, cntKO)
+        ' The query helper returns the number of seasons found in seasonCount. The count of
+        ' successful updates is kept separately in cntOK.
+        KO = GAdminGAdminGlobal_definst.GADM.ExecuteQueryWithResult(query, rs, seasonCount)
         ' The loop stops at the first failed Init or UPDATE. Seasons after that one are left
         ' unchanged. A failed query leaves rs unset, so KO is tested first.
         While KO AndAlso (Not rs.EOF)

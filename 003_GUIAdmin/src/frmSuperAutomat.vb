@@ -100,23 +100,23 @@ Friend Class frmSuperAutomat
 
     Private Sub LoadMessage()
 
-        Me.Text = GGlobal.MMessage.FindMessage(18, 0)
+        Me.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSuperAutomat, ELabel.Etitle)
         cmdQuit.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.MC_QUIT)
 
-        chkBeep.Text = GGlobal.MMessage.FindMessage(18, 12)
-        cmdReadLog.Text = GGlobal.MMessage.FindMessage(18, 14)
+        chkBeep.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSuperAutomat, ELabel.EChkBeep)
+        cmdReadLog.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSuperAutomat, ELabel.EcmdReadLog)
 
-        strMsgForcePause = GGlobal.MMessage.FindMessage(18, 7)
-        strMsgEndPause = GGlobal.MMessage.FindMessage(18, 8)
+        strMsgForcePause = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSuperAutomat, ELabel.EForcePause)
+        strMsgEndPause = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSuperAutomat, ELabel.EEndPause)
 
 
-        TDBGrid1.Columns(EColumns.CLABEL).Caption = GGlobal.MMessage.FindMessage(18, 1)
-        TDBGrid1.Columns(EColumns.CTIME).Caption = GGlobal.MMessage.FindMessage(18, 2)
-        TDBGrid1.Columns(EColumns.CSTATE).Caption = GGlobal.MMessage.FindMessage(18, 3)
-        TDBGrid1.Columns(EColumns.CFEEDER1).Caption = GGlobal.MMessage.FindMessage(18, 4) & " 1"
-        TDBGrid1.Columns(EColumns.CFEEDER2).Caption = GGlobal.MMessage.FindMessage(18, 4) & " 2"
-        TDBGrid1.Columns(EColumns.CRECEIPT).Caption = GGlobal.MMessage.FindMessage(18, 5)
-        TDBGrid1.Columns(EColumns.CCOLLECTDATE).Caption = GGlobal.MMessage.FindMessage(18, 6)
+        TDBGrid1.Columns(EColumns.CLABEL).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSuperAutomat, ELabel.EcolLabel)
+        TDBGrid1.Columns(EColumns.CTIME).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSuperAutomat, ELabel.EColTime)
+        TDBGrid1.Columns(EColumns.CSTATE).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSuperAutomat, ELabel.EColState)
+        TDBGrid1.Columns(EColumns.CFEEDER1).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSuperAutomat, ELabel.EColFeeder) & " 1"
+        TDBGrid1.Columns(EColumns.CFEEDER2).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSuperAutomat, ELabel.EColFeeder) & " 2"
+        TDBGrid1.Columns(EColumns.CRECEIPT).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSuperAutomat, ELabel.EColReceipt)
+        TDBGrid1.Columns(EColumns.CCOLLECTDATE).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSuperAutomat, ELabel.EColCollect)
 
 
         ' An unknown feeder shows blank. Codes 0 to EFS_NEAR_EMPTY take their text from message
@@ -124,17 +124,17 @@ Friend Class frmSuperAutomat
         AddValueItemString(EColumns.CFEEDER1, EFeederState.EFS_UNKNOWN, "")
         Dim state As Short
         For state = 0 To EFeederState.EFS_NEAR_EMPTY
-            AddValueItemMsg(EColumns.CFEEDER1, 20, state)
+            AddValueItemMsg(EColumns.CFEEDER1, EUIAdminDomain.EUIADStateFeeder, state)
         Next
 
         AddValueItemString(EColumns.CFEEDER2, EFeederState.EFS_UNKNOWN, "")
         For state = 0 To EFeederState.EFS_NEAR_EMPTY
-            AddValueItemMsg(EColumns.CFEEDER2, 20, state)
+            AddValueItemMsg(EColumns.CFEEDER2, EUIAdminDomain.EUIADStateFeeder, state)
         Next
 
-        AddValueItemString(EColumns.CRECEIPT, EReceiptState.ERS_OK, GGlobal.MMessage.FindMessage(18, 10))
-        AddValueItemString(EColumns.CRECEIPT, EReceiptState.ERS_EMPTY, GGlobal.MMessage.FindMessage(18, 11))
-        AddValueItemString(EColumns.CRECEIPT, EReceiptState.ERS_NEAR_EMPTY, GGlobal.MMessage.FindMessage(18, 16))
+        AddValueItemString(EColumns.CRECEIPT, EReceiptState.ERS_OK, GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSuperAutomat, ELabel.EReceiptOK))
+        AddValueItemString(EColumns.CRECEIPT, EReceiptState.ERS_EMPTY, GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSuperAutomat, ELabel.EReceiptHS))
+        AddValueItemString(EColumns.CRECEIPT, EReceiptState.ERS_NEAR_EMPTY, GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSuperAutomat, ELabel.EReceiptNearEmpty))
     End Sub
 
 
@@ -161,15 +161,12 @@ Friend Class frmSuperAutomat
 	End Sub
 	
 	Private Sub cmdReadLog_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdReadLog.Click
-		Dim objConfig As GBasic.GConfig
 		Dim tconf As GTransmission.GTransmissionConfig
 		Dim LogFile As String
 		Dim LocalFile As String
 		Dim bOK As Boolean
 		Dim LogViewer As GUIAdmin.frmLog
 
-		objConfig = New GBasic.GConfig
-		
 		LogViewer = New GUIAdmin.frmLog
 		
 		LogFile = "LogSkiBadge\LastOpe.txt"
@@ -194,7 +191,7 @@ Friend Class frmSuperAutomat
 			End If
 			
 			' The temporary copy is deleted once it has been shown. A failed delete is ignored.
-			LogViewer.ShowLog(GGlobal.MMessage.FindMessage(18, ELabel.ETitleLog), LocalFile, True)
+			LogViewer.ShowLog(GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSuperAutomat, ELabel.ETitleLog), LocalFile, True)
 			On Error Resume Next
 			Kill(LocalFile)
 			On Error GoTo 0
@@ -354,7 +351,7 @@ LError:
 			End If
 			
 			X_tmp.Value(i, EColumns.DSTATE) = superState
-			strComment = GGlobal.MMessage.FindMessage(19, superState)
+			strComment = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADStateAutomat, superState)
 			If superState = EStateSuper.SST_ENTER_PAUSE Or superState = EStateSuper.SST_PAUSE_FORCED Then
 				strComment = strComment & " (" & msg & ")"
 			End If
@@ -535,7 +532,7 @@ Continue_for:
                 Exit Sub
             End If
         Else
-            If MsgBox(GGlobal.MMessage.FindMessage(18, 9), MsgBoxStyle.YesNo, GGlobal.MMessage.FindMessage(18, 0)) <> MsgBoxResult.Yes Then
+            If MsgBox(GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSuperAutomat, ELabel.EConfirmEndPause), MsgBoxStyle.YesNo, GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSuperAutomat, ELabel.Etitle)) <> MsgBoxResult.Yes Then
                 Exit Sub
             End If
         End If
@@ -548,7 +545,7 @@ Continue_for:
 		
         If Not WriteCommand(X.Value(cur, EColumns.CCASHDESK), bEnterPause, reason) Then
 			Me.Cursor = System.Windows.Forms.Cursors.Default
-            MsgBox(GGlobal.MMessage.FindMessage(18, ELabel.EAutomatNotAccessible))
+            MsgBox(GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSuperAutomat, ELabel.EAutomatNotAccessible))
 		Else
 			' The local status copy has already been rewritten, so refreshing shows the new state
 			' at once.
@@ -560,10 +557,6 @@ Continue_for:
 
     Private Function WriteCommand(ByVal CashDeskCode As String, ByVal bPause As Boolean, ByVal msg As String) As Boolean
 
-
-        Dim config As GBasic.GConfig
-
-        config = New GBasic.GConfig
 
         Dim t As GTransmission.GTransmissionConfig
         Dim LocalFile As String

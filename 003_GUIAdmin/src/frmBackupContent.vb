@@ -41,7 +41,7 @@ Public Class frmBackupContent
     '
     Private Sub LoadMessage()
         'Labels --------------------------------------------------------------------------------
-        Text = GGlobal.MMessage.FindMessage(25, ELabel.ETitle)
+        Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADfrmBackupContent, ELabel.ETitle)
 
         With GUIGUIGlobal_definst.GU.Translator
             cmdOK.Text = .GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECDOK)
@@ -50,10 +50,10 @@ Public Class frmBackupContent
 
         'group
         '-------
-        _seasonGroup = New ListViewGroup(GGlobal.MMessage.FindMessage(25, ELabel.EGroupSeasonData))
+        _seasonGroup = New ListViewGroup(GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADfrmBackupContent, ELabel.EGroupSeasonData))
         ' The groups are rebuilt with translated headers, so this must run before LoadContent adds
         ' them to the list.
-        _globalGroup = New ListViewGroup(GGlobal.MMessage.FindMessage(25, ELabel.EGroupMultiSeasonData))
+        _globalGroup = New ListViewGroup(GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADfrmBackupContent, ELabel.EGroupMultiSeasonData))
 
     End Sub
 

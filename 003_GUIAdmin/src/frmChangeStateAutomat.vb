@@ -79,7 +79,7 @@ Friend Class frmChangeStateAutomat
 		
 		Dim strNewMsg As String
 		
-        strNewMsg = InputBox("", GGlobal.MMessage.FindMessage(21, MsgType.LBL))
+        strNewMsg = InputBox("", GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADChangeStateAutomat, MsgType.LBL))
 		
 		strNewMsg = Trim(strNewMsg)
 		
@@ -101,7 +101,7 @@ Friend Class frmChangeStateAutomat
 	Sub loadMessage()
 		
 		
-		Me.Text = GGlobal.MMessage.FindMessage(21, MsgType.TTL)
+		Me.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADChangeStateAutomat, MsgType.TTL)
 		
 		cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GMessageButtonCloseCancel)
 		cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GMessageButtonValidate)

@@ -54,7 +54,7 @@ Friend Class frmDAO
             If Dir(FileObject.GetDirPath & "\" & FileObject.GetPrefix & ".ldb") <> "" Then
                 GAdminGAdminGlobal_definst.GADM.ConnectAll()
                 Me.Cursor = System.Windows.Forms.Cursors.Default
-                MsgBox(MMessage.FindMessage(9, 0), MsgBoxStyle.Exclamation, MMessage.FindMessage(9, 2))
+                MsgBox(MMessage.FindMessage(EUIAdminDomain.EUIADGlobal, 0), MsgBoxStyle.Exclamation, MMessage.FindMessage(EUIAdminDomain.EUIADGlobal, 2))
                 Exit Sub
             End If
             ' Compacting runs only while every connection is closed. ConnectAll reopens them
@@ -64,7 +64,7 @@ Friend Class frmDAO
         End If
         Me.Cursor = System.Windows.Forms.Cursors.Default
         If S Then
-            MsgBox(MMessage.FindMessage(22, 8), MsgBoxStyle.OkOnly + MsgBoxStyle.Information, MMessage.FindMessage(22, 9))
+            MsgBox(MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, 8), MsgBoxStyle.OkOnly + MsgBoxStyle.Information, MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, 9))
         Else
             Call GUI.GErrorMessage.Display(GBasicGBGlobal_definst.GB.Error, True, "", "", Nothing)
         End If
@@ -92,7 +92,7 @@ Friend Class frmDAO
         S = MDB.Repair(txtDBPath.Text)
         Me.Cursor = System.Windows.Forms.Cursors.Default
         If S Then
-            MsgBox(MMessage.FindMessage(22, 6), MsgBoxStyle.OkOnly + MsgBoxStyle.Information, MMessage.FindMessage(22, 7))
+            MsgBox(MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, 6), MsgBoxStyle.OkOnly + MsgBoxStyle.Information, MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, 7))
         Else
             Call GUI.GErrorMessage.Display(GBasicGBGlobal_definst.GB.Error, True, "", "", Nothing)
         End If
@@ -245,7 +245,7 @@ Friend Class frmDAO
     Private Sub cmdSearch_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSearch.Click
         Dim CommonDialog As System.Windows.Forms.OpenFileDialog = New System.Windows.Forms.OpenFileDialog
         With CommonDialog
-            .Filter = MMessage.FindMessage(22, 1) & " (*.mdb)|*.mdb;"
+            .Filter = MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, 1) & " (*.mdb)|*.mdb;"
             .FilterIndex = 1
             .ShowReadOnly = False
             .CheckFileExists = True
@@ -264,16 +264,16 @@ Friend Class frmDAO
         Call UpdateContext()
     End Sub
     Private Sub loadMessage()
-        Me.Text = MMessage.FindMessage(22, EfrmDAO.Etitle)
-        cmdRepair.Text = MMessage.FindMessage(22, EfrmDAO.EcmdRepair)
-        cmdConsult.Text = MMessage.FindMessage(22, EfrmDAO.EcmdConsult)
+        Me.Text = MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, EfrmDAO.Etitle)
+        cmdRepair.Text = MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, EfrmDAO.EcmdRepair)
+        cmdConsult.Text = MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, EfrmDAO.EcmdConsult)
         cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGMClose)
-        lblDBPath.Text = MMessage.FindMessage(22, EfrmDAO.ElblDBPath)
-        lblDescription.Text = MMessage.FindMessage(22, EfrmDAO.ElblDescription)
-        cmdCompact.Text = MMessage.FindMessage(22, EfrmDAO.EcmdCompact)
-        cmdDescribe.Text = MMessage.FindMessage(22, EfrmDAO.EcmdDescribe)
+        lblDBPath.Text = MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, EfrmDAO.ElblDBPath)
+        lblDescription.Text = MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, EfrmDAO.ElblDescription)
+        cmdCompact.Text = MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, EfrmDAO.EcmdCompact)
+        cmdDescribe.Text = MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, EfrmDAO.EcmdDescribe)
         ' The ellipsis marks that this button opens a save dialog.
-        cmdZipAs.Text = MMessage.FindMessage(22, EfrmDAO.EcmdZipAs) & "..."
+        cmdZipAs.Text = MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, EfrmDAO.EcmdZipAs) & "..."
     End Sub
     Private Sub txtDBPath_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDBPath.TextChanged
         ' A new path makes the tree and any selection stale, so Consult stays off until the file

@@ -145,7 +145,7 @@ Public Class frmDatabaseList
    Private Sub LoadMessage()
       Dim t As GUI.GTranslator
 
-      Me.Text = GGlobal.MMessage.FindMessage(23, EfrmDatabaseList.ETitle)
+      Me.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADfrmDatabaseList, EfrmDatabaseList.ETitle)
       t = GUIGUIGlobal_definst.GU.Translator
 
       cmdCancel.Text = t.GetGlobalMessage(EGGUIDglobalMessages.EBTNCancel)
@@ -153,7 +153,7 @@ Public Class frmDatabaseList
 
       TDBGrid.Columns(CLABEL).Caption = t.GetCleanMessage(t.GetGlobalMessage(EGGUIDglobalMessages.ETitleDatabaseName))
       TDBGrid.Columns(CBTYPE).Caption = t.GetCleanMessage(t.GetGlobalMessage(EGGUIDglobalMessages.EColumnTitleDatabase))
-      TDBGrid.Columns(CLOCATION).Caption = t.GetCleanMessage(GGlobal.MMessage.FindMessage(23, EfrmDatabaseList.ECLocation))
+      TDBGrid.Columns(CLOCATION).Caption = t.GetCleanMessage(GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADfrmDatabaseList, EfrmDatabaseList.ECLocation))
       t = Nothing
    End Sub
 

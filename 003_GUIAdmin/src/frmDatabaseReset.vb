@@ -26,7 +26,7 @@ Public Class frmDatabaseReset
 	Private Function GetMessage(ByVal code As ELabel) As String
 		' Texts come from message group 26, keyed by the enum value, so renumbering ELabel changes
 		' which text each control shows.
-		GetMessage = GGlobal.MMessage.FindMessage(26, CShort(code))
+		GetMessage = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADfrmDatabaseReset, CShort(code))
 	End Function
 	
 	Private backupPathRoot As String

@@ -130,7 +130,7 @@ Friend Class frmNewSeason
                     ' active season reports all of them disconnected.
                     GAdminGAdminGlobal_definst.GADM.DisconnectAll()
                     If Not SModel.IsAllDisconnected() Then
-                        GUI.GErrorMessage.DisplaySingleMessage(GGlobal.MMessage.FindMessage(9, 0))
+                        GUI.GErrorMessage.DisplaySingleMessage(GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADGlobal, 0))
                         ' No copy: the connections are restored and the log section closed.
                         GAdminGAdminGlobal_definst.GADM.ConnectAll()
                         GAdmin.LogFile.LogSection("Season creation: End")
@@ -462,7 +462,7 @@ Friend Class frmNewSeason
 		If Valid Then
 			txtLabel.Text = season.Label.Value
 			' The status text comes from message domain 7, indexed by the status value.
-			lblStatusCode.Text = GGlobal.MMessage.FindMessage(7, season.Status.Value)
+			lblStatusCode.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonStatus, season.Status.Value)
 			txtPath.Text = season.path.Value
 			lblSeasonCode.Text = season.Code.Value
 			mskCode.Text = season.Code.Value

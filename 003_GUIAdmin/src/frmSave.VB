@@ -51,7 +51,7 @@ Friend Class frmSave
 		
 		If Content.ShowDialog() <> System.Windows.Forms.DialogResult.OK Or Content.checkedContent = GAdmin.GDeclaration.EBackupContent.ENothing Then Exit Sub
 		
-		If MsgBox(MMessage.FindMessage(11, ELabel.EmsgRestore), MsgBoxStyle.Question + MsgBoxStyle.YesNoCancel + MsgBoxStyle.DefaultButton3, MMessage.FindMessage(11, ELabel.EmsgRestoreTitle)) <> MsgBoxResult.Yes Then Exit Sub
+		If MsgBox(MMessage.FindMessage(EUIAdminDomain.EUIADSave, ELabel.EmsgRestore), MsgBoxStyle.Question + MsgBoxStyle.YesNoCancel + MsgBoxStyle.DefaultButton3, MMessage.FindMessage(EUIAdminDomain.EUIADSave, ELabel.EmsgRestoreTitle)) <> MsgBoxResult.Yes Then Exit Sub
 		
 		'Save SQL Server backup directory
 		Config.WriteString("Backup", "SQLServerPath", txtSQLServerBackupDirectory.Text)
@@ -69,7 +69,7 @@ Friend Class frmSave
 		
 		If Found Then
 			Title = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.TimeInformation)
-			Msg = MMessage.FindMessage(11, ELabel.EmsgRestoreTitle)
+			Msg = MMessage.FindMessage(EUIAdminDomain.EUIADSave, ELabel.EmsgRestoreTitle)
             Me.Close()
 			MsgBox(Title, MsgBoxStyle.Information, Msg)
 		Else
@@ -94,7 +94,7 @@ Friend Class frmSave
 		If Content.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 		
 		If (CInt(Content.checkedContent) <> DefaultContent) Then
-			If MsgBox(MMessage.FindMessage(11, ELabel.EmsgSaveDefaultContent), MsgBoxStyle.Question + MsgBoxStyle.YesNo, MMessage.FindMessage(11, ELabel.EmsgSeasonSavedTitle)) = MsgBoxResult.Yes Then
+			If MsgBox(MMessage.FindMessage(EUIAdminDomain.EUIADSave, ELabel.EmsgSaveDefaultContent), MsgBoxStyle.Question + MsgBoxStyle.YesNo, MMessage.FindMessage(EUIAdminDomain.EUIADSave, ELabel.EmsgSeasonSavedTitle)) = MsgBoxResult.Yes Then
                 Config.WriteLong("Backup", "DefaultContent", CInt(Content.checkedContent))
 			End If
 		End If
@@ -118,7 +118,7 @@ Friend Class frmSave
 		
 		If Found Then
 			Title = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.TimeInformation)
-			Msg = MMessage.FindMessage(11, ELabel.EmsgSeasonSavedTitle)
+			Msg = MMessage.FindMessage(EUIAdminDomain.EUIADSave, ELabel.EmsgSeasonSavedTitle)
 			MsgBox(Title, MsgBoxStyle.Information, Msg)
 		Else
 			GErrorMessage.Display(UpgradeSupport.GAdminGAdminGlobal_definst.GADM.Error, True, "", "", Nothing)
@@ -153,13 +153,13 @@ Friend Class frmSave
 	Private Sub LoadMessage()
 		Dim Translate As GUI.GTranslator
 		
-		Me.Text = MMessage.FindMessage(11, ELabel.Etitle) & " " & UpgradeSupport.GBasicGBGlobal_definst.GB.ActiveSeasonCode
-		Me.cmdSave.Text = MMessage.FindMessage(11, ELabel.EcmdSave)
-		Me.cmdRestore.Text = MMessage.FindMessage(11, ELabel.EcmdRestore)
+		Me.Text = MMessage.FindMessage(EUIAdminDomain.EUIADSave, ELabel.Etitle) & " " & UpgradeSupport.GBasicGBGlobal_definst.GB.ActiveSeasonCode
+		Me.cmdSave.Text = MMessage.FindMessage(EUIAdminDomain.EUIADSave, ELabel.EcmdSave)
+		Me.cmdRestore.Text = MMessage.FindMessage(EUIAdminDomain.EUIADSave, ELabel.EcmdRestore)
 		
-		Me.lblPath.Text = MMessage.FindMessage(11, ELabel.ElblPath)
-		Me.lblArchives.Text = MMessage.FindMessage(11, ELabel.ElblArchives)
-		Me.lblSQLServerBackupDirectory.Text = MMessage.FindMessage(11, ELabel.ElblSQLServerBackupDirectory)
+		Me.lblPath.Text = MMessage.FindMessage(EUIAdminDomain.EUIADSave, ELabel.ElblPath)
+		Me.lblArchives.Text = MMessage.FindMessage(EUIAdminDomain.EUIADSave, ELabel.ElblArchives)
+		Me.lblSQLServerBackupDirectory.Text = MMessage.FindMessage(EUIAdminDomain.EUIADSave, ELabel.ElblSQLServerBackupDirectory)
 		
 		Translate = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator
 		
@@ -207,7 +207,7 @@ Friend Class frmSave
 		Dim Folder As New System.Windows.Forms.FolderBrowserDialog
 		
 		With Folder
-			.Description = MMessage.FindMessage(11, ELabel.EexploreTitle)
+			.Description = MMessage.FindMessage(EUIAdminDomain.EUIADSave, ELabel.EexploreTitle)
 			.ShowNewFolderButton = True
             If .ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 			txtPath.Text = .SelectedPath

@@ -85,10 +85,10 @@ Friend Class frmSeasonList
 	
 	Private Sub loadMessage()
 
-        Me.Text = GGlobal.MMessage.FindMessage(6, ELabel.Etitle)
+        Me.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.Etitle)
         Me.cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGCancelSimple)
         Me.cmdOpen.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGOpen)
-        Me.cmdActivate.Text = GGlobal.MMessage.FindMessage(6, ELabel.EcmdActivate)
+        Me.cmdActivate.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcmdActivate)
         Me.cmdCreate.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGcreate)
 
         ' Office cash desks label this button with the "create from" text. Other desks use the
@@ -96,22 +96,22 @@ Friend Class frmSeasonList
         Me.cmdCreateFrom.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(IIf(GGlobal.UI.CashDesk.TypeCodeIs(GData.GCashDesk.ETypeCode.EOffice) = True, GUI.GDeclaration.EGGUIDglobalMessages.EGCreateFrom, GUI.GDeclaration.EGGUIDglobalMessages.EGcreate))
 
         Me.cmdDelete.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGDelete)
-        Me.cmdClose.Text = GGlobal.MMessage.FindMessage(6, ELabel.EcmdClose)
-        Me.cmdCurrent.Text = GGlobal.MMessage.FindMessage(6, ELabel.EcmdCurrent)
+        Me.cmdClose.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcmdClose)
+        Me.cmdCurrent.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcmdCurrent)
 
         Me.cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGHelp)
 
-        Me.cmdCreateOn.Text = GGlobal.MMessage.FindMessage(6, ELabel.EcmdCreateOn)
+        Me.cmdCreateOn.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcmdCreateOn)
 
         ' These literal column numbers match CCODE, CLABEL, CSTARTDATE, CENDDATE, CPATH and
         ' CSTATUS.
-        Me.TDBGrid.Columns.Item(0).Caption = GGlobal.MMessage.FindMessage(6, ELabel.EcolCode)
-        Me.TDBGrid.Columns.Item(3).Caption = GGlobal.MMessage.FindMessage(6, ELabel.EcolLabel)
-        Me.TDBGrid.Columns.Item(1).Caption = GGlobal.MMessage.FindMessage(6, ELabel.EcolStartDate)
-        Me.TDBGrid.Columns.Item(2).Caption = GGlobal.MMessage.FindMessage(6, ELabel.EcolEndDate)
+        Me.TDBGrid.Columns.Item(0).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcolCode)
+        Me.TDBGrid.Columns.Item(3).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcolLabel)
+        Me.TDBGrid.Columns.Item(1).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcolStartDate)
+        Me.TDBGrid.Columns.Item(2).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcolEndDate)
 
-        Me.TDBGrid.Columns.Item(4).Caption = GGlobal.MMessage.FindMessage(6, ELabel.EcolPath)
-        Me.TDBGrid.Columns.Item(5).Caption = GGlobal.MMessage.FindMessage(6, ELabel.EcolStatus)
+        Me.TDBGrid.Columns.Item(4).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcolPath)
+        Me.TDBGrid.Columns.Item(5).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcolStatus)
     End Sub
 
 	''' <summary>
@@ -134,7 +134,7 @@ Friend Class frmSeasonList
             If GAdmin.GSeason.IsActiveSeasonAllDisconnected() = False Then
                 ' Only Cancel reconnects and leaves. Retry goes on to activation without checking
                 ' the connections again.
-                If MsgBox(GGlobal.MMessage.FindMessage(9, 1), MsgBoxStyle.Exclamation + MsgBoxStyle.RetryCancel, GGlobal.MMessage.FindMessage(9, 2)) = MsgBoxResult.Cancel Then
+                If MsgBox(GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADGlobal, 1), MsgBoxStyle.Exclamation + MsgBoxStyle.RetryCancel, GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADGlobal, 2)) = MsgBoxResult.Cancel Then
                     GAdminGAdminGlobal_definst.GADM.ConnectAll()
                     frmAdmin.DefInstance.MyStatusBar.State(1, "")
                     Me.Cursor = Cursors.Default
@@ -143,7 +143,7 @@ Friend Class frmSeasonList
             End If
 
             GAdmin.LogFile.LogSection(String.Format("Activate season {0}: Start", Season.Code.Value))
-            frmAdmin.DefInstance.MyStatusBar.State(1, GGlobal.MMessage.FindMessage(6, ELabel.EstbActivating) & " " & SeasonCode.Value & "...")
+            frmAdmin.DefInstance.MyStatusBar.State(1, GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EstbActivating) & " " & SeasonCode.Value & "...")
             ActivateOK = Season.Activate()
             ' A failed activation keeps the season the program works on: its databases are connected again.
             If Not ActivateOK Then GAdminGAdminGlobal_definst.GADM.ConnectAll()
@@ -157,10 +157,10 @@ Friend Class frmSeasonList
         If ActivateOK Then
             Dim strMessage As String
 
-            strMessage = GGlobal.MMessage.FindMessage(6, ELabel.EmsgSeason) & " " & SeasonCode.Value & " " & GGlobal.MMessage.FindMessage(6, ELabel.EmsgActivated)
+            strMessage = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EmsgSeason) & " " & SeasonCode.Value & " " & GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EmsgActivated)
             Dim MessageTitle As String
 
-            MessageTitle = GGlobal.MMessage.FindMessage(6, ELabel.EmsgActivatedTitle)
+            MessageTitle = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EmsgActivatedTitle)
 
             Me.Hide()
 
@@ -201,12 +201,12 @@ Friend Class frmSeasonList
             ' A season whose start date is still ahead gets its own warning. Both prompts default
             ' to No.
             If StrDate.IsInfTo(Season.StartDate) Then
-                ConfirmationBox = MsgBox(GGlobal.MMessage.FindMessage(6, ELabel.EmsgCurrentBeforeBegin), MsgBoxStyle.Information + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, GGlobal.MMessage.FindMessage(6, ELabel.EmsgCurrentTitle))
+                ConfirmationBox = MsgBox(GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EmsgCurrentBeforeBegin), MsgBoxStyle.Information + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EmsgCurrentTitle))
                 If ConfirmationBox = VB.MsgBoxResult.No Then
                     Exit Sub
                 End If
             Else
-                ConfirmationBox = MsgBox(GGlobal.MMessage.FindMessage(6, ELabel.EmsgCurrent), MsgBoxStyle.Information + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, GGlobal.MMessage.FindMessage(6, ELabel.EmsgCurrentTitle))
+                ConfirmationBox = MsgBox(GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EmsgCurrent), MsgBoxStyle.Information + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EmsgCurrentTitle))
                 If ConfirmationBox = MsgBoxResult.No Then
                     Exit Sub
                 End If
@@ -217,7 +217,7 @@ Friend Class frmSeasonList
             GAdminGAdminGlobal_definst.GADM.DisconnectAll()
 
             If Not Season.IsAllDisconnected() Then
-                MsgBox(GGlobal.MMessage.FindMessage(9, 0), MsgBoxStyle.ApplicationModal Or MsgBoxStyle.Exclamation, GGlobal.MMessage.FindMessage(9, 2))
+                MsgBox(GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADGlobal, 0), MsgBoxStyle.ApplicationModal Or MsgBoxStyle.Exclamation, GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADGlobal, 2))
                 GAdmin.LogFile.Log(GBasicCS.TraceLevel.ERR_, "Operation aborted (databases are not all disconnected)")
                 ' The disconnection message has already been shown, so clearing bError stops the
                 ' generic error box from appearing as well.
@@ -226,7 +226,7 @@ Friend Class frmSeasonList
             End If
 
             If UpdateStatus Then
-                frmAdmin.DefInstance.MyStatusBar.State(1, GGlobal.MMessage.FindMessage(6, ELabel.EstbSettingCurrent) & "...")
+                frmAdmin.DefInstance.MyStatusBar.State(1, GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EstbSettingCurrent) & "...")
                 Me.Cursor = Cursors.WaitCursor
 
                 UpdateStatus = Season.SetCurrent()
@@ -241,8 +241,8 @@ Friend Class frmSeasonList
             GAdmin.LogFile.LogSection("Set current season: End")
 
             If UpdateStatus = True Then
-                Message = GGlobal.MMessage.FindMessage(6, ELabel.EmsgSeason) & " " & SeasonCode.Value & " " & GGlobal.MMessage.FindMessage(6, ELabel.EmsgSeasonIsCurrent)
-                MessageTitle = GGlobal.MMessage.FindMessage(6, ELabel.EmsgSuccess)
+                Message = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EmsgSeason) & " " & SeasonCode.Value & " " & GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EmsgSeasonIsCurrent)
+                MessageTitle = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EmsgSuccess)
                 MsgBox(Message, MsgBoxStyle.Information, MessageTitle)
 
                 ' Only the selected row is rewritten. The rest of the list is not reloaded.
@@ -272,8 +272,8 @@ Friend Class frmSeasonList
 
         ' Under the French fiscal rule, closing is refused while no validation journal row exists.
         If FindOK AndAlso GDataGDGlobal_definst.GD.GDConfig.FrenchFiscalRule AndAlso Not IsSeasonValidated() Then
-            Dim Message As String = GGlobal.MMessage.FindMessage(6, ELabel.EmsgSeasonNotValidated) & vbCrLf & GGlobal.MMessage.FindMessage(6, ELabel.EmsgPleaseValidateSeason)
-            MsgBox(Message, MsgBoxStyle.Exclamation, GGlobal.MMessage.FindMessage(6, ELabel.EmsgCloseTitle))
+            Dim Message As String = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EmsgSeasonNotValidated) & vbCrLf & GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EmsgPleaseValidateSeason)
+            MsgBox(Message, MsgBoxStyle.Exclamation, GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EmsgCloseTitle))
         Else
 
             If FindOK = True Then
@@ -281,7 +281,7 @@ Friend Class frmSeasonList
                 ' IsInfOrEgalTo means that closing on the end date itself still triggers the
                 ' early-close warning.
                 If StrDate.IsInfOrEgalTo(Season.EndDate) Then
-                    ConfirmationBox = MsgBox(GGlobal.MMessage.FindMessage(6, ELabel.EmsgCloseBeforeEnd), MsgBoxStyle.YesNo + MsgBoxStyle.Information + MsgBoxStyle.DefaultButton2, GGlobal.MMessage.FindMessage(6, ELabel.EmsgCloseTitle))
+                    ConfirmationBox = MsgBox(GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EmsgCloseBeforeEnd), MsgBoxStyle.YesNo + MsgBoxStyle.Information + MsgBoxStyle.DefaultButton2, GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EmsgCloseTitle))
                     If ConfirmationBox = VB.MsgBoxResult.No Then
                         Exit Sub
                     End If
@@ -382,7 +382,7 @@ Friend Class frmSeasonList
                 ' must equal the running version, ignoring case.
                 IsModelOK = (UCase(Version) = UCase(GBasicGBGlobal_definst.GB.GetVersionNumber()))
                 If Not IsModelOK Then
-                    MsgBox(GGlobal.MMessage.FindMessage(6, ELabel.EModelNotOK), MsgBoxStyle.ApplicationModal Or MsgBoxStyle.Exclamation, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(cmdCreateFrom.Text) & " " & Model.Code.Value & " [" & Version & "]")
+                    MsgBox(GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EModelNotOK), MsgBoxStyle.ApplicationModal Or MsgBoxStyle.Exclamation, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(cmdCreateFrom.Text) & " " & Model.Code.Value & " [" & Version & "]")
                 End If
 
             End If
@@ -595,18 +595,18 @@ Friend Class frmSeasonList
         ' so the values are added as strings.
         ComboItem = New C1.Win.C1TrueDBGrid.ValueItem
         ComboItem.Value = CStr(GAdmin.GDeclaration.GSeasonStatus.SS_CURRENT)
-        ComboItem.DisplayValue = GGlobal.MMessage.FindMessage(7, 2)
+        ComboItem.DisplayValue = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonStatus, 2)
         Me.TDBGrid.Columns.Item(CSTATUS).ValueItems.Values.Add(ComboItem)
 
         ComboItem = New C1.Win.C1TrueDBGrid.ValueItem
         ComboItem.Value = CStr(GAdmin.GDeclaration.GSeasonStatus.SS_CLOSED)
-        ComboItem.DisplayValue = GGlobal.MMessage.FindMessage(7, 3)
+        ComboItem.DisplayValue = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonStatus, 3)
         Me.TDBGrid.Columns.Item(CSTATUS).ValueItems.Values.Add(ComboItem)
 
 
         ComboItem = New C1.Win.C1TrueDBGrid.ValueItem
         ComboItem.Value = CStr(GAdmin.GDeclaration.GSeasonStatus.SS_ACTIVE)
-        ComboItem.DisplayValue = GGlobal.MMessage.FindMessage(7, 1)
+        ComboItem.DisplayValue = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonStatus, 1)
         Me.TDBGrid.Columns.Item(CSTATUS).ValueItems.Values.Add(ComboItem)
 
     End Sub

@@ -6,7 +6,7 @@ Imports GReport
 Friend Class frmSupervision
 
     ''' <summary>
-    ''' The member values are the message numbers passed to FindMessage(17, ...). Inserting or
+    ''' The member values are the message numbers passed to FindMessage(EUIAdminDomain.EUIADSupervision, ...). Inserting or
     ''' reordering a member shifts every message after it.
     ''' </summary>
     Private Enum ELabel
@@ -147,7 +147,7 @@ TimerSet:
         mnuOFF.Checked = False
         mnuOFF.Enabled = True
         StatusBarPanelPic.Icon = System.Drawing.Icon.FromHandle(CType(picChrono.Image, System.Drawing.Bitmap).GetHicon)
-        StatusBarPanelMsg.Text = GGlobal.MMessage.FindMessage(17, ELabel.ESBRRefreshmentIsOn)
+        StatusBarPanelMsg.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.ESBRRefreshmentIsOn)
 
         ' loadFiles must run before loadXArrays, which reads its collections. loadTree must run
         ' before the grid update, which needs SelectedNode. updatePositionsLabels needs the
@@ -178,15 +178,15 @@ TimerSet:
         Dim i As Short
         Dim theCurTime As New GBasic.GBDate
 
-        Text = GGlobal.MMessage.FindMessage(17, ELabel.Etitle)
-        mnuSettings.Text = GGlobal.MMessage.FindMessage(17, ELabel.EMNUSettings)
-        mnuRefreshmentInterval.Text = GGlobal.MMessage.FindMessage(17, ELabel.EMNURefreshmentInterval)
-        mnuRefreshmentState.Text = GGlobal.MMessage.FindMessage(17, ELabel.EMNURefreshmentState)
-        mnuON.Text = GGlobal.MMessage.FindMessage(17, ELabel.EMNUOn)
-        mnuOFF.Text = GGlobal.MMessage.FindMessage(17, ELabel.EMNUOff)
-        mnuSupervisionReport.Text = GGlobal.MMessage.FindMessage(17, ELabel.EMNUSupervisionReport)
-        mnuCalendar.Text = GGlobal.MMessage.FindMessage(17, ELabel.EMNUCalendar)
-        mnuQuit.Text = GGlobal.MMessage.FindMessage(17, ELabel.EMNUQuit)
+        Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.Etitle)
+        mnuSettings.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EMNUSettings)
+        mnuRefreshmentInterval.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EMNURefreshmentInterval)
+        mnuRefreshmentState.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EMNURefreshmentState)
+        mnuON.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EMNUOn)
+        mnuOFF.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EMNUOff)
+        mnuSupervisionReport.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EMNUSupervisionReport)
+        mnuCalendar.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EMNUCalendar)
+        mnuQuit.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EMNUQuit)
 
         theCurTime.Value = System.DateTime.Today
         ' When the accounting date is today, the label shows the running clock, which tmrDateTime
@@ -197,7 +197,7 @@ TimerSet:
             lblAccountingDate.Text = m_accountingDate.DateFormatString()
         End If
 
-        lblTurnover.Text = GGlobal.MMessage.FindMessage(17, ELabel.ELBLTurnover)
+        lblTurnover.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.ELBLTurnover)
         lblT.Text = GDataGDGlobal_definst.GD.MainCurrency.FormatCurr("0")
 
         For i = 0 To 4
@@ -205,9 +205,9 @@ TimerSet:
                 ' The five status names and the five status codes must keep the same order in
                 ' ELabel as lblPSN indices 0 to 4. Index i reads ELBLPositionStatusName0 + i and
                 ' ETDBGStatusCurrent + i.
-                .Text = GGlobal.MMessage.FindMessage(17, ELabel.ELBLPositionStatusName0 + i)
+                .Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.ELBLPositionStatusName0 + i)
                 .Text = .Text & " ("
-                .Text = .Text & GGlobal.MMessage.FindMessage(17, ELabel.ETDBGStatusCurrent + i)
+                .Text = .Text & GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.ETDBGStatusCurrent + i)
                 .Text = .Text & ") :"
             End With
             lblPSN.Item(i).Text = "0"
@@ -216,7 +216,7 @@ TimerSet:
         For i = 0 To (NBOFCOLUMNS - 1)
             ' Column i takes message i + 1, so ETDBGCashDskM (1) to ETDBGTurnover (12) must match
             ' COLPV (0) to COLTURNOVER (11).
-            TDBGrid1.Columns(i).Caption = GGlobal.MMessage.FindMessage(17, i + 1)
+            TDBGrid1.Columns(i).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, i + 1)
         Next i
 
         StatusBarPanelTime.Text = theCurTime.DateTimeFormatString()
@@ -528,7 +528,7 @@ TimerSet:
                 subString.Value = TreeView1.Nodes.Item(i).Text
                 subString.Separate("->", theCashDeskName, num, CompareMethod.Binary)
 
-                TreeView1.Nodes.Item(i).Text = Trim(theCashDeskName) & " -> " & CStr(theXArray.NumberOfRows) & " " & GGlobal.MMessage.FindMessage(17, ELabel.EShortStrPos)
+                TreeView1.Nodes.Item(i).Text = Trim(theCashDeskName) & " -> " & CStr(theXArray.NumberOfRows) & " " & GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EShortStrPos)
             Else
                 subString.Value = TreeView1.Nodes.Item(i).Text
                 subString.Separate("->", theCashDeskName, num, CompareMethod.Binary)
@@ -616,7 +616,7 @@ TimerSet:
         StatusBarPanelPic.Icon = System.Drawing.Icon.FromHandle(CType(IIf(allow, picChrono, picNoChrono).Image, System.Drawing.Bitmap).GetHicon)
         tmrRefresh.Enabled = allow
         mnuON.Checked = allow
-        StatusBarPanelMsg.Text = GGlobal.MMessage.FindMessage(17, CInt(IIf(allow, ELabel.ESBRRefreshmentIsOn, ELabel.ESBRRefreshmentIsOff)))
+        StatusBarPanelMsg.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, CInt(IIf(allow, ELabel.ESBRRefreshmentIsOn, ELabel.ESBRRefreshmentIsOff)))
     End Sub
 
     Public Sub mnuON_Popup(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuON.Popup
@@ -650,7 +650,7 @@ TimerSet:
             ' ends, whatever its state was before.
             mnuOFF_Click(mnuOFF, New System.EventArgs())
 
-            theraw = InputBox(GGlobal.MMessage.FindMessage(17, ELabel.EInboxPrompt), GGlobal.MMessage.FindMessage(17, ELabel.EInboxTitle), CStr(ml_timer))
+            theraw = InputBox(GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EInboxPrompt), GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EInboxTitle), CStr(ml_timer))
 
             ' An empty answer, as from Cancel, leaves ml_timer unchanged.
             If (theraw <> "") Then
@@ -682,16 +682,16 @@ TimerSet:
                         GGlobal.Config.WriteString("Parameters", "SupervTimer", CStr(ml_timer))
                         On Error GoTo 0
                     Else
-                        sTitle = GGlobal.MMessage.FindMessage(17, ELabel.EMsgBoxPrompt2)
-                        sPrompt = GGlobal.MMessage.FindMessage(17, ELabel.EMsgBoxTitle)
+                        sTitle = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EMsgBoxPrompt2)
+                        sPrompt = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EMsgBoxTitle)
                         GUI.GMessageBox.Exclamation(sTitle, sPrompt)
                         GoTo ResetChrono
                     End If
 
                     Exit While
                 Else
-                    sTitle = GGlobal.MMessage.FindMessage(17, ELabel.EMsgBoxPrompt1)
-                    sPrompt = GGlobal.MMessage.FindMessage(17, ELabel.EMsgBoxTitle)
+                    sTitle = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EMsgBoxPrompt1)
+                    sPrompt = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EMsgBoxTitle)
                     GUI.GMessageBox.Exclamation(sTitle, sPrompt)
                     GoTo ResetChrono
                 End If
@@ -785,35 +785,35 @@ ResetChrono:
                 ' Set flags are joined with "+". For example, status 5 gives the current name
                 ' followed by "+" and the transmitted name.
                 If ((theStatus And CURRENT) = CURRENT) Then
-                    theValue = theValue & GGlobal.MMessage.FindMessage(17, ELabel.ETDBGStatusCurrent)
+                    theValue = theValue & GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.ETDBGStatusCurrent)
                 End If
 
                 If ((theStatus And STOPPED) = STOPPED) Then
                     If (theValue <> "") Then
                         theValue &= "+"
                     End If
-                    theValue &= GGlobal.MMessage.FindMessage(17, ELabel.ETDBGStatusStopped)
+                    theValue &= GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.ETDBGStatusStopped)
                 End If
 
                 If ((theStatus And TRANSMITTED) = TRANSMITTED) Then
                     If (theValue <> "") Then
                         theValue &= "+"
                     End If
-                    theValue &= GGlobal.MMessage.FindMessage(17, ELabel.ETDBGStatusTransmitted)
+                    theValue &= GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.ETDBGStatusTransmitted)
                 End If
 
                 If ((theStatus And ACCOUNTED) = ACCOUNTED) Then
                     If (theValue <> "") Then
                         theValue &= "+"
                     End If
-                    theValue &= GGlobal.MMessage.FindMessage(17, ELabel.ETDBGStatusAccounted)
+                    theValue &= GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.ETDBGStatusAccounted)
                 End If
 
                 If ((theStatus And ADJUSTED) = ADJUSTED) Then
                     If (theValue <> "") Then
                         theValue &= "+"
                     End If
-                    theValue &= GGlobal.MMessage.FindMessage(17, ELabel.ETDBGStatusAdjusted)
+                    theValue &= GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.ETDBGStatusAdjusted)
                 End If
                 reportSupervFiles.FStatus.Value = theValue
 

@@ -22,10 +22,10 @@ Friend Class frmUnLockSale
 	End Sub
 
     Private Sub loadMessage()
-        Me.Text = GGlobal.MMessage.FindMessage(14, eLabel.ETitle)
-        lblDate.Text = GGlobal.MMessage.FindMessage(14, eLabel.ELBLDate)
-        cmdOK.Text = GGlobal.MMessage.FindMessage(14, eLabel.EcmdOK)
-        cmdCancel.Text = GGlobal.MMessage.FindMessage(14, eLabel.EcmdCancel)
+        Me.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADUnLockSale, eLabel.ETitle)
+        lblDate.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADUnLockSale, eLabel.ELBLDate)
+        cmdOK.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADUnLockSale, eLabel.EcmdOK)
+        cmdCancel.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADUnLockSale, eLabel.EcmdCancel)
     End Sub
 
     Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
@@ -44,8 +44,8 @@ Friend Class frmUnLockSale
         GAdmin.LogFile.LogSection(Me.Text & ": Start")
         MyReturn = UpgradeSupport.GAdminGAdminGlobal_definst.GADM.UnLockCashState(GGlobal.UI.Company.Code, MyDate)
         If MyReturn Then
-            buf = GGlobal.MMessage.FindMessage(14, eLabel.EmsgUnLockSale)
-            Title = GGlobal.MMessage.FindMessage(14, eLabel.EmsgUnLockSaleTitle)
+            buf = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADUnLockSale, eLabel.EmsgUnLockSale)
+            Title = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADUnLockSale, eLabel.EmsgUnLockSaleTitle)
             MsgBox(buf, MsgBoxStyle.Information, Title)
         Else
             GUI.GErrorMessage.Display(UpgradeSupport.GAdminGAdminGlobal_definst.GADM.Error, True)

@@ -7,8 +7,7 @@ Friend Class frmDAO
 	Inherits System.Windows.Forms.Form
     Private AllowConsult As Boolean
     ''' <summary>
-    ''' These values are message numbers in section 22. The repair and compact handlers use the
-    ''' literals 6/7 and 8/9, so those must stay in step with EDBRepaired through EDBCompactedTitle.
+    ''' These values are message numbers in the database tool's domain.
     ''' </summary>
     Private Enum EfrmDAO
         Etitle = 0
@@ -54,7 +53,7 @@ Friend Class frmDAO
             If Dir(FileObject.GetDirPath & "\" & FileObject.GetPrefix & ".ldb") <> "" Then
                 GAdminGAdminGlobal_definst.GADM.ConnectAll()
                 Me.Cursor = System.Windows.Forms.Cursors.Default
-                MsgBox(MMessage.FindMessage(EUIAdminDomain.EUIADGlobal, 0), MsgBoxStyle.Exclamation, MMessage.FindMessage(EUIAdminDomain.EUIADGlobal, 2))
+                MsgBox(MMessage.FindMessage(EUIAdminDomain.EUIADGlobal, EUIAdminGlobal.EUIAGCloseG7), MsgBoxStyle.Exclamation, MMessage.FindMessage(EUIAdminDomain.EUIADGlobal, EUIAdminGlobal.EUIAGWarning))
                 Exit Sub
             End If
             ' Compacting runs only while every connection is closed. ConnectAll reopens them
@@ -64,7 +63,7 @@ Friend Class frmDAO
         End If
         Me.Cursor = System.Windows.Forms.Cursors.Default
         If S Then
-            MsgBox(MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, 8), MsgBoxStyle.OkOnly + MsgBoxStyle.Information, MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, 9))
+            MsgBox(MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, EfrmDAO.EDBCompacted), MsgBoxStyle.OkOnly + MsgBoxStyle.Information, MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, EfrmDAO.EDBCompactedTitle))
         Else
             Call GUI.GErrorMessage.Display(GBasicGBGlobal_definst.GB.Error, True, "", "", Nothing)
         End If
@@ -92,7 +91,7 @@ Friend Class frmDAO
         S = MDB.Repair(txtDBPath.Text)
         Me.Cursor = System.Windows.Forms.Cursors.Default
         If S Then
-            MsgBox(MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, 6), MsgBoxStyle.OkOnly + MsgBoxStyle.Information, MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, 7))
+            MsgBox(MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, EfrmDAO.EDBRepaired), MsgBoxStyle.OkOnly + MsgBoxStyle.Information, MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, EfrmDAO.EDBRepaiTitle))
         Else
             Call GUI.GErrorMessage.Display(GBasicGBGlobal_definst.GB.Error, True, "", "", Nothing)
         End If
@@ -245,7 +244,7 @@ Friend Class frmDAO
     Private Sub cmdSearch_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSearch.Click
         Dim CommonDialog As System.Windows.Forms.OpenFileDialog = New System.Windows.Forms.OpenFileDialog
         With CommonDialog
-            .Filter = MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, 1) & " (*.mdb)|*.mdb;"
+            .Filter = MMessage.FindMessage(EUIAdminDomain.EUIADfrmDAO, EfrmDAO.EDBAccess) & " (*.mdb)|*.mdb;"
             .FilterIndex = 1
             .ShowReadOnly = False
             .CheckFileExists = True

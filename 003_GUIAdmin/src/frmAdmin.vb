@@ -11,7 +11,7 @@ Friend Class frmAdmin
 	Inherits System.Windows.Forms.Form
 
 
-    Private MyDomain As Integer = 1
+    Private MyDomain As Integer = EUIAdminDomain.EUIADAdmin
 	''' <summary>
 	''' Each member's value is the message id passed to FindMessage in domain 1. Members without "="
 	''' take the previous value plus one: EmsgToolsInitSale is 18, EmnuSeasonSave 26, EEndWork 75

@@ -36,7 +36,7 @@ Partial Friend Class frmConfig
         EmsgMoveTargetToExistingDir = 25
 	End Enum
 
-	Dim MyDomain As Integer = 4
+	Dim MyDomain As Integer = EUIAdminDomain.EUIADConfig
 	Dim MyForm As GUI.GForm = New GUI.GForm
 	Public modify, Cal As Boolean
 	''' <summary>

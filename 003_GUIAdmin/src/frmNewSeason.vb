@@ -17,7 +17,7 @@ Friend Class frmNewSeason
 	'--
 	' Possible actions
 	'--
-	Dim MyDomain As Integer = 5
+	Dim MyDomain As Integer = EUIAdminDomain.EUIADNewSeason
 	Dim GCreate As Boolean ' Creation true/false
 	Dim GCreateFrom As Boolean ' Creation From source season
 	Dim GCreateOn As Boolean
@@ -28,8 +28,6 @@ Friend Class frmNewSeason
 	Dim modify As Boolean
 	Dim season As New GAdmin.GSeason
 	Dim MyForm As New GUI.GForm
-    Dim SModel As GAdmin.GSeason
-    Dim drive As New GBasic.GDrive
     Dim seasonCode As String
 
     ''' <summary>
@@ -130,7 +128,7 @@ Friend Class frmNewSeason
                     ' active season reports all of them disconnected.
                     GAdminGAdminGlobal_definst.GADM.DisconnectAll()
                     If Not SModel.IsAllDisconnected() Then
-                        GUI.GErrorMessage.DisplaySingleMessage(GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADGlobal, 0))
+                        GUI.GErrorMessage.DisplaySingleMessage(GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADGlobal, EUIAdminGlobal.EUIAGCloseG7))
                         ' No copy: the connections are restored and the log section closed.
                         GAdminGAdminGlobal_definst.GADM.ConnectAll()
                         GAdmin.LogFile.LogSection("Season creation: End")
@@ -461,7 +459,7 @@ Friend Class frmNewSeason
 		Valid = season.Find(GSeasonCode)
 		If Valid Then
 			txtLabel.Text = season.Label.Value
-			' The status text comes from message domain 7, indexed by the status value.
+			' The status text is the season status message numbered by the status value.
 			lblStatusCode.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonStatus, season.Status.Value)
 			txtPath.Text = season.path.Value
 			lblSeasonCode.Text = season.Code.Value

@@ -14,10 +14,9 @@ Imports GData.GDataDictionary
 Friend Class frmSeasonList
 	Inherits System.Windows.Forms.Form
     Private MyForm As New GUI.GForm
-    Private StatusMessage As String
 
 	''' <summary>
-	''' Each value is the index passed with group 6 to FindMessage. The numbers are lookup keys, so
+	''' Each value is a message number in the season list's domain. The numbers are lookup keys, so
 	''' renumbering one changes which text appears.
 	''' </summary>
 	Private Enum ELabel
@@ -103,15 +102,13 @@ Friend Class frmSeasonList
 
         Me.cmdCreateOn.Text = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcmdCreateOn)
 
-        ' These literal column numbers match CCODE, CLABEL, CSTARTDATE, CENDDATE, CPATH and
-        ' CSTATUS.
-        Me.TDBGrid.Columns.Item(0).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcolCode)
-        Me.TDBGrid.Columns.Item(3).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcolLabel)
-        Me.TDBGrid.Columns.Item(1).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcolStartDate)
-        Me.TDBGrid.Columns.Item(2).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcolEndDate)
+        Me.TDBGrid.Columns.Item(CCODE).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcolCode)
+        Me.TDBGrid.Columns.Item(CLABEL).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcolLabel)
+        Me.TDBGrid.Columns.Item(CSTARTDATE).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcolStartDate)
+        Me.TDBGrid.Columns.Item(CENDDATE).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcolEndDate)
 
-        Me.TDBGrid.Columns.Item(4).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcolPath)
-        Me.TDBGrid.Columns.Item(5).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcolStatus)
+        Me.TDBGrid.Columns.Item(CPATH).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcolPath)
+        Me.TDBGrid.Columns.Item(CSTATUS).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonList, ELabel.EcolStatus)
     End Sub
 
 	''' <summary>
@@ -134,7 +131,7 @@ Friend Class frmSeasonList
             If GAdmin.GSeason.IsActiveSeasonAllDisconnected() = False Then
                 ' Only Cancel reconnects and leaves. Retry goes on to activation without checking
                 ' the connections again.
-                If MsgBox(GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADGlobal, 1), MsgBoxStyle.Exclamation + MsgBoxStyle.RetryCancel, GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADGlobal, 2)) = MsgBoxResult.Cancel Then
+                If MsgBox(GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADGlobal, EUIAdminGlobal.EUIAGG7Opened), MsgBoxStyle.Exclamation + MsgBoxStyle.RetryCancel, GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADGlobal, EUIAdminGlobal.EUIAGWarning)) = MsgBoxResult.Cancel Then
                     GAdminGAdminGlobal_definst.GADM.ConnectAll()
                     frmAdmin.DefInstance.MyStatusBar.State(1, "")
                     Me.Cursor = Cursors.Default
@@ -217,7 +214,7 @@ Friend Class frmSeasonList
             GAdminGAdminGlobal_definst.GADM.DisconnectAll()
 
             If Not Season.IsAllDisconnected() Then
-                MsgBox(GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADGlobal, 0), MsgBoxStyle.ApplicationModal Or MsgBoxStyle.Exclamation, GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADGlobal, 2))
+                MsgBox(GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADGlobal, EUIAdminGlobal.EUIAGCloseG7), MsgBoxStyle.ApplicationModal Or MsgBoxStyle.Exclamation, GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADGlobal, EUIAdminGlobal.EUIAGWarning))
                 GAdmin.LogFile.Log(GBasicCS.TraceLevel.ERR_, "Operation aborted (databases are not all disconnected)")
                 ' The disconnection message has already been shown, so clearing bError stops the
                 ' generic error box from appearing as well.
@@ -455,7 +452,7 @@ Friend Class frmSeasonList
 
             If RetCode Then
                 ' The office flag is passed through to Season.Delete.
-                RetCode = CBool(Season.Delete(GGlobal.UI.CashDesk.TypeCodeIs(GData.GCashDesk.ETypeCode.EOffice)))
+                RetCode = Season.Delete(GGlobal.UI.CashDesk.TypeCodeIs(GData.GCashDesk.ETypeCode.EOffice))
             End If
 
             If RetCode = True Then
@@ -550,9 +547,9 @@ Friend Class frmSeasonList
 
         ' Status is compared as trimmed text against the enum number converted to text. The two
         ' lines below rely on Option Strict Off to compare values directly.
-        bStatusCurrent = CStr(Trim(CStr(Me.TDBGrid.Columns(CSTATUS).Value))) = CStr(CInt(GAdmin.GDeclaration.GSeasonStatus.SS_CURRENT))
+        bStatusCurrent = Trim(CStr(Me.TDBGrid.Columns(CSTATUS).Value)) = CStr(CInt(GAdmin.GDeclaration.GSeasonStatus.SS_CURRENT))
         bStatusActive = Me.TDBGrid.Columns(CSTATUS).Value = GAdmin.GDeclaration.GSeasonStatus.SS_ACTIVE
-        bCurrentSeason = CStr(Trim(Me.TDBGrid.Columns(CCODE).Text)) = GBasicGBGlobal_definst.GB.ActiveSeasonCode
+        bCurrentSeason = Trim(Me.TDBGrid.Columns(CCODE).Text) = GBasicGBGlobal_definst.GB.ActiveSeasonCode
         bStatusClosed = Me.TDBGrid.Columns(CSTATUS).Value = GAdmin.GDeclaration.GSeasonStatus.SS_CLOSED
 
         ' Close and Current are exclusive: Close is shown when a current season exists, otherwise
@@ -595,18 +592,18 @@ Friend Class frmSeasonList
         ' so the values are added as strings.
         ComboItem = New C1.Win.C1TrueDBGrid.ValueItem
         ComboItem.Value = CStr(GAdmin.GDeclaration.GSeasonStatus.SS_CURRENT)
-        ComboItem.DisplayValue = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonStatus, 2)
+        ComboItem.DisplayValue = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonStatus, GAdmin.GDeclaration.GSeasonStatus.SS_CURRENT)
         Me.TDBGrid.Columns.Item(CSTATUS).ValueItems.Values.Add(ComboItem)
 
         ComboItem = New C1.Win.C1TrueDBGrid.ValueItem
         ComboItem.Value = CStr(GAdmin.GDeclaration.GSeasonStatus.SS_CLOSED)
-        ComboItem.DisplayValue = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonStatus, 3)
+        ComboItem.DisplayValue = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonStatus, GAdmin.GDeclaration.GSeasonStatus.SS_CLOSED)
         Me.TDBGrid.Columns.Item(CSTATUS).ValueItems.Values.Add(ComboItem)
 
 
         ComboItem = New C1.Win.C1TrueDBGrid.ValueItem
         ComboItem.Value = CStr(GAdmin.GDeclaration.GSeasonStatus.SS_ACTIVE)
-        ComboItem.DisplayValue = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonStatus, 1)
+        ComboItem.DisplayValue = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSeasonStatus, GAdmin.GDeclaration.GSeasonStatus.SS_ACTIVE)
         Me.TDBGrid.Columns.Item(CSTATUS).ValueItems.Values.Add(ComboItem)
 
     End Sub
@@ -630,20 +627,20 @@ Friend Class frmSeasonList
 
         SQL = SQL & " ORDER BY "
         Select Case colOrder
-            Case 0
+            Case CCODE
                 SQL = SQL & " Code"
-            Case 1
+            Case CSTARTDATE
                 SQL = SQL & " StartDate"
-            Case 2
+            Case CENDDATE
                 SQL = SQL & " EndDate"
-            Case 3
+            Case CLABEL
                 ' Sorts by the trimmed alias, not the raw Label column.
                 SQL = SQL & " SLabel"
-            Case 4
+            Case CPATH
                 SQL = SQL & " Path"
-            Case 5
+            Case CSTATUS
                 SQL = SQL & " Status"
-            ' Covers column 6, the hidden path, which has no sort of its own.
+            ' Covers CPATHSEASON, the hidden path, which has no sort of its own.
             Case Else
                 SQL = SQL & " StartDate"
 
@@ -658,7 +655,7 @@ Friend Class frmSeasonList
 
             ' Sizes X to the row count by 7 columns. For example, 3 seasons give Redim(0, 2, 0,
             ' 6).
-            X.Redim(0, RowCount - 1, 0, 6)
+            X.Redim(0, RowCount - 1, 0, CPATHSEASON)
 
             For i = 0 To RowCount - 1
                 Season.Code.SQLToVB(objrs.rdoColumns("Code").Value)

@@ -8,8 +8,7 @@ Imports System.ComponentModel
 Partial Friend Class frmConfig
 	Inherits System.Windows.Forms.Form
 	''' <summary>
-	''' Values are message numbers in domain MyDomain. cmdOK_Click and mskSupervTimer_Leave use some
-	''' of the same numbers as literals.
+	''' Values are message numbers in domain MyDomain.
 	''' </summary>
 	Private Enum ELabel
 		Etitle = 0 'Me
@@ -85,21 +84,18 @@ Partial Friend Class frmConfig
 
     Private Sub mskSupervTimer_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mskSupervTimer.Leave
 
-        ' An empty or non-numeric value gets message 23, and a value of zero or less gets message
-        ' 24. Focus is sent back to the field in both cases. A value longer than "32767" keeps its
+        ' An empty or non-numeric value gets EMsgBoxPrompt1, and a value of zero or less gets
+        ' EMsgBoxPrompt2. Focus is sent back to the field in both cases. A value longer than "32767" keeps its
         ' sign, so a long negative one is still refused.
         If IsNumeric(mskSupervTimer.Text) Then
-            Dim Temp1 As String
-            Temp1 = CStr(32767)
-
-            If mskSupervTimer.Text.Length > Temp1.Length Then
-                mskSupervTimer.Text = CStr(Math.Sign(CDbl(mskSupervTimer.Text)) * 32767)
+            If mskSupervTimer.Text.Length > CStr(Short.MaxValue).Length Then
+                mskSupervTimer.Text = CStr(Math.Sign(CDbl(mskSupervTimer.Text)) * Short.MaxValue)
             End If
 
             Dim myTime As Integer = CInt(mskSupervTimer.Text)
 
-            If myTime > 32767 Then
-                mskSupervTimer.Text = CStr(32767)
+            If myTime > Short.MaxValue Then
+                mskSupervTimer.Text = CStr(Short.MaxValue)
             End If
 
 
@@ -108,8 +104,8 @@ Partial Friend Class frmConfig
                 Dim cpt As String
 
                 SSTab1.SelectedIndex = CINTER
-                Msg = GGlobal.MMessage.FindMessage(Me.MyDomain, 24)
-                cpt = GGlobal.MMessage.FindMessage(Me.MyDomain, 22)
+                Msg = GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.EMsgBoxPrompt2)
+                cpt = GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.EMsgBoxTitle)
                 GUI.GMessageBox.Exclamation(Msg, cpt)
                 mskSupervTimer.Focus()
             End If
@@ -118,8 +114,8 @@ Partial Friend Class frmConfig
             Dim cpt As String
 
             SSTab1.SelectedIndex = CINTER
-            Msg = GGlobal.MMessage.FindMessage(Me.MyDomain, 23)
-            cpt = GGlobal.MMessage.FindMessage(Me.MyDomain, 22)
+            Msg = GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.EMsgBoxPrompt1)
+            cpt = GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.EMsgBoxTitle)
             GUI.GMessageBox.Exclamation(Msg, cpt)
             mskSupervTimer.Focus()
         End If
@@ -186,26 +182,26 @@ Partial Friend Class frmConfig
 				If (DD.DriveType = GBasic.GDeclaration.EDriveType.DTFIXED) Or DD.IsRemote Then
                     'teste s'il y a un utilisateur dans le logiciel
                     Hdd = GGlobal.UI.CashDesk
-                    IsUserLoggedOn = Hdd.TypeCodeIs(CShort(GBasic.GDeclaration.ETypeCode.EUSER)) Or _
-                        Hdd.TypeCodeIs(CShort(GBasic.GDeclaration.ETypeCode.EVIP))
+                    IsUserLoggedOn = Hdd.TypeCodeIs(GBasic.GDeclaration.ETypeCode.EUSER) Or _
+                        Hdd.TypeCodeIs(GBasic.GDeclaration.ETypeCode.EVIP)
                     Hdd = Nothing
                     If IsUserLoggedOn Then
 						If UpgradeSupport.GBasicGBGlobal_definst.GB.DirIsAccessible((Me.txtGPath.Text), False) Then
 							' With a user logged on and an existing target folder, the default
 							' button is No.
-							MB = MsgBox(GGlobal.MMessage.FindMessage(MyDomain, 25) & vbCrLf & GGlobal.MMessage.FindMessage(Me.MyDomain, 15), CType(MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, MsgBoxStyle), GGlobal.MMessage.FindMessage(Me.MyDomain, 13))
+							MB = MsgBox(GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmsgMoveTargetToExistingDir) & vbCrLf & GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.EmsgMoveTarget), MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.EGPathTitle))
 						Else
-							MB = MsgBox(GGlobal.MMessage.FindMessage(Me.MyDomain, 15), CType(MsgBoxStyle.YesNo + MsgBoxStyle.Question, MsgBoxStyle), GGlobal.MMessage.FindMessage(Me.MyDomain, 13))
+							MB = MsgBox(GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.EmsgMoveTarget), MsgBoxStyle.YesNo + MsgBoxStyle.Question, GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.EGPathTitle))
 						End If
 					Else
-						MB = MsgBox(GGlobal.MMessage.FindMessage(Me.MyDomain, 14), CType(MsgBoxStyle.YesNo + MsgBoxStyle.Question, MsgBoxStyle), GGlobal.MMessage.FindMessage(Me.MyDomain, 13))
+						MB = MsgBox(GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.EmsgChangeTarget), MsgBoxStyle.YesNo + MsgBoxStyle.Question, GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.EGPathTitle))
 					End If
 					' Any answer but Yes leaves the form open with nothing saved.
 					If MB <> MsgBoxResult.Yes Then
 						Exit Sub
 					End If
 					If IsUserLoggedOn Then
-						frmAdmin.DefInstance.MyStatusBar.State(CShort(GUI.GDeclaration.FieldIndex.EMESSAGE), GGlobal.MMessage.FindMessage(Me.MyDomain, 18) & "...")
+						frmAdmin.DefInstance.MyStatusBar.State(GUI.GDeclaration.FieldIndex.EMESSAGE, GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.EmsgMovingTarget) & "...")
 					End If
 					Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 					'change de répertoire de travail, de configuration et de sauvegarde
@@ -213,9 +209,9 @@ Partial Friend Class frmConfig
 					frmAdmin.DefInstance.DisplayTitle()
 					Me.Cursor = System.Windows.Forms.Cursors.Default
 				Else
-					MsgBox(GGlobal.MMessage.FindMessage(Me.MyDomain, 16), MsgBoxStyle.Exclamation, GGlobal.MMessage.FindMessage(Me.MyDomain, 17))
+					MsgBox(GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.EmsgGPathNotValid), MsgBoxStyle.Exclamation, GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.EmsgGPathNotValidTitle))
 					Me.txtGPath.Focus()
-					frmAdmin.DefInstance.MyStatusBar.State(CShort(GUI.GDeclaration.FieldIndex.EMESSAGE), "")
+					frmAdmin.DefInstance.MyStatusBar.State(GUI.GDeclaration.FieldIndex.EMESSAGE, "")
 					Exit Sub
 				End If
 			End If
@@ -254,17 +250,14 @@ Partial Friend Class frmConfig
                 'on garrantit une valeur de contrôle dans le cas ou
                 'l'utilisateur utilise la capacité due clavier 9 999 999
 
-                Dim Temp1 As String
-                Temp1 = CStr(32767)
-
-                If Me.mskSupervTimer.Text.Length > Temp1.Length Then
-                    mskSupervTimer.Text = CStr(Math.Sign(CDbl(mskSupervTimer.Text)) * 32767)
+                If Me.mskSupervTimer.Text.Length > CStr(Short.MaxValue).Length Then
+                    mskSupervTimer.Text = CStr(Math.Sign(CDbl(mskSupervTimer.Text)) * Short.MaxValue)
                 End If
 
                 Dim myTime As Integer = CInt(mskSupervTimer.Text)
 
-                If myTime > 32767 Then
-                    mskSupervTimer.Text = CStr(32767)
+                If myTime > Short.MaxValue Then
+                    mskSupervTimer.Text = CStr(Short.MaxValue)
                 End If
 
                 ' Both clamps keep CShort in range. For example, "9999999" is longer than the 5
@@ -278,7 +271,7 @@ Partial Friend Class frmConfig
 				UpgradeSupport.GAdminGAdminGlobal_definst.GADM.ADMConfig.Password.Value = mskPassword.Text
 				UpgradeSupport.GAdminGAdminGlobal_definst.GADM.ADMConfig.Update()
 			End If
-			frmAdmin.DefInstance.MyStatusBar.State(CShort(GUI.GDeclaration.FieldIndex.EMESSAGE), "")
+			frmAdmin.DefInstance.MyStatusBar.State(GUI.GDeclaration.FieldIndex.EMESSAGE, "")
 		End If
 		If DR Then
 			Me.Close()
@@ -349,19 +342,19 @@ Partial Friend Class frmConfig
 	End Sub
 
 	Private Sub LoadMessage()
-		Text = GGlobal.MMessage.FindMessage(MyDomain, CShort(ELabel.Etitle))
-		SSTab1.TabPages(CINTER).Text = GGlobal.MMessage.FindMessage(Me.MyDomain, CShort(ELabel.EssTabInter))
+		Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.Etitle)
+		SSTab1.TabPages(CINTER).Text = GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.EssTabInter)
 		cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGCancel)
 		cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGOK)
 		cmdSearch.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGSearch) & " ..."
-		lblLogo.Text = GGlobal.MMessage.FindMessage(Me.MyDomain, CShort(ELabel.ElblLogo))
-		SSTab1.TabPages(CADMIN).Text = GGlobal.MMessage.FindMessage(Me.MyDomain, CShort(ELabel.EssTabAdmin))
-		lblAdmin.Text = GGlobal.MMessage.FindMessage(Me.MyDomain, CShort(ELabel.ElblAdmin))
-		lblPassword.Text = GGlobal.MMessage.FindMessage(Me.MyDomain, CShort(ELabel.ElblPassword))
-		SSTab1.TabPages(CGPATH).Text = GGlobal.MMessage.FindMessage(Me.MyDomain, CShort(ELabel.EssTabGPath))
-		lblGPath.Text = GGlobal.MMessage.FindMessage(Me.MyDomain, CShort(ELabel.ElblGPath))
-		lblGSharedpath.Text = GGlobal.MMessage.FindMessage(Me.MyDomain, CShort(ELabel.ElblGsharedPath))
-		lblSupervTimer.Text = GGlobal.MMessage.FindMessage(Me.MyDomain, CShort(ELabel.ElblSupervTimer))
+		lblLogo.Text = GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.ElblLogo)
+		SSTab1.TabPages(CADMIN).Text = GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.EssTabAdmin)
+		lblAdmin.Text = GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.ElblAdmin)
+		lblPassword.Text = GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.ElblPassword)
+		SSTab1.TabPages(CGPATH).Text = GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.EssTabGPath)
+		lblGPath.Text = GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.ElblGPath)
+		lblGSharedpath.Text = GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.ElblGsharedPath)
+		lblSupervTimer.Text = GGlobal.MMessage.FindMessage(Me.MyDomain, ELabel.ElblSupervTimer)
 		cmdGPath.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGSearch) & " ..."
 		cmdGSharedPath.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGSearch) & " ..."
 	End Sub
@@ -387,7 +380,7 @@ Partial Friend Class frmConfig
 		myContext = True
 		' A blank administrator login disables OK, but only while the admin tab is shown.
 		If SSTab1.TabPages.Contains(_SSTab_Admin) Then
-			myContext = myContext And UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid(CStr(Trim(mskAdmin.Text)) <> "", lblAdmin)
+			myContext = myContext And UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid(Trim(mskAdmin.Text) <> "", lblAdmin)
 		End If
 		cmdOK.Enabled = myContext
 	End Sub

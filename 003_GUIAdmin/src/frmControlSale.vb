@@ -15,8 +15,7 @@ Partial Friend Class frmControlSale
     '6         Ajusted
     Private Const CCASHDESK As Short = 0
     ''' <summary>
-    ''' Column indexes into both X and the grid. They must follow the grid's column order. InitList
-    ''' and Load also address columns 5 and 6 by literal number.
+    ''' Column indexes into both X and the grid. They must follow the grid's column order.
     ''' </summary>
     Private Const CCREATIONDATE As Short = 1
     Private Const CACCOUNTDATE As Short = 2
@@ -151,7 +150,7 @@ Partial Friend Class frmControlSale
         Dim vlItem As C1.Win.C1TrueDBGrid.ValueItem
         ' Grid cells hold the state as the strings "1" to "4". Translate makes the grid show the
         ' matching localized message instead.
-        With List.Columns(5).ValueItems
+        With List.Columns(CSTATE).ValueItems
             vlItem = New C1.Win.C1TrueDBGrid.ValueItem
             vlItem.Value = CStr(1)
             vlItem.DisplayValue = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgControlSaleState, 1)
@@ -174,42 +173,42 @@ Partial Friend Class frmControlSale
 
     Private Sub loadMessage()
         ' Form Caption
-        Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.Etitle))
+        Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.Etitle)
 
         ' Label
         ' Close button
-        cmdClose.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELClose))
+        cmdClose.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELClose)
         ' Send Button
-        cmdSend.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELSend))
+        cmdSend.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELSend)
         ' Receive Button
-        cmdReceive.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELReceive))
+        cmdReceive.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELReceive)
         ' Print button
-        cmdPrint.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELPrint))
+        cmdPrint.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELPrint)
         ' Reset button
-        cmdReset.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELReset))
+        cmdReset.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELReset)
         ' Unlock button
-        cmdUnlock.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELUnlock))
+        cmdUnlock.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELUnlock)
         ' List button
-        cmdList.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELList))
+        cmdList.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELList)
         cmdUpdateWithGSale.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.cmdUpdateWithGSale)
 
         ToolTip1.SetToolTip(cmdUpdateWithGSale, GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.cmdUpdateWithGSaleTooltip))
 
         ' Selected All/Not accounted/Not transmitted/Not stopped check box
-        chkSelAll.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(frmControlSale.ELabel.ELChkSelAll))
-        chkSelAcc.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(frmControlSale.ELabel.ELChkSelAcc))
-        chkSelTrans.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(frmControlSale.ELabel.ELChkSelTrans))
-        chkSelStop.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(frmControlSale.ELabel.ELChkSelStop))
+        chkSelAll.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, frmControlSale.ELabel.ELChkSelAll)
+        chkSelAcc.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, frmControlSale.ELabel.ELChkSelAcc)
+        chkSelTrans.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, frmControlSale.ELabel.ELChkSelTrans)
+        chkSelStop.Text = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, frmControlSale.ELabel.ELChkSelStop)
 
         ' List column captions
-        List.Columns(CCASHDESK).Caption = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELColCashDesk))
-        List.Columns(CCREATIONDATE).Caption = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELColCreationDate))
-        List.Columns(CACCOUNTDATE).Caption = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELColAccountDate))
-        List.Columns(CPOSITION).Caption = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELColPosition))
-        List.Columns(CTURNOVER).Caption = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELColTurnOver))
-        List.Columns(CSTATE).Caption = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELColState))
-        List.Columns(CAJUSTED).Caption = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELColAjusted))
-        List.Columns(CCOMMENT).Caption = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELColComment))
+        List.Columns(CCASHDESK).Caption = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELColCashDesk)
+        List.Columns(CCREATIONDATE).Caption = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELColCreationDate)
+        List.Columns(CACCOUNTDATE).Caption = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELColAccountDate)
+        List.Columns(CPOSITION).Caption = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELColPosition)
+        List.Columns(CTURNOVER).Caption = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELColTurnOver)
+        List.Columns(CSTATE).Caption = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELColState)
+        List.Columns(CAJUSTED).Caption = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELColAjusted)
+        List.Columns(CCOMMENT).Caption = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELColComment)
     End Sub
 	
 	''' <summary>
@@ -285,19 +284,19 @@ Partial Friend Class frmControlSale
 		Report.ReportFileName = GBasicGBGlobal_definst.GB.G7Path & "\" & TmpStr
 		
 		' Report formula
-        ReportTitle = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgControlSaleReport, CShort(EReport.ERTitle))
+        ReportTitle = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgControlSaleReport, EReport.ERTitle)
         Report.WindowTitle = ReportTitle
         Report.ReportTitle = ReportTitle
-        Report.Formulas(EReport.ERTitle) = "FRHNow='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgControlSaleReport, CShort(EReport.EREdit))) & " " & VB.Now & "'"
+        Report.Formulas(0) = "FRHNow='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgControlSaleReport, EReport.EREdit)) & " " & VB.Now & "'"
         Report.Formulas(1) = "FPFCopyRight='" & GBasicGBGlobal_definst.GB.VBtoCR(GGPLApplication_definst.GetCopyright()) & "'"
-        Report.Formulas(2) = "CashDeskCode='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELColCashDesk))) & "'"
-        Report.Formulas(3) = "CreationDate='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELColCreationDate))) & "'"
-        Report.Formulas(4) = "AccountingDate='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELColAccountDate))) & "'"
-        Report.Formulas(5) = "Position='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELColPosition))) & "'"
-        Report.Formulas(6) = "TurnOver='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELColTurnOver))) & "'"
-        Report.Formulas(7) = "State='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELColState))) & "'"
+        Report.Formulas(2) = "CashDeskCode='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELColCashDesk)) & "'"
+        Report.Formulas(3) = "CreationDate='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELColCreationDate)) & "'"
+        Report.Formulas(4) = "AccountingDate='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELColAccountDate)) & "'"
+        Report.Formulas(5) = "Position='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELColPosition)) & "'"
+        Report.Formulas(6) = "TurnOver='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELColTurnOver)) & "'"
+        Report.Formulas(7) = "State='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELColState)) & "'"
         ' The Ajusted caption is empty on a non-central desk, matching the column hidden in Load.
-        Report.Formulas(8) = "Ajusted='" & GBasicGBGlobal_definst.GB.VBtoCR(CStr(VB.IIf(GGlobal.UI.IsCentral, GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELColAjusted)), ""))) & "'"
+        Report.Formulas(8) = "Ajusted='" & GBasicGBGlobal_definst.GB.VBtoCR(CStr(VB.IIf(GGlobal.UI.IsCentral, GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELColAjusted), ""))) & "'"
         Report.Formulas(9) = "NonStopped='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgControlSaleState, 1)) & "'"
         Report.Formulas(10) = "NonTransmitted='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgControlSaleState, 2)) & "'"
         Report.Formulas(11) = "NonAccounted='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgControlSaleState, 3)) & "'"
@@ -324,7 +323,7 @@ Partial Friend Class frmControlSale
         Report.Formulas(16) = "No='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgControlSaleReport, EReport.ERNo)) & "'"
         Report.Formulas(17) = "FGH1Company='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.UI.Company.Name.Value) & " (" & GGlobal.UI.Company.Code.Value & ")" & "'"
         Report.Formulas(18) = "FSymbolPlace='" & VB.IIf(GDataGDGlobal_definst.GD.MainCurrency.SymbolFirst.Value, "Before", "After") & "'"
-        Report.Formulas(19) = "Comment='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ELColComment))) & "'"
+        Report.Formulas(19) = "Comment='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ELColComment)) & "'"
 
         ' The report's parameter indexes run 0 to 5. Index 0 is the central flag, 1 to 4 are the
         ' states, and 5 is the company.
@@ -396,7 +395,7 @@ Partial Friend Class frmControlSale
             cmdReset.Visible = False
             cmdReceive.Visible = False
             chkSelAcc.Visible = False
-            List.Splits(0).DisplayColumns(6).Visible = False
+            List.Splits(0).DisplayColumns(CAJUSTED).Visible = False
         End If
 
         ' Shown only on a central-server cash desk during the current season.
@@ -531,7 +530,7 @@ Partial Friend Class frmControlSale
 		
 		' Waiting Cursor
 		Me.Cursor = Cursors.WaitCursor
-        Call frmAdmin.DefInstance.MyStatusBar.State(1, GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(frmControlSale.ELabel.ELReceivingControlSale)))
+        Call frmAdmin.DefInstance.MyStatusBar.State(1, GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, frmControlSale.ELabel.ELReceivingControlSale))
         sts = GAdminGAdminGlobal_definst.GADM.ControlSale.ReceiveControlSale(GGlobal.UI.Company.Code)
 		' The list is refreshed only when the receive succeeded.
 		If sts Then
@@ -545,7 +544,7 @@ Partial Friend Class frmControlSale
 		If Not sts Then
 			Call GUI.GErrorMessage.Display(GAdminGAdminGlobal_definst.GADM.Error, True, "", "", Nothing)
 		Else
-            MsgBox(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(frmControlSale.ELabel.ELReceiveControlSaleOK)), MsgBoxStyle.OkOnly, GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(frmControlSale.ELabel.Etitle)))
+            MsgBox(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, frmControlSale.ELabel.ELReceiveControlSaleOK), MsgBoxStyle.OkOnly, GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, frmControlSale.ELabel.Etitle))
 		End If
 		
 	End Sub
@@ -553,13 +552,13 @@ Partial Friend Class frmControlSale
 	Private Sub cmdReset_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdReset.Click
 		Dim sts As Boolean
 		
-		If MsgBox(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(frmControlSale.ELabel.ELConfirmResetControlSale)), MsgBoxStyle.OkCancel Or MsgBoxStyle.Question, GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(frmControlSale.ELabel.Etitle))) <> MsgBoxResult.Ok Then
+		If MsgBox(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, frmControlSale.ELabel.ELConfirmResetControlSale), MsgBoxStyle.OkCancel Or MsgBoxStyle.Question, GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, frmControlSale.ELabel.Etitle)) <> MsgBoxResult.Ok Then
 			Exit Sub
 		End If
 		
 		' Waiting Cursor
 		Me.Cursor = Cursors.WaitCursor
-        Call frmAdmin.DefInstance.MyStatusBar.State(1, GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(frmControlSale.ELabel.ELResettingControlSale)))
+        Call frmAdmin.DefInstance.MyStatusBar.State(1, GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, frmControlSale.ELabel.ELResettingControlSale))
         ' True asks InitControlSale for a reset, whereas Load passes False.
         sts = GAdminGAdminGlobal_definst.GADM.ControlSale.InitControlSale(GGlobal.UI.Company.Code, GGlobal.UI.CashDesk.Code, True)
 
@@ -582,7 +581,7 @@ Partial Friend Class frmControlSale
         If Not sts Then
             Call GUI.GErrorMessage.Display(GAdminGAdminGlobal_definst.GADM.Error, True, "", "", Nothing)
         Else
-            MsgBox(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(frmControlSale.ELabel.ELResetControlSaleOK)), MsgBoxStyle.OkOnly, GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(frmControlSale.ELabel.Etitle)))
+            MsgBox(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, frmControlSale.ELabel.ELResetControlSaleOK), MsgBoxStyle.OkOnly, GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, frmControlSale.ELabel.Etitle))
         End If
 
     End Sub
@@ -597,7 +596,7 @@ Partial Friend Class frmControlSale
 		
 		' Waiting Cursor
 		Me.Cursor = Cursors.WaitCursor
-        Call frmAdmin.DefInstance.MyStatusBar.State(1, GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(frmControlSale.ELabel.ELSendingControlSale)))
+        Call frmAdmin.DefInstance.MyStatusBar.State(1, GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, frmControlSale.ELabel.ELSendingControlSale))
 
         ' Disconnect
         GAdminGAdminGlobal_definst.GADM.ControlSale.DisconnectGControlSale()
@@ -611,7 +610,7 @@ Partial Friend Class frmControlSale
 		If Not sts Then
 			Call GUI.GErrorMessage.Display(GAdminGAdminGlobal_definst.GADM.Error, True, "", "", Nothing)
 		Else
-            MsgBox(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(frmControlSale.ELabel.ELSendControlSaleOK)), MsgBoxStyle.Information, GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(frmControlSale.ELabel.Etitle)))
+            MsgBox(GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, frmControlSale.ELabel.ELSendControlSaleOK), MsgBoxStyle.Information, GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, frmControlSale.ELabel.Etitle))
         End If
 
         'ReConnect
@@ -633,8 +632,8 @@ Partial Friend Class frmControlSale
 
         If GGlobal.UI.AskPasswordOK Then
 
-            MsgTitle = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(frmControlSale.ELabel.ELUnlocking))
-            MsgText = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(frmControlSale.ELabel.ELConfirmUnlocking))
+            MsgTitle = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, frmControlSale.ELabel.ELUnlocking)
+            MsgText = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, frmControlSale.ELabel.ELConfirmUnlocking)
 
             If Not GUI.GMessageBox.Question(MsgText, MsgTitle, MsgBoxStyle.DefaultButton2) = MsgBoxResult.Yes Then Exit Sub
 
@@ -714,7 +713,7 @@ Partial Friend Class frmControlSale
             End If
 
             If sts Then
-                MsgText = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(frmControlSale.ELabel.EmsgUnlockingSuccess))
+                MsgText = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, frmControlSale.ELabel.EmsgUnlockingSuccess)
                 GUI.GMessageBox.Information(MsgText, MsgTitle)
             End If
 
@@ -875,7 +874,7 @@ Partial Friend Class frmControlSale
         Call frmAdmin.DefInstance.MyStatusBar.State(1, "")
 
         If result Then
-            MsgBox(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.Update_Success), MsgBoxStyle.OkOnly, GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(frmControlSale.ELabel.Etitle)))
+            MsgBox(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.Update_Success), MsgBoxStyle.OkOnly, GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, frmControlSale.ELabel.Etitle))
         Else
             GUI.GErrorMessage.Display(GAdminGAdminGlobal_definst.GADM.Error, True, "", "", Nothing)
         End If
@@ -902,13 +901,13 @@ Partial Friend Class frmControlSale
         tSelect(1) = IIf(chkSelTrans.Checked Or chkSelAll.Checked, 2, 0)
         tSelect(2) = IIf((chkSelAcc.Checked And GGlobal.UI.IsCentral) Or chkSelAll.Checked, 3, 0)
         tSelect(3) = IIf(chkSelAll.Checked, 4, 0)
-        X.Redim(0, -1, 0, 13)
+        X.Redim(0, -1, 0, CCOMPANY)
         If MDB.Init(GAdminGAdminGlobal_definst.GADM.ControlSale.strPathControlSale, False) Then
             rs = MDB.Read("SELECT * FROM CCashState WHERE CompanyCode=@p0 AND ControlState IN (@p1,@p2,@p3,@p4) ORDER BY CashDeskCode, AccountingDate, PositionNumber", _
                     GGlobal.UI.Company.Code.Value, tSelect(0), tSelect(1), tSelect(2), tSelect(3))
             If rs IsNot Nothing Then
                 count = rs.RecordCount
-                X.Redim(0, count - 1, 0, 13)
+                X.Redim(0, count - 1, 0, CCOMPANY)
                 For row = 0 To count - 1
                     CCashState = New GAdmin.GCCashState
                     InitCCashState(CCashState, rs)
@@ -930,9 +929,9 @@ Partial Friend Class frmControlSale
                     X.Value(row, CNOTCONFORMABLE) = Not ShiftConformable(CCashState.CompanyCode.Value, CCashState.InternalRef.Value, shiftPathFileName, damaged, cause)
                     X.Value(row, CDAMAGED) = damaged
                     comment = CCashState.Comment
-                    If X.Value(row, CMISSING) Then comment = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ECommentMissing)) & " " & comment
-                    If X.Value(row, CNOTCONFORMABLE) Then comment = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ECommentNotConformable)) & " " & cause & " " & comment
-                    If damaged Then comment = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, CShort(ELabel.ECommentDamaged)) & " " & comment
+                    If X.Value(row, CMISSING) Then comment = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ECommentMissing) & " " & comment
+                    If X.Value(row, CNOTCONFORMABLE) Then comment = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ECommentNotConformable) & " " & cause & " " & comment
+                    If damaged Then comment = GGlobal.MMessage.FindMessage(GGlobal.ELanguageMessage.emsgAdmin, ELabel.ECommentDamaged) & " " & comment
                     X.Value(row, CCOMMENT) = Trim(comment)
                     rs.MoveNext()
                 Next

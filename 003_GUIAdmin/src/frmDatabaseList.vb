@@ -61,7 +61,7 @@ Public Class frmDatabaseList
             If Not dsn Is Nothing Then
                Return dsn.Type
             Else
-               Return 0
+               Return EDBDriverType.NONE
             End If
          End Get
       End Property
@@ -179,7 +179,7 @@ Public Class frmDatabaseList
       X.Value(row, CLABEL) = db.Label
       X.Value(row, CID) = CInt(db.id)
       ' The type is stored as the integer's string so the CBTYPE value items can translate it.
-      ' BaseType returns 0 when there is no DSN.
+      ' BaseType returns NONE when there is no DSN.
       X.Value(row, CBTYPE) = CInt(db.BaseType).ToString
       X.Value(row, CLOCATION) = db.Location
    End Sub
@@ -211,19 +211,19 @@ Public Class frmDatabaseList
          item = New C1.Win.C1TrueDBGrid.ValueItem
          ' These Value strings must match CInt(BaseType).ToString exactly, or the raw number is
          ' shown.
-         item.Value = 1.ToString
+         item.Value = CInt(EDBDriverType.ACCESS).ToString
          item.DisplayValue = "MS Access"
          TDBGrid.Columns(CBTYPE).ValueItems.Values.Add(item)
 
          item = New C1.Win.C1TrueDBGrid.ValueItem
-         item.Value = 2.ToString
+         item.Value = CInt(EDBDriverType.SQLSERVER).ToString
          item.DisplayValue = "SQL Server"
          TDBGrid.Columns(CBTYPE).ValueItems.Values.Add(item)
 
          item = New C1.Win.C1TrueDBGrid.ValueItem
-         ' The 0 entry matches BaseType's fallback for a database with no DSN, so that cell shows
+         ' The NONE entry matches BaseType's fallback for a database with no DSN, so that cell shows
          ' blank.
-         item.Value = 0.ToString
+         item.Value = CInt(EDBDriverType.NONE).ToString
          item.DisplayValue = ""
          TDBGrid.Columns(CBTYPE).ValueItems.Values.Add(item)
       End With
@@ -256,9 +256,9 @@ Public Class frmDatabaseList
          End If
       End If
 
-      ' The hidden CID column (index 0) holds the database id as an integer string, which maps
-      ' back to the dictionary key.
-      o = list(CType(TDBGrid.Columns(0).Text.Trim, EDatabaseDescriptor))
+      ' The hidden CID column holds the database id as an integer string, which maps back to the
+      ' dictionary key.
+      o = list(CType(TDBGrid.Columns(CID).Text.Trim, EDatabaseDescriptor))
       o.Open()
       ' The dialog may have changed the DSN, so the current row is rebuilt from fresh lookups.
       ' Bookmark is used as the row index into X.

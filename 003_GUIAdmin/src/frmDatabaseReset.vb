@@ -24,9 +24,9 @@ Public Class frmDatabaseReset
 	End Enum
 	
 	Private Function GetMessage(ByVal code As ELabel) As String
-		' Texts come from message group 26, keyed by the enum value, so renumbering ELabel changes
-		' which text each control shows.
-		GetMessage = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADfrmDatabaseReset, CShort(code))
+		' Texts come from this form's message domain, keyed by the enum value, so renumbering ELabel
+		' changes which text each control shows.
+		GetMessage = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADfrmDatabaseReset, code)
 	End Function
 	
 	Private backupPathRoot As String
@@ -40,12 +40,12 @@ Public Class frmDatabaseReset
 		season = New GAdmin.GSeason
 		Call season.FindActive()
 		chkResetSale.Visible = Not GD.GDConfig.FrenchFiscalRule
-		' Sale reset needs season status 1 or 2. Rentals, clients and stock also need status 2 and
-		' cash desk type 1.
-		chkResetSale.Enabled = Not GD.GDConfig.FrenchFiscalRule And ((season.Status.Value = 2) Or (season.Status.Value = 1))
-		chkResetRental.Enabled = (season.Status.Value = 2) And GGlobal.UI.CashDesk.TypeCodeIs(1) And (GGlobal.UI.Cashier.IsAdmin Or GGlobal.UI.Cashier.Allow("SRental") Or (GGlobal.UI.IsAdmin And GGlobal.UI.Company.Allow("SRental")))
-		chkResetClient.Enabled = (season.Status.Value = 2) And GGlobal.UI.CashDesk.TypeCodeIs(1) And (GGlobal.UI.Cashier.IsAdmin Or GGlobal.UI.Cashier.Allow("SCRMClientManagement") Or (GGlobal.UI.IsAdmin And GGlobal.UI.Company.Allow("SCRMClientManagement")))
-		chkResetStock.Enabled = (season.Status.Value = 2) And GGlobal.UI.CashDesk.TypeCodeIs(1) And (GGlobal.UI.Cashier.IsAdmin Or GGlobal.UI.Cashier.Allow("SSTK") Or (GGlobal.UI.IsAdmin And GGlobal.UI.Company.Allow("SSTK")))
+		' Sale reset needs a current or active season. Rentals, clients and stock also need a
+		' current season and cash desk type 1.
+		chkResetSale.Enabled = Not GD.GDConfig.FrenchFiscalRule And ((season.Status.Value = GAdmin.GDeclaration.GSeasonStatus.SS_CURRENT) Or (season.Status.Value = GAdmin.GDeclaration.GSeasonStatus.SS_ACTIVE))
+		chkResetRental.Enabled = (season.Status.Value = GAdmin.GDeclaration.GSeasonStatus.SS_CURRENT) And GGlobal.UI.CashDesk.TypeCodeIs(1) And (GGlobal.UI.Cashier.IsAdmin Or GGlobal.UI.Cashier.Allow("SRental") Or (GGlobal.UI.IsAdmin And GGlobal.UI.Company.Allow("SRental")))
+		chkResetClient.Enabled = (season.Status.Value = GAdmin.GDeclaration.GSeasonStatus.SS_CURRENT) And GGlobal.UI.CashDesk.TypeCodeIs(1) And (GGlobal.UI.Cashier.IsAdmin Or GGlobal.UI.Cashier.Allow("SCRMClientManagement") Or (GGlobal.UI.IsAdmin And GGlobal.UI.Company.Allow("SCRMClientManagement")))
+		chkResetStock.Enabled = (season.Status.Value = GAdmin.GDeclaration.GSeasonStatus.SS_CURRENT) And GGlobal.UI.CashDesk.TypeCodeIs(1) And (GGlobal.UI.Cashier.IsAdmin Or GGlobal.UI.Cashier.Allow("SSTK") Or (GGlobal.UI.IsAdmin And GGlobal.UI.Company.Allow("SSTK")))
 		grpResetDta.Enabled = GGlobal.UI.CashDesk.TypeCodeIs(1) And (GGlobal.UI.Cashier.IsAdmin Or GGlobal.UI.Cashier.Allow("SIEI") Or (GGlobal.UI.IsAdmin And GGlobal.UI.Company.Allow("SIEI")))
 		
 		' Not binds tighter than And here. On a desk other than type 1, the sale reset is

@@ -5,7 +5,7 @@ Friend Class frmUnLockSale
 	Inherits System.Windows.Forms.Form
 	
 	''' <summary>
-	''' The values are message indices within group 14 of FindMessage; renumbering them shows
+	''' The values are message numbers in the unlock sale's domain; renumbering them shows
 	''' different text.
 	''' </summary>
 	Private Enum eLabel

@@ -6,7 +6,7 @@ Imports GReport
 Friend Class frmSupervision
 
     ''' <summary>
-    ''' The member values are the message numbers passed to FindMessage(EUIAdminDomain.EUIADSupervision, ...). Inserting or
+    ''' The member values are the message numbers of the supervision's domain. Inserting or
     ''' reordering a member shifts every message after it.
     ''' </summary>
     Private Enum ELabel
@@ -339,11 +339,11 @@ TimerSet:
 
 
         For i = 0 To 3
-            theKey = CStr(keysStr(i))
+            theKey = keysStr(i)
             resS = p_theCashStateFileContent.ReadString(theSection, theKey, "", theValue, False)
 
             If resS Then
-                p_theXArray.Value(p_theXArray.UpperBound(1), CInt(i)) = theValue
+                p_theXArray.Value(p_theXArray.UpperBound(1), i) = theValue
             Else
                 GUI.GErrorMessage.Display(GBasicGBGlobal_definst.GB.Error, True, "", "", Nothing)
             End If
@@ -382,7 +382,7 @@ TimerSet:
                 p_theXArray.Value(p_theXArray.UpperBound(1), COLSTATUSC) = False
             End If
 
-            If ((theStatus And CShort(STOPPED)) = CShort(STOPPED)) Then
+            If ((theStatus And STOPPED) = STOPPED) Then
                 p_theXArray.Value(p_theXArray.UpperBound(1), COLSTATUSS) = True
 
                 m_intStPos = CShort(m_intStPos + 1)
@@ -390,7 +390,7 @@ TimerSet:
                 p_theXArray.Value(p_theXArray.UpperBound(1), COLSTATUSS) = False
             End If
 
-            If ((theStatus And CShort(TRANSMITTED)) = CShort(TRANSMITTED)) Then
+            If ((theStatus And TRANSMITTED) = TRANSMITTED) Then
                 p_theXArray.Value(p_theXArray.UpperBound(1), COLSTATUST) = True
 
                 m_intTrPos = CShort(m_intTrPos + 1)
@@ -398,7 +398,7 @@ TimerSet:
                 p_theXArray.Value(p_theXArray.UpperBound(1), COLSTATUST) = False
             End If
 
-            If ((theStatus And CShort(ACCOUNTED)) = CShort(ACCOUNTED)) Then
+            If ((theStatus And ACCOUNTED) = ACCOUNTED) Then
                 p_theXArray.Value(p_theXArray.UpperBound(1), COLSTATUSA) = True
 
                 m_intAcPos = CShort(m_intAcPos + 1)
@@ -406,7 +406,7 @@ TimerSet:
                 p_theXArray.Value(p_theXArray.UpperBound(1), COLSTATUSA) = False
             End If
 
-            If ((theStatus And CShort(ADJUSTED)) = CShort(ADJUSTED)) Then
+            If ((theStatus And ADJUSTED) = ADJUSTED) Then
                 p_theXArray.Value(p_theXArray.UpperBound(1), COLSTATUSADJ) = True
 
                 m_intAdPos = CShort(m_intAdPos + 1)
@@ -503,7 +503,7 @@ TimerSet:
 
         newNode.Text = cs.Label.Value & " (" & cs.Code.Value & ")"
         newNode.Tag = cs.Code.Value
-        collTreeLevel.Add(CStr(TreeLevel), CStr(cs.Code.Value), Nothing, Nothing)
+        collTreeLevel.Add(TreeLevel, cs.Code.Value, Nothing, Nothing)
 
         MakeNewNode = newNode
 
@@ -519,8 +519,7 @@ TimerSet:
 
         For i = 0 To CShort(TreeView1.Nodes.Count - 1)
             If m_XArrays.ExistItem(CStr(TreeView1.Nodes.Item(i).Tag)) Then
-                theXArray = New GUI.GXArray()
-                theXArray = CType(m_XArrays.Item(TreeView1.Nodes.Item(i).Tag), GUI.GXArray)
+                theXArray = m_XArrays.Item(TreeView1.Nodes.Item(i).Tag)
 
                 ' Only top-level nodes get a count. The text is split on "->" to drop the previous
                 ' count, so repeated refreshes do not keep appending. For example, "Central (01)
@@ -559,8 +558,8 @@ TimerSet:
         Dim theCashDeskCode As New GBasic.GBString
         Dim resS As Boolean = True
 
-        If m_XArrays.ExistItem(CStr(p_key)) Then
-            m_XArrays.Item(CStr(p_key)).BindToGrid(TDBGrid1)
+        If m_XArrays.ExistItem(p_key) Then
+            m_XArrays.Item(p_key).BindToGrid(TDBGrid1)
             TDBGrid1.Refresh()
             TDBGrid1.Visible = True
         Else
@@ -642,7 +641,6 @@ TimerSet:
     Public Sub mnuRefreshmentInterval_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuRefreshmentInterval.Click
 
         Dim theraw As String
-        Dim theMaxInt As String
         Dim sTitle, sPrompt As String
 
         While (True)
@@ -655,16 +653,15 @@ TimerSet:
             ' An empty answer, as from Cancel, leaves ml_timer unchanged.
             If (theraw <> "") Then
                 If (IsNumeric(theraw)) Then
-                    theMaxInt = CStr(32767)
                     ' Any entry longer than five characters is taken as 32767 with its sign, and
                     ' anything above 32767 is capped to it. For example, "123456" becomes 32767 and
                     ' "-123456" becomes -32767, which is refused below.
-                    If (Len(theraw) > Len(theMaxInt)) Then
-                        theraw = CStr(Math.Sign(CDbl(theraw)) * 32767)
+                    If (Len(theraw) > Len(CStr(Short.MaxValue))) Then
+                        theraw = CStr(Math.Sign(CDbl(theraw)) * Short.MaxValue)
                     End If
 
-                    If (CInt(theraw) > 32767) Then
-                        theraw = CStr(32767)
+                    If (CInt(theraw) > Short.MaxValue) Then
+                        theraw = CStr(Short.MaxValue)
                     End If
 
                     ' CShort rounds, so "0.4" gives 0 and is rejected with a message, and the
@@ -682,17 +679,17 @@ TimerSet:
                         GGlobal.Config.WriteString("Parameters", "SupervTimer", CStr(ml_timer))
                         On Error GoTo 0
                     Else
-                        sTitle = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EMsgBoxPrompt2)
-                        sPrompt = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EMsgBoxTitle)
-                        GUI.GMessageBox.Exclamation(sTitle, sPrompt)
+                        sPrompt = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EMsgBoxPrompt2)
+                        sTitle = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EMsgBoxTitle)
+                        GUI.GMessageBox.Exclamation(sPrompt, sTitle)
                         GoTo ResetChrono
                     End If
 
                     Exit While
                 Else
-                    sTitle = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EMsgBoxPrompt1)
-                    sPrompt = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EMsgBoxTitle)
-                    GUI.GMessageBox.Exclamation(sTitle, sPrompt)
+                    sPrompt = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EMsgBoxPrompt1)
+                    sTitle = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSupervision, ELabel.EMsgBoxTitle)
+                    GUI.GMessageBox.Exclamation(sPrompt, sTitle)
                     GoTo ResetChrono
                 End If
             Else

@@ -2,8 +2,6 @@ Imports System.IO
 
 Public Class frmCashStateStatus
 
-    Private nbrChecked As Integer
-
     Private Enum EAction
         ELoad = 1
         EUnload = 2
@@ -88,10 +86,10 @@ Public Class frmCashStateStatus
         Dim count As Integer = 0
 
         ' Only nodes on the third level, the database files, are counted.
-        For Each nodeCP As TreeNode In Me.TreeCashStates.Nodes
+        For Each nodeShop As TreeNode In Me.TreeCashStates.Nodes
 
-            For Each nodeShop As TreeNode In nodeCP.Nodes
-                For Each node As TreeNode In nodeShop.Nodes
+            For Each nodeCP As TreeNode In nodeShop.Nodes
+                For Each node As TreeNode In nodeCP.Nodes
                     If (node.Checked) Then
                         count += 1
                     End If
@@ -188,9 +186,9 @@ Public Class frmCashStateStatus
         Me.nbUpdate = 0
         Me.txtTrace.Text = ""
 
-        For Each nodeCP As TreeNode In Me.TreeCashStates.Nodes
-            For Each nodeShop As TreeNode In nodeCP.Nodes
-                For Each node As TreeNode In nodeShop.Nodes
+        For Each nodeShop As TreeNode In Me.TreeCashStates.Nodes
+            For Each nodeCP As TreeNode In nodeShop.Nodes
+                For Each node As TreeNode In nodeCP.Nodes
                     If (node.Checked) Then
                         UpdateStatus(node.Text, action)
                     End If

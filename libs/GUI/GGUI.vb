@@ -200,11 +200,11 @@ Namespace GUI
 
     Public Class GErrorMessage
         ''' <summary>Shows a library's error object in a message box.</summary>
-        Public Shared Sub Display(ByVal err As Object, ByVal flag As Boolean, Optional ByVal s1 As String = "", Optional ByVal s2 As String = "", Optional ByVal owner As Object = Nothing)
+        Public Shared Sub Display(ByVal err As Object, ByVal flag As Boolean, Optional ByVal header As String = "", Optional ByVal title As String = "", Optional ByVal owner As Object = Nothing)
             Dim e As GBasic.GError = TryCast(err, GBasic.GError)
             Dim text As String = If(e Is Nothing, CStr(err), e.ToString())
-            If s1 <> "" Then text = s1 & vbCrLf & text
-            MsgBox(text, If(e IsNot Nothing AndAlso e.Level = GBasic.GDeclaration.EErrorLevel.ERROR_SEVERE, MsgBoxStyle.Critical, MsgBoxStyle.Exclamation), If(s2 = "", "Error", s2))
+            If header <> "" Then text = header & vbCrLf & text
+            MsgBox(text, If(e IsNot Nothing AndAlso e.Level = GBasic.GDeclaration.EErrorLevel.ERROR_SEVERE, MsgBoxStyle.Critical, MsgBoxStyle.Exclamation), If(title = "", "Error", title))
         End Sub
 
         Public Shared Sub DisplaySingleMessage(ByVal message As String)

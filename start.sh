@@ -4,10 +4,10 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 here="$(pwd)"
-bin="003_GUIAdmin/src/bin/Debug"
+bin="GUIAdmin/src/bin/Debug"
 [ -f "$bin/GUIAdmin.exe" ] || dotnet build GUIAdmin.sln -nologo -v q -clp:ErrorsOnly
 tryout="${GUIADMIN_TRYOUT:-$here/tryout}"
-schema="003_GUIAdmin/src/Schema"
+schema="GUIAdmin/src/Schema"
 seed="stubs/data/seed"
 # mkdb FILE SQL...: builds an SQLite database from SQL scripts, with @TRYOUT@ replaced.
 mkdb() {
@@ -17,7 +17,7 @@ mkdb() {
 }
 if [ ! -d "$tryout" ]; then
   mkdir -p "$tryout"/{Backup,Help,Shared}
-  cp -r 003_GUIAdmin/data/. "$tryout/"
+  cp -r GUIAdmin/data/. "$tryout/"
   [ -d stubs/data/files ] && cp -r stubs/data/files/. "$tryout/"
   find "$tryout" -name '*.ini' -exec sed -i "s|@TRYOUT@|$tryout|g" {} +
   mkdb G7/GMessage.mdb "$schema/GMessage.sql"

@@ -402,7 +402,6 @@ Class GDTA
             Return True
         End If
 
-        Dim dtaAc = CType(GAccessControl.CurrentAccessControl, GACDTA.GAccessControlDTA)
         ' The child company code is taken from the price group's ExternalRef, not from its own
         ' company code.
         Dim ccCode As GBasic.GBString = GBasic.GGBasic.GetChildCompanyCodeFromId(pg.ExternalRef.Value)

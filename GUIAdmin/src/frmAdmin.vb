@@ -13,7 +13,7 @@ Friend Class frmAdmin
 
     Private MyDomain As Integer = EUIAdminDomain.EUIADAdmin
 	''' <summary>
-	''' Each member's value is the message id passed to FindMessage in domain 1. Members without "="
+	''' Each member's value is the message id passed to FindMessage in domain MyDomain. Members without "="
 	''' take the previous value plus one: EmsgToolsInitSale is 18, EmnuSeasonSave 26, EEndWork 75
 	''' and CannotInitSaleBecausePendingShift 95. Inserting, removing or reordering members shifts
 	''' every id that follows up to the next explicit value.

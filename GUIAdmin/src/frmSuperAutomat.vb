@@ -62,8 +62,8 @@ Friend Class frmSuperAutomat
 	
 	''' <summary>
 	''' The first six values come from "State/Automat" in the status file. SST_ENTER_PAUSE and
-	''' SST_QUIT_PAUSE are only set here, from the pending command, and also index message domain
-	''' 19.
+	''' SST_QUIT_PAUSE are only set here, from the pending command, and also index the automat
+	''' states' message domain.
 	''' </summary>
 	Private Enum EStateSuper
 		SST_START
@@ -119,8 +119,8 @@ Friend Class frmSuperAutomat
         TDBGrid1.Columns(EColumns.CCOLLECTDATE).Caption = GGlobal.MMessage.FindMessage(EUIAdminDomain.EUIADSuperAutomat, ELabel.EColCollect)
 
 
-        ' An unknown feeder shows blank. Codes 0 to EFS_NEAR_EMPTY take their text from message
-        ' domain 20.
+        ' An unknown feeder shows blank. Codes 0 to EFS_NEAR_EMPTY take their text from the feeder
+        ' states' message domain.
         AddValueItemString(EColumns.CFEEDER1, EFeederState.EFS_UNKNOWN, "")
         Dim state As Short
         For state = 0 To EFeederState.EFS_NEAR_EMPTY

@@ -1,7 +1,7 @@
 Imports GAutomat
 Imports Xunit
 
-''' <summary>The self-service machine's library (part 001) on the machine's folders and the DTA stand-in.</summary>
+''' <summary>The self-service machine's library (GAutomat) on the machine's folders and the DTA stand-in.</summary>
 Public Class AutomatTests
 
     Private Shared Function Channel(ByVal t As TryOut, Optional ByVal password As String = "dta123") As SaleChannelConfig
